@@ -1,0 +1,4 @@
+Partial Class Principal
+    Inherits System.Windows.Forms.Form
+
+End Class
