@@ -1,0 +1,4 @@
+Namespace Accord.MachineLearning
+    Public Class KMeans
+    End Class
+End Namespace
