@@ -1035,9 +1035,9 @@ Partial Public Class Chargement
             Next
         Next
 
-        Dim my, mx, n, xavirgule, yavirgule As Double
+        Dim myb, mx, n, xavirgule, yavirgule As Double
         Dim sumdenreponse, denreponsesqrt As Double
-        my = 0
+        myb = 0
         mx = 0
         ' Normalisation moves the reference points to their centroid and divides by the square
         ' root of the sum of squared distances to it. Example: (0,0) and (2,0) give centroid
@@ -1077,13 +1077,13 @@ Partial Public Class Chargement
 
             For jd = (0) To (sfpb.NumShapes - 1)
                 mx = mx + Double.Parse(tabresponse(0, jd))
-                my = my + Double.Parse(tabresponse(1, jd))
+                myb = myb + Double.Parse(tabresponse(1, jd))
 
             Next
 
 
             mx = mx / (sfpb.NumShapes)
-            my = my / (sfpb.NumShapes)
+            myb = myb / (sfpb.NumShapes)
 
             Dim numerateur As Double
             numerateur = 0
@@ -1096,7 +1096,7 @@ Partial Public Class Chargement
             For ix = (0) To (sfpb.NumShapes - 1)
 
                 numerateur = ((Double.Parse(tabresponse(0, ix)) - mx) * (Double.Parse(tabresponse(0, ix)) - mx))
-                denumerateur = ((Double.Parse(tabresponse(1, ix)) - my) * (Double.Parse(tabresponse(1, ix)) - my))
+                denumerateur = ((Double.Parse(tabresponse(1, ix)) - myb) * (Double.Parse(tabresponse(1, ix)) - myb))
                 sumdenreponse = sumdenreponse + numerateur + denumerateur
             Next
 
@@ -1106,7 +1106,7 @@ Partial Public Class Chargement
 
             For ty = (0) To (sfpb.NumShapes - 1)
                 tabresponse(0, ty) = ((Double.Parse(tabresponse(0, ty)) - mx) / denreponsesqrt)
-                tabresponse(1, ty) = ((Double.Parse(tabresponse(1, ty)) - my) / denreponsesqrt)
+                tabresponse(1, ty) = ((Double.Parse(tabresponse(1, ty)) - myb) / denreponsesqrt)
             Next
 
 
@@ -1172,7 +1172,7 @@ Partial Public Class Chargement
                     For counterinterf1 = (0) To (sfpplus.NumShapes - 1)
                         For counterinterf2 = (0) To (sfpplus.Shape(counterinterf1).numPoints - 1)
                             xsfpb = (sfpplus.Shape(counterinterf1).Point(counterinterf2).x - mx) / denreponsesqrt
-                            ysfpb = (sfpplus.Shape(counterinterf1).Point(counterinterf2).y - my) / denreponsesqrt
+                            ysfpb = (sfpplus.Shape(counterinterf1).Point(counterinterf2).y - myb) / denreponsesqrt
                             sfpplus.Shape(counterinterf1).Point(counterinterf2).x = xsfpb
                             sfpplus.Shape(counterinterf1).Point(counterinterf2).y = ysfpb
                         Next

@@ -116,7 +116,7 @@ Public Class Jointure_attrib
                     Dim short9, sNewDBF, sNewSHX, sNewPRJ As String
                     ' This drops the last four characters (".shp") so the other files share the
                     ' base name, e.g. "roads.shp" gives "roads" and then "roads.DBF".
-                    short9 = Left(sFileName, Len(sFileName) - 4)
+                    short9 = Strings.Left(sFileName, Len(sFileName) - 4)
                     sFileName = short9 + ".shp"
                     sNewDBF = short9 + ".DBF"
                     sNewSHX = short9 + ".SHX"

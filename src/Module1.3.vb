@@ -317,7 +317,7 @@ Partial Module Module1
     End Sub
 
 
-    Function get_myClass() As String
+    Function [myClass]() As String
         ' layactif is called first so that activshapefile reflects the current layer before its
         ' type is read.
         layactif()
@@ -327,15 +327,15 @@ Partial Module Module1
             If (.ShapefileType = ShpfileType.SHP_MULTIPOINT) Or (.ShapefileType = ShpfileType.SHP_MULTIPOINTM) Or
                 (.ShapefileType = ShpfileType.SHP_MULTIPOINTZ) Or (.ShapefileType = ShpfileType.SHP_POINT) Or
                 (.ShapefileType = ShpfileType.SHP_POINTM) Or (.ShapefileType = ShpfileType.SHP_POINTZ) Then
-                get_myClass = "Point"
+                [myClass] = "Point"
             ElseIf (.ShapefileType = ShpfileType.SHP_POLYLINE Or
                 .ShapefileType = ShpfileType.SHP_POLYLINEM Or
                 .ShapefileType = ShpfileType.SHP_POLYLINEZ) Then
-                get_myClass = "Line"
+                [myClass] = "Line"
             Else
                 ' Every type that is not a point, multipoint or polyline variant falls here,
                 ' including types that are not polygons.
-                get_myClass = "Polygon"
+                [myClass] = "Polygon"
             End If
         End With
     End Function

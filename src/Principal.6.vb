@@ -446,7 +446,7 @@ Partial Public Class Principal
                     ReDim transfert(nbpmax3, abc3)
                     ' interpol is read back with the same layout as indobcs: row 2 is the point
                     ' count and rows 3 onward hold the coordinates.
-                    transfert = interpol(nvx, nvy, tab2Backup, indobcs, cpt, abc3, nbpmax3, m)
+                    transfert = ACP.interpol(nvx, nvy, tab2Backup, indobcs, cpt, abc3, nbpmax3, m)
                     For k4 As Long = 0 To abc3 - 1
                         interpol1cs(0, cpy) = transfert(0, k4)
                         interpol1cs(1, cpy) = individu2
@@ -617,7 +617,7 @@ Partial Public Class Principal
                     Next i2
                     cpy = 0
                     ReDim transfert(nbpmax3, abc3)
-                    transfert = interpol(nvx, nvy, tab2Backup, indobcs, cpt, abc3, nbpmax3, "0")
+                    transfert = ACP.interpol(nvx, nvy, tab2Backup, indobcs, cpt, abc3, nbpmax3, "0")
                     For i2 As Long = 0 To abc3 - 1
 
                         interpol1cs(2, cpy) = transfert(2, i2)

@@ -259,7 +259,7 @@ Partial Public Class Table
                         Dim sTemp As String
                         ' This strips the 4-character extension and rebuilds the sidecar names.
                         ' For example, roads.shp gives roads.dbf, roads.shx and roads.prj.
-                        sTemp = Left(sFileName, Len(sFileName) - 4)
+                        sTemp = Strings.Left(sFileName, Len(sFileName) - 4)
                         ToDelete = sTemp & ".shp"
                         DDelete = sTemp & ".dbf"
                         ToDelete2 = sTemp & ".shx"
@@ -320,7 +320,7 @@ Partial Public Class Table
                         Dim DDeleteFile As String
                         Dim ToDeleteFile2 As String
                         Dim ToDeleteFile3 As String
-                        sTemp = Left(sFileName, Len(sFileName) - 4)
+                        sTemp = Strings.Left(sFileName, Len(sFileName) - 4)
                         DeleteFile = sTemp & ".shp"
                         DDeleteFile = sTemp & ".dbf"
                         ToDeleteFile2 = sTemp & ".shx"

@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 Imports MapWinGIS
-Imports Microsoft.VisualBasic.FileIO
+Imports FieldType = MapWinGIS.FieldType
 Imports System.Environment
 Partial Public Class Table
     Inherits System.Windows.Forms.Form

@@ -107,7 +107,7 @@ Partial Public Class Table
             tablex.DataGridView1.FirstDisplayedScrollingRowIndex = rowsel
             If selshapefile2.NumSelected = 0 Then
             Else
-                For s = 0 To shapes.Length - 1
+                For s As Integer = 0 To shapes.Length - 1
                     ' Row i was built from shape i, so shapes must hold shape indices of this
                     ' layer; the same array is applied to both linked tables.
                     tablex.DataGridView1.Rows(shapes(s)).Selected = True
@@ -145,7 +145,7 @@ Partial Public Class Table
             tablex.DataGridView1.FirstDisplayedScrollingRowIndex = rowsel
             If selshapefile3.NumSelected = 0 Then
             Else
-                For s = 0 To shapes.Length - 1
+                For s As Integer = 0 To shapes.Length - 1
                     tablex.DataGridView1.Rows(shapes(s)).Selected = True
                 Next
             End If
@@ -192,7 +192,7 @@ Partial Public Class Table
             DataGridView1.FirstDisplayedScrollingRowIndex = rowsel
             If shapesel.NumSelected = 0 Then
             Else
-                For s = 0 To shapes.Length - 1
+                For s As Integer = 0 To shapes.Length - 1
                     DataGridView1.Rows(shapes(s)).Selected = True
                 Next
             End If

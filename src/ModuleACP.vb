@@ -1,0 +1,122 @@
+Imports System.IO
+Imports MapWinGIS
+''' <summary>
+''' Langue, tableaux de l'ACP et enregistrement / ouverture du projet.
+''' </summary>
+Module ModuleACP
+
+    Public LN As String = "FR"
+    Public tab10_acp(,) As String
+    Public tab10_acp_ET0(,) As String
+    Public tab1b_acp(,) As String
+    Public tab1I_acp() As String
+    Public tab1I2_acp() As String
+    Public moyajust(,) As String
+    Public vecto(,) As Double
+    Public cumulvalprop() As Double
+    Public memocherch() As Integer
+    Public FX, FY, dimcovar, dimtabtri, k2, Nfac2, HCappel, illliaisindex, insertSTART As Integer
+    Public paramacp, scorexb, scoreyb As Double
+    Public projX1a, projY1a, projX2, projY2, projX3, projY3 As Double
+    Public xmin_G_ACP, xmax_G_ACP, ymin_G_ACP, ymax_G_ACP As Double
+    Public afflias, anim As Boolean
+    Public nomimage As String
+    Public sfscg As New MapWinGIS.Shapefile
+
+    Private Function menus() As ToolStripItem()
+        Return New ToolStripItem() {Principal.AjustementToolStripMenuItem1, Principal.InterpolationToolStripMenuItem1, Principal.ACPToolStripMenuItem, Principal.CartographieToolStripMenuItem}
+    End Function
+
+    ''' <summary>
+    ''' Enregistre le projet dans cheminprojet : réglages, couches des trois cartes et étape atteinte.
+    ''' </summary>
+    Public Sub enreg()
+        Dim lignes As New List(Of String) From {"MapMorphy", "LN=" & LN, "Interfacex=" & Interfacex, "PathPROJET=" & PathPROJET, "nomproj=" & nomproj}
+        Dim etapes As String = ""
+        For Each m As ToolStripItem In menus()
+            etapes &= If(Not m.IsDisposed AndAlso m.Enabled, "1", "0")
+        Next
+        lignes.Add("menus=" & etapes)
+        Dim cartes() As AxMapWinGIS.AxMap = {Principal.AxMap1, Principal.AxMap2, Principal.AxMap3}
+        For c As Integer = 0 To 2
+            For i As Integer = 0 To cartes(c).NumLayers - 1
+                Dim h As Integer = cartes(c).get_LayerHandle(i)
+                Dim f As String = cartes(c).get_LayerFilename(h)
+                If f <> "" Then lignes.Add("layer=" & c & "|" & cartes(c).LayerVisible(h) & "|" & cartes(c).get_LayerName(h) & "|" & f)
+            Next
+        Next
+        File.WriteAllLines(cheminprojet, lignes)
+    End Sub
+
+    ''' <summary>
+    ''' Ouvre un projet écrit par enreg : réglages, couches, table d'ajustement et menus de l'étape atteinte.
+    ''' </summary>
+    Public Function ouvrirprojet(chemin As String) As Boolean
+        Dim lignes() As String = File.ReadAllLines(chemin)
+        If lignes.Length = 0 OrElse lignes(0) <> "MapMorphy" Then
+            If LN = "FR" Then MsgBox("Ce fichier n'est pas un projet.") Else MsgBox("This file is not a project.")
+            Return False
+        End If
+        Dim v As New Dictionary(Of String, String)
+        For Each l As String In lignes
+            Dim p As Integer = l.IndexOf("=")
+            If p > 0 AndAlso l.Substring(0, p) <> "layer" Then v(l.Substring(0, p)) = l.Substring(p + 1)
+        Next
+        cheminprojet = chemin
+        LN = v("LN")
+        PathPROJET = v("PathPROJET")
+        nomproj = v("nomproj")
+        If v("Interfacex") = "1" Then interface1()
+        If v("Interfacex") = "2" Then interface2()
+        Interfacex = CInt(v("Interfacex"))
+        Principal.Show()
+        Contrôle.Show()
+        Dim cartes() As AxMapWinGIS.AxMap = {Principal.AxMap1, Principal.AxMap2, Principal.AxMap3}
+        Dim legendes() = {Contrôle.Legend1, Contrôle.Legend2, Contrôle.Legend3}
+        For Each l As String In lignes
+            If l.StartsWith("layer=") Then
+                Dim c() As String = l.Substring(6).Split("|"c)
+                Dim sf As New MapWinGIS.Shapefile
+                If sf.Open(c(3)) Then
+                    Dim h As Integer = cartes(CInt(c(0))).AddLayer(sf, CBool(c(1)))
+                    cartes(CInt(c(0))).set_LayerName(h, c(2))
+                End If
+            End If
+        Next
+        For c As Integer = 0 To 2
+            cartes(c).ZoomToMaxExtents()
+            legendes(c).Refresh()
+        Next
+        Dim etapes As String = v("menus")
+        Dim m() As ToolStripItem = menus()
+        For i As Integer = 0 To m.Length - 1
+            If Not m(i).IsDisposed Then m(i).Enabled = etapes(i) = "1"c
+        Next
+        Dim ajust As String = PathPROJET & If(LN = "FR", "\Ajustement.txt", "\Adjustment.txt")
+        If File.Exists(ajust) Then
+            ouverture = True
+            Dim t() As String = File.ReadAllLines(ajust)
+            Dim dgv As DataGridView = Principal.DataGridView1
+            dgv.Columns.Clear()
+            For Each titre As String In t(0).Split(vbTab)
+                dgv.Columns.Add(titre, titre)
+            Next
+            For r As Integer = 1 To t.Length - 1
+                dgv.Rows.Add(t(r).Split(vbTab))
+            Next
+        End If
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Redessine le modèle ACP de l'image ou du point ACP sélectionné dans TestEspaceTangent2.
+    ''' </summary>
+    Public Sub modeltest()
+        If model = False Then Exit Sub
+        projX3 = projX2
+        projY3 = projY2
+        model = False
+        Principal.ToolStripButton55.PerformClick()
+    End Sub
+
+End Module
