@@ -35,7 +35,7 @@ Partial Public Class TestEspaceTangent2
         AxMap2.CursorMode = 1
     End Sub
 
-    Private Sub Splitter1_SplitterMoved(sender As Object, e As SplitterEventArgs)
+    Private Sub Splitter1_SplitterMoved(sender As Object, e As SplitterEventArgs) Handles Splitter1.SplitterMoved
 
     End Sub
 
@@ -43,12 +43,12 @@ Partial Public Class TestEspaceTangent2
     ''' Refits the map after every splitter move. Errors from the refit are ignored, so dragging the
     ''' splitter never stops on a message.
     ''' </summary>
-    Private Sub SplitContainer1_SplitterMoved(sender As Object, e As SplitterEventArgs)
+    Private Sub SplitContainer1_SplitterMoved(sender As Object, e As SplitterEventArgs) Handles SplitContainer1.SplitterMoved
         On Error Resume Next
         AxMap2.ZoomToMaxExtents()
     End Sub
 
-    Private Sub Button1_Click(sender As Object, e As EventArgs)
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
 
     End Sub
 

@@ -16,7 +16,7 @@ Partial Public Class TestEspaceTangent2
     ''' that file, sizes dimtab1cs2, and records the style of the matching _ITP layer in the shared
     ''' f* fields.
     ''' </summary>
-    Private Sub ToolStripButton8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripButton8_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton8.Click
         Dim ctemp As Integer
         Contrôle.Legend1.Refresh()
         Contrôle.Legend1.Update()
