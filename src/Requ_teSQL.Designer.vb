@@ -28,6 +28,8 @@ Partial Class RequêteSQL
         Me.Button2 = New System.Windows.Forms.Button()
         Me.Button3 = New System.Windows.Forms.Button()
         Me.Button4 = New System.Windows.Forms.Button()
+        Me.Button5 = New System.Windows.Forms.Button()
+        Me.Button15 = New System.Windows.Forms.Button()
         Me.Button6 = New System.Windows.Forms.Button()
         Me.Button7 = New System.Windows.Forms.Button()
         Me.Button8 = New System.Windows.Forms.Button()
@@ -102,6 +104,20 @@ Partial Class RequêteSQL
         Me.Button4.TabIndex = 5
         Me.Button4.Text = "Or"
         Me.Button4.UseVisualStyleBackColor = True
+        '
+        'Button5
+        '
+        Me.Button5.Location = New System.Drawing.Point(189, 116)
+        Me.Button5.Name = "Button5"
+        Me.Button5.Size = New System.Drawing.Size(42, 24)
+        Me.Button5.Text = "Like"
+        '
+        'Button15
+        '
+        Me.Button15.Location = New System.Drawing.Point(254, 116)
+        Me.Button15.Name = "Button15"
+        Me.Button15.Size = New System.Drawing.Size(57, 24)
+        Me.Button15.Text = "()"
         '
         'Button6
         '
@@ -262,6 +278,8 @@ Partial Class RequêteSQL
         Me.Controls.Add(Me.Button7)
         Me.Controls.Add(Me.Button6)
         Me.Controls.Add(Me.Button4)
+        Me.Controls.Add(Me.Button5)
+        Me.Controls.Add(Me.Button15)
         Me.Controls.Add(Me.Button3)
         Me.Controls.Add(Me.Button2)
         Me.Controls.Add(Me.Button1)
@@ -283,6 +301,8 @@ Partial Class RequêteSQL
     Friend WithEvents Button2 As Button
     Friend WithEvents Button3 As Button
     Friend WithEvents Button4 As Button
+    Friend WithEvents Button5 As Button
+    Friend WithEvents Button15 As Button
     Friend WithEvents Button6 As Button
     Friend WithEvents Button7 As Button
     Friend WithEvents Button8 As Button

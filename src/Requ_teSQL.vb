@@ -333,7 +333,7 @@ Public Class RequêteSQL
         End If
     End Sub
 
-    Private Sub Button5_Click(sender As Object, e As EventArgs)
+    Private Sub Button5_Click(sender As Object, e As EventArgs) Handles Button5.Click
 
         requête.Focus()
         If requête.SelectionLength > 0 Then
@@ -479,7 +479,7 @@ Public Class RequêteSQL
     ''' <summary>
     ''' The caret moves only one character, so it lands between the two parentheses.
     ''' </summary>
-    Private Sub Button15_Click(sender As Object, e As EventArgs)
+    Private Sub Button15_Click(sender As Object, e As EventArgs) Handles Button15.Click
 
         requête.Focus()
         If requête.SelectionLength > 0 Then
