@@ -492,4 +492,126 @@ Partial Public Class Chargement
     End Sub
 #End Region
 
+    'Points images
+    Private Sub ButtonPOINT_Click(sender As Object, e As EventArgs) Handles ButtonPOINT.Click
+        sfp.Close()
+        OpenFileDialog1.Filter = sfp.CdlgFilter
+        If LN = "FR" Then
+            OpenFileDialog1.Title = "Charger les points images"
+        Else
+            OpenFileDialog1.Title = "Load image points"
+        End If
+        If OpenFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
+
+        If Not sfp.Open(OpenFileDialog1.FileName) Then Exit Sub
+        If sfp.ShapefileType <> MapWinGIS.ShpfileType.SHP_POINT Then
+            If LN = "FR" Then
+                MsgBox("Le fichier doit être un fichier shapefile de type ponctuel non multipoint, sans valeurs Z/M !")
+            Else
+                MsgBox("The file must be a non-multipoint point shapefile without Z/M values!")
+            End If
+            sfp.Close()
+            Exit Sub
+        End If
+        If sfp.NumShapes = 0 Or sfp.NumFields < 2 Then
+            If LN = "FR" Then
+                MsgBox("Le fichier doit contenir des points et au moins deux champs : code du point puis code de l'image")
+            Else
+                MsgBox("The file must hold points and at least two fields: point code then image code")
+            End If
+            sfp.Close()
+            Exit Sub
+        End If
+
+        ' Field 0 is the point code and field 1 the image code; both validators refuse a non-integer field.
+        fieldpoint = sfp.Field(0).Name
+        fieldpointID = 0
+        ComboBox1_SelectionChangeCommitted(ButtonPOINT, e)
+        fieldpoint_I = sfp.Field(1).Name
+        fieldpointID_I = 1
+        ComboBox4_SelectionChangeCommitted(ButtonPOINT, e)
+        If fieldpoint = Nothing Or fieldpoint_I = Nothing Then
+            sfp.Close()
+            Exit Sub
+        End If
+
+        chemimg = OpenFileDialog1.FileName
+        PathPOINT.Text = chemimg
+        PathPOINT.SelectionStart = Len(PathPOINT.Text)
+        PathPOINT.ScrollToCaret()
+        PathPOINT_Click(PathPOINT, e)
+    End Sub
+
+    'Points de référence
+    Private Sub ButtonPOINTb_Click(sender As Object, e As EventArgs) Handles ButtonPOINTb.Click
+        sfpb.Close()
+        ComboBox1b.Items.Clear()
+        fieldpointb = Nothing
+        OpenFileDialog1.Filter = sfpb.CdlgFilter
+        If LN = "FR" Then
+            OpenFileDialog1.Title = "Charger les points de référence"
+        Else
+            OpenFileDialog1.Title = "Load reference points"
+        End If
+        If OpenFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
+
+        If Not sfpb.Open(OpenFileDialog1.FileName) Then Exit Sub
+        If sfpb.ShapefileType <> MapWinGIS.ShpfileType.SHP_POINT Or sfpb.NumShapes = 0 Then
+            If LN = "FR" Then
+                MsgBox("Le fichier doit être un fichier shapefile de type ponctuel non multipoint, sans valeurs Z/M !")
+            Else
+                MsgBox("The file must be a non-multipoint point shapefile without Z/M values!")
+            End If
+            sfpb.Close()
+            PathPOINTb.Text = ""
+            Exit Sub
+        End If
+
+        PathPOINTb.Text = OpenFileDialog1.FileName
+        PathPOINTb.SelectionStart = Len(PathPOINTb.Text)
+        PathPOINTb.ScrollToCaret()
+        For i = 0 To sfpb.NumFields - 1
+            ComboBox1b.Items.Add(sfpb.Field(i).Name)
+        Next
+        ComboBox1b.Focus()
+        ComboBox1b.DroppedDown = True
+    End Sub
+
+    'Illustrations
+    Private Sub ButtonC_Click(sender As Object, e As EventArgs) Handles ButtonC.Click
+        Dim sfc As New MapWinGIS.Shapefile
+        OpenFileDialog1.Filter = sfc.CdlgFilter
+        If LN = "FR" Then
+            OpenFileDialog1.Title = "Charger des illustrations"
+        Else
+            OpenFileDialog1.Title = "Load backgrounds"
+        End If
+        If OpenFileDialog1.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
+
+        If Not sfc.Open(OpenFileDialog1.FileName) Then Exit Sub
+        If sfc.ShapefileType <> MapWinGIS.ShpfileType.SHP_POINT And sfc.ShapefileType <> MapWinGIS.ShpfileType.SHP_POLYLINE And sfc.ShapefileType <> MapWinGIS.ShpfileType.SHP_POLYGON Then
+            If LN = "FR" Then
+                MsgBox("Le fichier ne doit pas contenir de valeurs Z/M !")
+            Else
+                MsgBox("The file must not contain Z/M values!")
+            End If
+            sfc.Close()
+            Exit Sub
+        End If
+        sfc.Close()
+
+        maxsel = OpenFileDialog1.FileNames
+        indexmax = maxsel.Count
+        For index As Integer = 0 To indexmax - 1
+            ListBox1.Items.Add(maxsel(index))
+        Next
+    End Sub
+
+    Private Sub delc_Click(sender As Object, e As EventArgs) Handles delc.Click
+        If ListBox1.SelectedIndex >= 0 Then
+            ListBox1.Items.RemoveAt(ListBox1.SelectedIndex)
+            DataGridView1.DataSource = Nothing
+        End If
+    End Sub
+
 End Class
