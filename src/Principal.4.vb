@@ -298,7 +298,7 @@ Partial Public Class Principal
     ''' Same steps as ToolStripButton28_Click, including the rule that a missing target makes next
     ''' move to shapes(1).
     ''' </summary>
-    Private Sub ToolStripButton36_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripButton36.Click
+    Private Sub ToolStripButton36_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripButton36.Click, ToolStripButton32.Click
 
         If selshapefile.NumSelected > 0 And Interfacex = 2 Or selshapefile2.NumSelected > 0 Or selshapefile3.NumSelected > 0 Then
             Dim a As Integer
@@ -364,7 +364,7 @@ Partial Public Class Principal
     ''' Steps to the first shape in shapes, then refreshes the selection, the table and, for image
     ''' layers, the model test.
     ''' </summary>
-    Private Sub ToolStripButton34_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripButton34.Click
+    Private Sub ToolStripButton34_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripButton34.Click, ToolStripButton26.Click, ToolStripButton30.Click
         If selshapefile.NumSelected > 0 And Interfacex = 2 Or selshapefile2.NumSelected > 0 Or selshapefile3.NumSelected > 0 Then
 
 
@@ -419,7 +419,7 @@ Partial Public Class Principal
     ''' <summary>
     ''' Same steps as ToolStripButton29_Click.
     ''' </summary>
-    Private Sub ToolStripButton37_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripButton37.Click
+    Private Sub ToolStripButton37_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ToolStripButton37.Click, ToolStripButton33.Click
 
         If selshapefile.NumSelected > 0 And Interfacex = 2 Or selshapefile2.NumSelected > 0 Or selshapefile3.NumSelected > 0 Then
 
