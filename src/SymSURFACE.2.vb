@@ -9,7 +9,7 @@ Partial Class SymSURFACE
     ''' shapes per class, fills DataGridView1 and redraws the active map and legend. Every path ends
     ''' at patteraster, which applies the fill and line check boxes.
     ''' </summary>
-    Private Sub Button3_Click(sender As Object, e As EventArgs)
+    Private Sub Button3_Click(sender As Object, e As EventArgs) Handles Button3.Click
 
         ' tot is the path prefix of layers made from images in the project folder.
         Dim tot As String = PathPROJET & "\Image_" ' Le n° de la première image de la pile

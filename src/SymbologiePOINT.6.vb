@@ -15,7 +15,6 @@ Partial Public Class SymbologiePOINT
     Friend WithEvents TextBox7 As TextBox
     Friend WithEvents CheckBox13 As CheckBox
     Friend WithEvents CheckBox14 As CheckBox
-    Friend WithEvents Label12 As Label
 
     Private Sub ComboBox5_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox5.SelectedIndexChanged
         Dim valeur As Double
@@ -165,7 +164,7 @@ Partial Public Class SymbologiePOINT
         ComboBox4.SelectedIndex = 3
     End Sub
 
-    Private Sub SymbologiePOINT_Shown(sender As Object, e As EventArgs)
+    Private Sub SymbologiePOINT_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Contrôle.TabControl1.Enabled = False
     End Sub
 
@@ -202,11 +201,11 @@ Partial Public Class SymbologiePOINT
     Private Sub SymbologiePOINT_DoubleClick(sender As Object, e As EventArgs)
     End Sub
 
-    Private Sub SymbologiePOINT_Activated(sender As Object, e As EventArgs)
+    Private Sub SymbologiePOINT_Activated(sender As Object, e As EventArgs) Handles Me.Activated
         Principal.Enabled = False
     End Sub
 
-    Private Sub SymbologiePOINT_Closing(sender As Object, e As CancelEventArgs)
+    Private Sub SymbologiePOINT_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
         Principal.Enabled = True
     End Sub
 
