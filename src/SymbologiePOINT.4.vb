@@ -53,15 +53,15 @@ Partial Public Class SymbologiePOINT
             End If
             Call tabact()
             If LN = "FR" Then
-                ' Each Right() length must equal the length of its suffix: 13 for "Grille_CG.shp"
+                ' Each Strings.Right() length must equal the length of its suffix: 13 for "Grille_CG.shp"
                 ' and 7 for "_IL.shp". The names tested depend on LN, so French and English
                 ' projects clear categories on different file names. When tabactif is 1 or 2,
                 ' categories are cleared whatever the file.
-                If Right(CType(activshapefile, IShapefile).Filename, 13) = "Grille_CG.shp" Or Right(CType(activshapefile, IShapefile).Filename, 7) = "_IL.shp" Or st = True Or tabactif = 1 Or tabactif = 2 Then
+                If Strings.Right(CType(activshapefile, IShapefile).Filename, 13) = "Grille_CG.shp" Or Strings.Right(CType(activshapefile, IShapefile).Filename, 7) = "_IL.shp" Or st = True Or tabactif = 1 Or tabactif = 2 Then
                     CType(activshapefile, IShapefile).Categories.Clear()
                 End If
             Else
-                If Right(CType(activshapefile, IShapefile).Filename, 11) = "Grid_CG.shp" Or Right(CType(activshapefile, IShapefile).Filename, 7) = "_BG.shp" Or st = True Or tabactif = 1 Or tabactif = 2 Then
+                If Strings.Right(CType(activshapefile, IShapefile).Filename, 11) = "Grid_CG.shp" Or Strings.Right(CType(activshapefile, IShapefile).Filename, 7) = "_BG.shp" Or st = True Or tabactif = 1 Or tabactif = 2 Then
                     CType(activshapefile, IShapefile).Categories.Clear()
                 End If
             End If
@@ -134,11 +134,11 @@ Partial Public Class SymbologiePOINT
             Call tabact()
             If LN = "FR" Then
                 ' This uses the same clearing rule as the width handler.
-                If Right(CType(activshapefile, IShapefile).Filename, 13) = "Grille_CG.shp" Or Right(CType(activshapefile, IShapefile).Filename, 7) = "_IL.shp" Or st = True Or tabactif = 1 Or tabactif = 2 Then
+                If Strings.Right(CType(activshapefile, IShapefile).Filename, 13) = "Grille_CG.shp" Or Strings.Right(CType(activshapefile, IShapefile).Filename, 7) = "_IL.shp" Or st = True Or tabactif = 1 Or tabactif = 2 Then
                     CType(activshapefile, IShapefile).Categories.Clear()
                 End If
             Else
-                If Right(CType(activshapefile, IShapefile).Filename, 11) = "Grid_CG.shp" Or Right(CType(activshapefile, IShapefile).Filename, 7) = "_BG.shp" Or st = True Or tabactif = 1 Or tabactif = 2 Then
+                If Strings.Right(CType(activshapefile, IShapefile).Filename, 11) = "Grid_CG.shp" Or Strings.Right(CType(activshapefile, IShapefile).Filename, 7) = "_BG.shp" Or st = True Or tabactif = 1 Or tabactif = 2 Then
                     CType(activshapefile, IShapefile).Categories.Clear()
                 End If
             End If
@@ -182,11 +182,11 @@ Partial Public Class SymbologiePOINT
             ' This handler also clears categories on the reference-point layer, which the size and
             ' width handlers leave alone. The suffix lengths 23 and 20 match the French and
             ' English names.
-            If Right(CType(activshapefile, IShapefile).Filename, 23) = "Points_de_référence.shp" Or Right(CType(activshapefile, IShapefile).Filename, 13) = "Grille_CG.shp" Or Right(CType(activshapefile, IShapefile).Filename, 7) = "_IL.shp" Or st = True Or tabactif = 1 Or tabactif = 2 Then
+            If Strings.Right(CType(activshapefile, IShapefile).Filename, 23) = "Points_de_référence.shp" Or Strings.Right(CType(activshapefile, IShapefile).Filename, 13) = "Grille_CG.shp" Or Strings.Right(CType(activshapefile, IShapefile).Filename, 7) = "_IL.shp" Or st = True Or tabactif = 1 Or tabactif = 2 Then
                 CType(activshapefile, IShapefile).Categories.Clear()
             End If
         Else
-            If Right(CType(activshapefile, IShapefile).Filename, 20) = "Reference_points.shp" Or Right(CType(activshapefile, IShapefile).Filename, 11) = "Grid_CG.shp" Or Right(CType(activshapefile, IShapefile).Filename, 7) = "_BG.shp" Or st = True Or tabactif = 1 Or tabactif = 2 Then
+            If Strings.Right(CType(activshapefile, IShapefile).Filename, 20) = "Reference_points.shp" Or Strings.Right(CType(activshapefile, IShapefile).Filename, 11) = "Grid_CG.shp" Or Strings.Right(CType(activshapefile, IShapefile).Filename, 7) = "_BG.shp" Or st = True Or tabactif = 1 Or tabactif = 2 Then
                 CType(activshapefile, IShapefile).Categories.Clear()
             End If
         End If

@@ -215,7 +215,7 @@ Partial Public Class SymbologiePOINT
         Dim frequency As Integer
         ' catImage is declared outside the loop and is never reset. A category that matches no
         ' shape test shows the previous row's image, or no image if it is the first row.
-        Dim catImage As Image
+        Dim catImage As System.Drawing.Image
         ' There are 100001 slots, indexed 0 to 100000, and each is indexed by category number.
         ' More categories than that would run past the end.
         Dim tab(100000) As Integer
