@@ -53,7 +53,7 @@ Partial Public Class SymbologiePOINT
             End If
             Call tabact()
             If LN = "FR" Then
-                ' Each Right() length must equal the length of its suffix: 13 for "Grille_CG.shp"
+                ' Each Strings.Right() length must equal the length of its suffix: 13 for "Grille_CG.shp"
                 ' and 7 for "_IL.shp". The names tested depend on LN, so French and English
                 ' projects clear categories on different file names. When tabactif is 1 or 2,
                 ' categories are cleared whatever the file.
