@@ -27,13 +27,16 @@ Namespace MapWinGIS
     End Enum
     Public Enum tkPointShapeType
         ptShapeRegular = 0
-        ptShapeRing = 1
-        ptShapeDiamond = 2
-        ptShapeArrow = 3
-        ptShapeStar = 4
-        ptShapeEllipse = 5
-        ptShapeCross = 6
-        ptShapeCircle = 7
+        ptShapeCross = 1
+        ptShapeStar = 2
+        ptShapeCircle = 3
+        ptShapeArrow = 4
+        ptShapeRing = 5
+        ptShapeDiamond = 6
+        ptShapeEllipse = 7
+    End Enum
+    Public Enum ImageType
+        USE_FILE_EXTENSION = -1
     End Enum
     Public Enum tkDefaultPointSymbol
         dpsSquare = 0
