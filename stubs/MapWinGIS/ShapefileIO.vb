@@ -21,7 +21,7 @@ Namespace MapWinGIS
         Sub Read(sf As Shapefile, fileName As String)
             Dim b = BaseName(fileName)
             Dim cpg = b & ".cpg"
-            If File.Exists(cpg) AndAlso File.ReadAllText(cpg).ToUpperInvariant().Contains("UTF") Then sf.Encoding = New UTF8Encoding(False)
+            sf.Encoding = If(File.Exists(cpg) AndAlso File.ReadAllText(cpg).ToUpperInvariant().Contains("UTF"), New UTF8Encoding(False), DefaultEncoding())
             ReadDbf(sf, b & ".dbf")
             Using r As New BinaryReader(File.OpenRead(b & ".shp"))
                 r.BaseStream.Position = 32
@@ -223,9 +223,15 @@ Namespace MapWinGIS
                 Dim rest(19) As Byte
                 If enc.CodePage = 1252 Then rest(17) = &H57
                 w.Write(rest)
+                Dim used As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
                 For k = 0 To nf - 1
                     Dim d(31) As Byte
                     Dim nm = enc.GetBytes(sf.Fields(k).Name)
+                    If nm.Length > 10 Then ReDim Preserve nm(9)
+                    If Not used.Add(enc.GetString(nm)) Then
+                        nm = enc.GetBytes(enc.GetString(nm, 0, Math.Min(7, nm.Length)) & "_" & k)
+                        used.Add(enc.GetString(nm))
+                    End If
                     Array.Copy(nm, d, Math.Min(10, nm.Length))
                     d(11) = CByte(AscW(If(sf.Fields(k).Type = FieldType.STRING_FIELD, "C"c, "N"c)))
                     d(16) = CByte(widths(k))
