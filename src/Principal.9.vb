@@ -262,7 +262,7 @@ Partial Public Class Principal
         If selectok Then
             clicd = True
             Dim d As Integer = 10
-            If get_myClass() = "Polygon" Then d = 2
+            If [myClass]() = "Polygon" Then d = 2
             selectionbox(map, tabnum, px - d, py + d, px + d, py - d)
         End If
     End Sub
@@ -309,7 +309,7 @@ Partial Public Class Principal
             map.ClearDrawing(8)
             map.CursorMode = tkCursorMode.cmSelection
             Dim d As Integer = 10
-            If get_myClass() = "Polygon" Then d = 2
+            If [myClass]() = "Polygon" Then d = 2
             Dim x1, y1, x2, y2 As Double
             map.PixelToProj(px - d, py + d, x1, y1)
             map.PixelToProj(px + d, py - d, x2, y2)
@@ -321,7 +321,7 @@ Partial Public Class Principal
                 Dim xxmax, yymin, xxmin, yymax As Double
                 map.ProjToPixel(se.xMax, se.yMax, xxmax, yymin)
                 map.ProjToPixel(se.xMin, se.yMin, xxmin, yymax)
-                If get_myClass() = "Point" Then
+                If [myClass]() = "Point" Then
                     xxmax = xxmax + 7
                     yymin = yymin + 7
                     xxmin = xxmin - 7
