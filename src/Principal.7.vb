@@ -590,8 +590,4 @@ Partial Public Class Principal
     End Sub
 
 
-    Private Sub InterpolationToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles InterpolationToolStripMenuItem1.Click
-        Grilles.Show()
-    End Sub
-
 End Class
