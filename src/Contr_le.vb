@@ -44,17 +44,17 @@ Public Class Contrôle
         End If
     End Sub
 
-    Private Sub Legend1_LayerMouseUp(sender As Object, handle As Integer, e As MouseEventArgs) Handles Legend1.LayerMouseUp
+    Private Sub Legend1_LayerMouseUp(handle As Integer, e As MouseEventArgs) Handles Legend1.LayerMouseUp
         layactif()
         If e.Button = MouseButtons.Right Then menucontext1()
     End Sub
 
-    Private Sub Legend2_LayerMouseUp(sender As Object, handle As Integer, e As MouseEventArgs) Handles Legend2.LayerMouseUp
+    Private Sub Legend2_LayerMouseUp(handle As Integer, e As MouseEventArgs) Handles Legend2.LayerMouseUp
         layactif()
         If e.Button = MouseButtons.Right Then menucontext2()
     End Sub
 
-    Private Sub Legend3_LayerMouseUp(sender As Object, handle As Integer, e As MouseEventArgs) Handles Legend3.LayerMouseUp
+    Private Sub Legend3_LayerMouseUp(handle As Integer, e As MouseEventArgs) Handles Legend3.LayerMouseUp
         layactif()
         If e.Button = MouseButtons.Right Then menucontext3()
     End Sub
