@@ -41,7 +41,14 @@ Public Class Saisie_du_titre
         End Select
         If c Is Nothing Then Exit Sub
         If SaveFileDialog1.ShowDialog() <> DialogResult.OK Then Exit Sub
+        copie(c, SaveFileDialog1.FileName)
+        Me.Close()
+    End Sub
 
+    ''' <summary>
+    ''' Writes control c with the title above it into the image file.
+    ''' </summary>
+    Private Sub copie(c As Control, fichier As String)
         Dim carte As New Bitmap(Math.Max(1, c.Width), Math.Max(1, c.Height))
         c.DrawToBitmap(carte, New Rectangle(0, 0, carte.Width, carte.Height))
         Dim ht As Integer = 40
@@ -56,17 +63,16 @@ Public Class Saisie_du_titre
             End Using
             g.DrawImage(carte, 0, ht)
         End Using
-        Select Case LCase(IO.Path.GetExtension(SaveFileDialog1.FileName))
+        Select Case LCase(IO.Path.GetExtension(fichier))
             Case ".jpg", ".jpeg"
-                img.Save(SaveFileDialog1.FileName, Imaging.ImageFormat.Jpeg)
+                img.Save(fichier, Imaging.ImageFormat.Jpeg)
             Case ".bmp"
-                img.Save(SaveFileDialog1.FileName, Imaging.ImageFormat.Bmp)
+                img.Save(fichier, Imaging.ImageFormat.Bmp)
             Case Else
-                img.Save(SaveFileDialog1.FileName, Imaging.ImageFormat.Png)
+                img.Save(fichier, Imaging.ImageFormat.Png)
         End Select
         img.Dispose()
         carte.Dispose()
-        Me.Close()
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
