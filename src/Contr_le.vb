@@ -80,7 +80,7 @@ Public Class Contrôle
     End Sub
 
     Private Sub Symbologie_Click(sender As Object, e As EventArgs) Handles SymbologieToolStripMenuItem.Click, SymbologieToolStripMenuItem2.Click, SymbologieToolStripMenuItem3.Click
-        If get_myClass() = "Point" Then
+        If [myClass]() = "Point" Then
             SymbologiePOINT.Show()
         Else
             SymSURFACE.Show()
