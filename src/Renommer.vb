@@ -75,21 +75,21 @@ Public Class Renommer
 
 
         ' If several branches match, the last one fills TextBox1.
-        If (Interfacex = 2 Or Interfacex = 3) And Contrôle.TabControl1.TabPages(1).Focus() Then
+        If (Interfacex = 2 Or Interfacex = 3) AndAlso Contrôle.TabControl1.TabPages(1).Focus() Then
             Dim layname As String
             layname = Principal.AxMap2.LayerName(Contrôle.Legend2.SelectedLayer)
             Dim int As Integer = layname.LastIndexOf(" (")
             layname = Strings.Left(layname, int)
             TextBox1.Text = layname
         End If
-        If Interfacex = 3 And Contrôle.TabControl1.TabPages(2).Focus() Then
+        If Interfacex = 3 AndAlso Contrôle.TabControl1.TabPages(2).Focus() Then
             Dim layname As String
             layname = Principal.AxMap3.LayerName(Contrôle.Legend3.SelectedLayer)
             Dim int As Integer = layname.LastIndexOf(" (")
             layname = Strings.Left(layname, int)
             TextBox1.Text = layname
         End If
-        If Interfacex = 4 And Contrôle.TabControl1.TabPages(1).Focus() Then
+        If Interfacex = 4 AndAlso Contrôle.TabControl1.TabPages(1).Focus() Then
             Dim layname As String
             layname = Principal.AxMap3.LayerName(Contrôle.Legend3.SelectedLayer)
             Dim int As Integer = layname.LastIndexOf(" (")
