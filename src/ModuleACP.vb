@@ -70,7 +70,6 @@ Module ModuleACP
         If v("Interfacex") = "2" Then interface2()
         Interfacex = CInt(v("Interfacex"))
         Principal.Show()
-        Contrôle.Show()
         Dim cartes() As AxMapWinGIS.AxMap = {Principal.AxMap1, Principal.AxMap2, Principal.AxMap3}
         Dim legendes() = {Contrôle.Legend1, Contrôle.Legend2, Contrôle.Legend3}
         For Each l As String In lignes

@@ -211,6 +211,7 @@ Partial Public Class Principal
 
         CartographieToolStripMenuItem.Visible = (Interfacex = 3)
 
+        Contrôle.Show()
     End Sub
 
 End Class

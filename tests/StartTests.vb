@@ -1,9 +1,7 @@
 Public Class StartTests
     <Fact>
-    Public Sub The_start_window_opens_on_a_new_project()
-        Dim f As Form = StartForm()
-        Assert.NotNull(f)
-        Assert.True(Run(Function() f.Visible))
-        Assert.Equal(0, Run(Function() CType(f, MapMorphy.Démarrage).TabControl1.SelectedIndex))
+    Public Sub The_program_opens_on_Démarrage_and_its_new_project_page()
+        Assert.NotNull(StartForm())
+        Assert.Equal("Démarrage True 0", FirstWindow)
     End Sub
 End Class

@@ -1,0 +1,76 @@
+Imports System.IO
+Imports System.Reflection
+Imports MapMorphy.My
+
+''' <summary>
+''' Makes a project as a user does: Démarrage (language, type, name, folder), then Chargement
+''' (image points, external reference points and their code field, illustrations) and OK.
+''' </summary>
+Public Module Project
+    Public Sub Commit(cb As ComboBox, item As String)
+        cb.SelectedItem = item
+        GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cb, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Closes the windows of the previous project, as a relaunch of the program does.</summary>
+    Public Sub Reset()
+        For Each p As PropertyInfo In GetType(MyProject.MyForms).GetProperties()
+            If p.Name <> "Démarrage" AndAlso GetType(Form).IsAssignableFrom(p.PropertyType) Then
+                Dim f As FieldInfo = GetType(MyProject.MyForms).GetField("m_" & p.Name, BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance)
+                If f IsNot Nothing AndAlso f.GetValue(MyProject.Forms) IsNot Nothing Then p.SetValue(MyProject.Forms, Nothing)
+            End If
+        Next
+    End Sub
+
+    ''' <summary>Démarrage → Chargement; returns the data set's folder.</summary>
+    Public Function Start(type As Integer, Optional ln As String = "FR") As String
+        Dim data As String = MapMorphy.Tests.Data.Write()
+        Run(Sub()
+                Reset()
+                Dim d = MyProject.Forms.Démarrage
+                d.ComboBox1.SelectedItem = ln
+                d.RadioButton1.Checked = type = 1
+                d.RadioButton2.Checked = type = 2
+                d.RadioButton3.Checked = type = 3
+                d.TextBox1.Text = "essai"
+                d.TextBox2.Text = data
+                Click(d.Button2)
+            End Sub)
+        Return data
+    End Function
+
+    ''' <summary>Brings the tab page that holds a control to the front, as a user does before using it.</summary>
+    Public Sub Reveal(c As Control)
+        Dim p As Control = c.Parent
+        While p IsNot Nothing
+            If TypeOf p Is TabPage Then CType(p.Parent, TabControl).SelectedTab = CType(p, TabPage)
+            p = p.Parent
+        End While
+    End Sub
+
+    ''' <summary>Clicks a button, on its tab page.</summary>
+    Public Sub Click(b As Button)
+        Reveal(b)
+        GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(b, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Chooses a layer in Chargement through its button and the file dialog.</summary>
+    Public Sub Choose(button As Func(Of Button), file As String)
+        Run(Sub()
+                MyProject.Forms.Chargement.OpenFileDialog1.FileName = file
+                Click(button())
+            End Sub)
+    End Sub
+
+    ''' <summary>A whole new project of the given type, loaded (Chargement → OK).</summary>
+    Public Function Load(type As Integer, Optional ln As String = "FR") As String
+        Dim data As String = Start(type, ln)
+        Choose(Function() MyProject.Forms.Chargement.ButtonPOINT, Path.Combine(data, "points.shp"))
+        Run(Sub() MyProject.Forms.Chargement.RadioButton1.Checked = True)
+        Choose(Function() MyProject.Forms.Chargement.ButtonPOINTb, Path.Combine(data, "reference.shp"))
+        Run(Sub() Commit(MyProject.Forms.Chargement.ComboBox1b, "Code_pt"))
+        If type = 1 Then Choose(Function() MyProject.Forms.Chargement.ButtonC, Path.Combine(data, "contour.shp"))
+        Run(Sub() Click(MyProject.Forms.Chargement.Button3))
+        Return data
+    End Function
+End Module
