@@ -900,6 +900,9 @@ Partial Public Class ACP
             scoreShapes(image) = "1;" & scores(ModuleACP.FX, image) & "|" & scores(ModuleACP.FY, image) & "|"
         Next
 
+        For Each folder As String In If(ModuleACP.LN = "FR", {"ACP", "Bordure", "Illustrations ACP", "Liaisons ACP", "Test ACP"}, {"PCA", "Border", "PCA background", "PCA links", "PCA test"})
+            Directory.CreateDirectory(Module2.PathPROJET & "\" & folder)
+        Next
         ' Report file and grid view
         If ModuleACP.LN = "FR" Then
             reportPath = Module2.PathPROJET & "\ACP.txt"
@@ -927,6 +930,7 @@ Partial Public Class ACP
         Do While Not reader.EndOfStream
             line = reader.ReadLine()
             cells = line.Split(ControlChars.Tab)
+            If cells.Length > My.Forms.Principal.DataGridView3.Columns.Count Then ReDim Preserve cells(My.Forms.Principal.DataGridView3.Columns.Count - 1)
             My.Forms.Principal.DataGridView3.Rows.Add(cells)
         Loop
         reader.Close()
