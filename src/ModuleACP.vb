@@ -114,8 +114,14 @@ Module ModuleACP
         If model = False Then Exit Sub
         projX3 = projX2
         projY3 = projY2
+        Dim sel As Boolean = selectok
+        Dim choix() As Integer = shapes
+        selectok = True
+        shapes = {idcible}
         model = False
         Principal.ToolStripButton55.PerformClick()
+        selectok = sel
+        shapes = choix
     End Sub
 
 End Module
