@@ -1,0 +1,201 @@
+Imports System.IO
+Imports System.Numerics
+Imports System.Reflection
+Imports MapMorphy.My
+Imports MapWinGIS
+
+''' <summary>
+''' The analysis after loading, step by step through Principal's menus and the forms' buttons:
+''' Ajustement, Grilles, ACP, the model and its stepping, the tangent-space test.
+''' </summary>
+Public Class PipelineTests
+    ''' <summary>Loads a project and runs Ajustement with the given options (Nothing keeps the form's choice).</summary>
+    Private Function Ajuster(type As Integer, Optional total As Boolean? = Nothing, Optional taille As Boolean? = Nothing) As String
+        'Principal, main form of the previous project, must not end the program when Reset closes it
+        Run(Sub() MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage)
+        Dim data As String = Project.Load(type)
+        TakeMessages()
+        Run(Sub()
+                MyProject.Forms.Principal.AjustementToolStripMenuItem1.PerformClick()
+                Dim a = MyProject.Forms.Ajustement
+                If taille.HasValue Then a.CheckBox1.Checked = taille.Value
+                If total.HasValue Then
+                    a.RadioButton1.Checked = Not total.Value
+                    a.RadioButton2.Checked = total.Value
+                End If
+                Click(a.Button1)
+            End Sub)
+        Return Path.Combine(data, "essai")
+    End Function
+
+    Private Function Acp(type As Integer) As String
+        Dim proj As String = Ajuster(type)
+        Run(Sub()
+                Click(MyProject.Forms.Grilles.Button1)
+                MyProject.Forms.Principal.ACPToolStripMenuItem.PerformClick()
+                Dim f = MyProject.Forms.ACP
+                f.CheckBox3.Checked = True
+                f.ComboBox6.SelectedIndex = 2
+                Click(f.Button1)
+            End Sub)
+        Return proj
+    End Function
+
+    Private Shared Function Ouvrir(chemin As String) As Shapefile
+        Dim sf As New Shapefile
+        Assert.True(sf.Open(chemin), chemin)
+        Return sf
+    End Function
+
+    Private Shared Function Norme(z As Complex()) As Complex()
+        Dim c As Complex = z.Aggregate(Function(a, b) a + b) / z.Length
+        Dim s As Double = Math.Sqrt(z.Sum(Function(p) (p - c).Magnitude ^ 2))
+        Return z.Select(Function(p) (p - c) / s).ToArray()
+    End Function
+
+    ''' <summary>Solves a·x = b by Gauss elimination with partial pivoting.</summary>
+    Private Shared Function Resoudre(a As Double(,), b As Double()) As Double()
+        Dim n As Integer = b.Length
+        Dim m(n - 1, n) As Double
+        For i As Integer = 0 To n - 1
+            For j As Integer = 0 To n - 1
+                m(i, j) = a(i, j)
+            Next
+            m(i, n) = b(i)
+        Next
+        For c As Integer = 0 To n - 1
+            Dim p As Integer = Enumerable.Range(c, n - c).OrderByDescending(Function(r) Math.Abs(m(r, c))).First()
+            For j As Integer = 0 To n
+                Dim t As Double = m(c, j) : m(c, j) = m(p, j) : m(p, j) = t
+            Next
+            For r As Integer = c + 1 To n - 1
+                Dim f As Double = m(r, c) / m(c, c)
+                For j As Integer = c To n
+                    m(r, j) -= f * m(c, j)
+                Next
+            Next
+        Next
+        Dim x(n - 1) As Double
+        For i As Integer = n - 1 To 0 Step -1
+            Dim s As Double = m(i, n)
+            For j As Integer = i + 1 To n - 1
+                s -= m(i, j) * x(j)
+            Next
+            x(i) = s / m(i, i)
+        Next
+        Return x
+    End Function
+
+    ''' <summary>The distance-weighted warp that takes the points src onto dst, applied to p.</summary>
+    Private Shared Function Deformer(src As Complex(), dst As Complex(), p As Complex) As Complex
+        Dim n As Integer = src.Length
+        Dim d(n - 1, n - 1) As Double
+        For i As Integer = 0 To n - 1
+            For j As Integer = 0 To n - 1
+                d(i, j) = (src(i) - src(j)).Magnitude
+            Next
+        Next
+        Dim wx = Resoudre(d, Enumerable.Range(0, n).Select(Function(i) dst(i).Real - src(i).Real).ToArray())
+        Dim wy = Resoudre(d, Enumerable.Range(0, n).Select(Function(i) dst(i).Imaginary - src(i).Imaginary).ToArray())
+        Dim q As Complex = p
+        For l As Integer = 0 To n - 1
+            q += New Complex(wx(l), wy(l)) * (p - src(l)).Magnitude
+        Next
+        Return q
+    End Function
+
+    ''' <summary>Eigenvalues of a symmetric matrix (cyclic Jacobi), largest first.</summary>
+    Private Shared Function ValeursPropres(a As Double(,)) As Double()
+        Dim n As Integer = a.GetLength(0)
+        For sweep As Integer = 1 To 100
+            For p As Integer = 0 To n - 2
+                For q As Integer = p + 1 To n - 1
+                    If Math.Abs(a(p, q)) < 1.0E-30 Then Continue For
+                    Dim th As Double = 0.5 * Math.Atan2(2 * a(p, q), a(q, q) - a(p, p))
+                    Dim c As Double = Math.Cos(th), s As Double = Math.Sin(th)
+                    For k As Integer = 0 To n - 1
+                        Dim akp As Double = a(k, p), akq As Double = a(k, q)
+                        a(k, p) = c * akp - s * akq : a(k, q) = s * akp + c * akq
+                    Next
+                    For k As Integer = 0 To n - 1
+                        Dim apk As Double = a(p, k), aqk As Double = a(q, k)
+                        a(p, k) = c * apk - s * aqk : a(q, k) = s * apk + c * aqk
+                    Next
+                Next
+            Next
+        Next
+        Return Enumerable.Range(0, n).Select(Function(i) a(i, i)).OrderByDescending(Function(v) v).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub Ajustement_fits_each_image_to_the_reference_by_least_squares()
+        Dim refz As Complex() = Norme(Enumerable.Range(0, 5).Select(Function(k) New Complex(Data.RefX(k), Data.RefY(k))).ToArray())
+        Dim img As Complex() = Enumerable.Range(0, 5).Select(Function(k) New Complex(Data.ImagePoint(2, k)(0), Data.ImagePoint(2, k)(1))).ToArray()
+        Dim ci As Complex = img.Aggregate(Function(a, b) a + b) / 5
+        Dim w As Complex = Enumerable.Range(0, 5).Select(Function(k) Complex.Conjugate(img(k) - ci) * refz(k)).Aggregate(Function(a, b) a + b) / img.Sum(Function(p) (p - ci).Magnitude ^ 2)
+        Dim t As Complex = -w * ci
+        Dim sse As Double = Enumerable.Range(0, 5).Sum(Function(k) (refz(k) - (w * img(k) + t)).Magnitude ^ 2)
+
+        'Superposition totale avec ajustement de la taille : la similitude elle-même
+        Dim proj As String = Ajuster(2, total:=True, taille:=True)
+        Assert.Empty(TakeMessages())
+        Dim row As String() = Run(Function() MyProject.Forms.Principal.DataGridView1.Rows.Cast(Of DataGridViewRow).Where(Function(r) CStr(r.Cells(1).Value) = "2").Select(Function(r) r.Cells.Cast(Of DataGridViewCell).Select(Function(c) CStr(c.Value)).ToArray()).Single())
+        Dim v As Double() = row.Skip(2).Select(Function(s) Double.Parse(s)).ToArray()
+        Assert.Equal(t.Real, v(0), 9)
+        Assert.Equal(t.Imaginary, v(1), 9)
+        Assert.Equal(w.Magnitude, v(4), 9)
+        Assert.Equal(w.Phase * 180 / Math.PI, v(5), 7)
+        Assert.InRange(v(5), -0.2 * 180 / Math.PI - 3, -0.2 * 180 / Math.PI + 3)
+        Assert.Equal(1 - sse, v(8), 9)
+        Assert.Equal(Math.Sqrt(sse / 5), v(10), 9)
+        Dim lignes As String() = File.ReadAllLines(Path.Combine(proj, "Ajustement.txt"))
+        Assert.Equal(7, lignes.Length)
+        Assert.Equal(String.Join(vbTab, row), lignes(2))
+        Dim aj As Shapefile = Ouvrir(Path.Combine(proj, "Images ajustées", "Points_images_AJ.shp"))
+        Assert.Equal(30, aj.NumShapes)
+        Dim q As Complex = w * img(4) + t
+        Assert.Equal(q.Real, aj.Shape(9).Point(0).x, 9)
+        Assert.Equal(q.Imaginary, aj.Shape(9).Point(0).y, 9)
+        aj.Close()
+
+        'Superposition partielle, avec et sans taille : même rotation, table et couches écrites
+        For Each taille As Boolean In {True, False}
+            proj = Ajuster(2, total:=False, taille:=taille)
+            Assert.Empty(TakeMessages())
+            Dim theta As Double = Run(Function() Double.Parse(CStr(MyProject.Forms.Principal.DataGridView1.Rows(1).Cells(7).Value)))
+            Assert.Equal(w.Phase * 180 / Math.PI, theta, 7)
+            Assert.Equal(7, File.ReadAllLines(Path.Combine(proj, "Ajustement.txt")).Length)
+            Dim echelle As Double = Run(Function() Double.Parse(CStr(MyProject.Forms.Principal.DataGridView1.Rows(1).Cells(6).Value)))
+            Assert.Equal(w.Magnitude * If(taille, Math.Sqrt(img.Sum(Function(z) (z - ci).Magnitude ^ 2)), 1), echelle, 9)
+            Assert.True(Run(Function() MyProject.Forms.Grilles.Visible AndAlso MyProject.Forms.Principal.InterpolationToolStripMenuItem1.Enabled))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Grilles_warps_the_reference_grid_onto_each_adjusted_image()
+        Dim proj As String = Ajuster(2)
+        Run(Sub() Click(MyProject.Forms.Grilles.Button1))
+        Assert.True(Run(Function() MyProject.Forms.Principal.ACPToolStripMenuItem.Enabled))
+        Dim sref As Shapefile = Ouvrir(Path.Combine(proj, "Références", "Points_de_référence.shp"))
+        Dim src As Complex() = Enumerable.Range(0, 5).Select(Function(k) New Complex(sref.Shape(k).Point(0).x, sref.Shape(k).Point(0).y)).ToArray()
+        Dim champ As Integer = Enumerable.Range(0, sref.NumFields).Single(Function(f) sref.Field(f).Name = "Code_pt")
+        Dim codes As Integer() = Enumerable.Range(0, 5).Select(Function(k) CInt(sref.CellValue(champ, k))).ToArray()
+        sref.Close()
+        Dim aj As Shapefile = Ouvrir(Path.Combine(proj, "Images ajustées", "Points_images_AJ.shp"))
+        Dim dst(4) As Complex
+        For i As Integer = 0 To aj.NumShapes - 1
+            If CStr(aj.CellValue(3, i)) = "2" Then dst(Array.IndexOf(codes, CInt(aj.CellValue(2, i)))) = New Complex(aj.Shape(i).Point(0).x, aj.Shape(i).Point(0).y)
+        Next
+        aj.Close()
+        Dim g As Shapefile = Ouvrir(Path.Combine(proj, "Grilles", "Grille_G.shp"))
+        Dim node As New Complex(g.Shape(23).Point(2).x, g.Shape(23).Point(2).y)
+        g.Close()
+        Dim expected As Complex = Deformer(src, dst, node)
+        Dim itp As Shapefile = Ouvrir(Path.Combine(proj, "Données interpolées", "Grille_G_ITP.shp"))
+        Dim r As Integer = Enumerable.Range(0, itp.NumShapes).Single(Function(i) CStr(itp.CellValue(2, i)) = "2" AndAlso CInt(itp.CellValue(3, i)) = 23)
+        Assert.Equal(expected.Real, itp.Shape(r).Point(2).x, 6)
+        Assert.Equal(expected.Imaginary, itp.Shape(r).Point(2).y, 6)
+        Assert.NotEqual(node.Real, expected.Real, 3)
+        itp.Close()
+    End Sub
+End Class
