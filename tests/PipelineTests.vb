@@ -198,4 +198,68 @@ Public Class PipelineTests
         Assert.NotEqual(node.Real, expected.Real, 3)
         itp.Close()
     End Sub
+    <Fact>
+    Public Sub ACP_eigenvalues_scores_clusters_and_scree_chart_match_the_residuals()
+        Dim proj As String = Acp(2)
+        Assert.Empty(TakeMessages())
+        'Covariance (sur n images) des coordonnées ajustées projetées, variables x, y par code de point
+        Dim pp As Shapefile = Ouvrir(Path.Combine(proj, "Images ajustées", "Points_images_projetés_AJ.shp"))
+        Dim lignes = Enumerable.Range(0, pp.NumShapes).Select(Function(i) New With {.img = CStr(pp.CellValue(1, i)), .code = CInt(pp.CellValue(0, i)), .x = pp.Shape(i).Point(0).x, .y = pp.Shape(i).Point(0).y}).ToList()
+        pp.Close()
+        Dim obs As Double()() = lignes.GroupBy(Function(l) l.img).Select(Function(g) g.OrderBy(Function(l) l.code).SelectMany(Function(l) {l.x, l.y}).ToArray()).ToArray()
+        Assert.Equal(6, obs.Length)
+        Dim nv As Integer = obs(0).Length
+        Dim cov(nv - 1, nv - 1) As Double
+        For a As Integer = 0 To nv - 1
+            For b As Integer = 0 To nv - 1
+                Dim ma As Double = obs.Average(Function(o) o(a)), mb As Double = obs.Average(Function(o) o(b))
+                cov(a, b) = obs.Sum(Function(o) (o(a) - ma) * (o(b) - mb)) / obs.Length
+            Next
+        Next
+        Dim trace As Double = Enumerable.Range(0, nv).Sum(Function(i) cov(i, i))
+        Dim vp As Double() = ValeursPropres(cov)
+        Dim rapport As String() = File.ReadAllLines(Path.Combine(proj, "ACP.txt"))
+        Dim debut As Integer = Array.IndexOf(rapport, "Valeurs propres") + 2
+        Dim cumul As Double = 0
+        For k As Integer = 0 To 4
+            Dim c As String() = rapport(debut + k).Split(ControlChars.Tab)
+            cumul += vp(k) / trace * 100
+            Assert.Equal(vp(k), Double.Parse(c(1)), 1.0E-8)
+            Assert.Equal(cumul, Double.Parse(c(3)), 4)
+        Next
+        'Scores : la variance des scores sur F1 est la première valeur propre ; grille des scores
+        Dim em As Shapefile = Ouvrir(Path.Combine(proj, "ACP", "Images_EM.shp"))
+        Assert.Equal(6, em.NumShapes)
+        Dim f1 As Double() = Enumerable.Range(0, 6).Select(Function(i) em.Shape(i).Point(0).x).ToArray()
+        Assert.Equal(vp(0), f1.Sum(Function(v) (v - f1.Average()) ^ 2) / 6, 1.0E-8)
+        Dim grille As String = Run(Function() String.Join(vbTab, MyProject.Forms.Principal.DataGridView3.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(2).Value))))
+        Assert.Contains(CStr(f1(3)), grille)
+        'k-means (2 clusters, départ PAM) refait sur les scores F1, F2 : mêmes groupes
+        Dim pts As Complex() = Enumerable.Range(0, 6).Select(Function(i) New Complex(em.Shape(i).Point(0).x, em.Shape(i).Point(0).y)).ToArray()
+        Dim champ As Integer = Enumerable.Range(0, em.NumFields).Single(Function(f) em.Field(f).Name = "Cluster")
+        Dim lab As String() = Enumerable.Range(0, 6).Select(Function(i) CStr(em.CellValue(champ, i))).ToArray()
+        em.Close()
+        Dim cout = Function(meds As IEnumerable(Of Integer)) pts.Sum(Function(z) meds.Min(Function(m) (z - pts(m)).Magnitude ^ 2))
+        Dim m1 As Integer = Enumerable.Range(0, 6).OrderBy(Function(m) cout({m})).First()
+        Dim m2 As Integer = Enumerable.Range(0, 6).Where(Function(m) m <> m1).OrderBy(Function(m) cout({m1, m})).First()
+        Dim centres As Complex() = {pts(m1), pts(m2)}
+        Dim groupe(5) As Integer
+        For iter As Integer = 1 To 50
+            groupe = pts.Select(Function(z) If((z - centres(0)).Magnitude <= (z - centres(1)).Magnitude, 0, 1)).ToArray()
+            centres = Enumerable.Range(0, 2).Select(Function(c) Enumerable.Range(0, 6).Where(Function(i) groupe(i) = c).Select(Function(i) pts(i)).Aggregate(Function(x, y) x + y) / groupe.Count(Function(g) g = c)).ToArray()
+        Next
+        For i As Integer = 1 To 5
+            Assert.Equal(groupe(i) = groupe(0), lab(i) = lab(0))
+        Next
+        Assert.Equal(2, lab.Distinct().Count())
+        Dim hulls As Shapefile = Ouvrir(Path.Combine(proj, "ACP", "Clusters.shp"))
+        Assert.Equal(2, hulls.NumShapes)
+        hulls.Close()
+        'Éboulis : part de chaque facteur, puis les N premiers choisis dans ComboBox5
+        Dim serie As Double() = Run(Function() MyProject.Forms.ACP.Chart1.Series(0).Points.Select(Function(p) p.YValues(0)).ToArray())
+        Assert.Equal(10, serie.Length)
+        For k As Integer = 0 To 4
+            Assert.Equal(vp(k) / trace * 100, serie(k), 4)
+        Next
+    End Sub
 End Class
