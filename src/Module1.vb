@@ -254,12 +254,12 @@ Partial Module Module1
     Public sfp0 As Shapefile = New ShapefileClass
     Public listq(5) As String
     Public mesur As Boolean
-    Public memotab1(20, 5) As Integer
-    Public memotab2(20, 5) As Integer
+    Public memotab1(20, 5) As Double
+    Public memotab2(20, 5) As Double
 
     Public memofillsurf As Boolean
 
-    Public memotab3(20, 5) As Integer
+    Public memotab3(20, 5) As Double
 
     ''' <summary>
     ''' This array is 10001 by 257 strings, created when the module is first used.

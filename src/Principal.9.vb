@@ -377,7 +377,7 @@ Partial Public Class Principal
     End Sub
 
     'Vue précédente / suivante (historique memotab, comme ToolStripButton15_Click et ToolStripButton19_Click)
-    Private Sub etenduepred(map As AxMapWinGIS.AxMap, memotab(,) As Integer, ByRef memoindex As Integer, ByRef maxindex As Boolean, ByRef maxhisto As Integer, histo As Boolean, bouton As ToolStripButton)
+    Private Sub etenduepred(map As AxMapWinGIS.AxMap, memotab(,) As Double, ByRef memoindex As Integer, ByRef maxindex As Boolean, ByRef maxhisto As Integer, histo As Boolean, bouton As ToolStripButton)
         map.CursorMode = tkCursorMode.cmNone
         If histo = False Then
             Dim extentpred As Extents = map.Extents
@@ -405,7 +405,7 @@ Partial Public Class Principal
         If memoindex = 0 Then bouton.Enabled = False
     End Sub
 
-    Private Sub etenduesuiv(map As AxMapWinGIS.AxMap, memotab(,) As Integer, ByRef memoindex As Integer, maxindex As Boolean, maxhisto As Integer, ByRef histo As Boolean, bouton As ToolStripButton, boutonpred As ToolStripButton)
+    Private Sub etenduesuiv(map As AxMapWinGIS.AxMap, memotab(,) As Double, ByRef memoindex As Integer, maxindex As Boolean, maxhisto As Integer, ByRef histo As Boolean, bouton As ToolStripButton, boutonpred As ToolStripButton)
         map.CursorMode = tkCursorMode.cmNone
         If maxindex And memoindex <= maxhisto Then
             histo = True

@@ -1,0 +1,140 @@
+Imports System.Reflection
+Imports MapMorphy.My
+Imports MapWinGIS
+Imports AxMapWinGIS
+
+''' <summary>
+''' Principal's map tools used with the mouse on a loaded type-2 project: navigation, selection,
+''' identify, table, measures, view layout and Quitter.
+''' </summary>
+Public Class MapTests
+    Private Shared loaded As Boolean
+
+    ''' <summary>A type-2 project loaded once for these tests; each test leaves the main map as it found it.</summary>
+    Private Shared Sub Loaded2()
+        If Not loaded OrElse Run(Function() MyProject.Forms.Principal.AxMap1.NumLayers) = 0 Then Project.Load(2)
+        loaded = True
+    End Sub
+
+    Private Shared Function P() As MapMorphy.Principal
+        Return MyProject.Forms.Principal
+    End Function
+
+    Private Shared Sub Raise(target As Object, what As String, e As EventArgs)
+        target.GetType().GetMethod("On" & what, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(target, {e})
+    End Sub
+
+    ''' <summary>Presses a toolbar button or menu item as the mouse does (MouseDown, then Click).</summary>
+    Private Shared Sub Press(item As ToolStripItem)
+        Raise(item, "MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        Raise(item, "Click", EventArgs.Empty)
+    End Sub
+
+    ''' <summary>The pixel of a map point.</summary>
+    Private Shared Function Px(map As AxMap, x As Double, y As Double) As System.Drawing.Point
+        Dim a, b As Double
+        map.ProjToPixel(x, y, a, b)
+        Return New System.Drawing.Point(CInt(Math.Round(a)), CInt(Math.Round(b)))
+    End Function
+
+    ''' <summary>The map point under a pixel.</summary>
+    Private Shared Function At(map As AxMap, pt As System.Drawing.Point) As Double()
+        Dim x, y As Double
+        map.PixelToProj(pt.X, pt.Y, x, y)
+        Return {x, y}
+    End Function
+
+    Private Shared Sub Down(map As AxMap, pt As System.Drawing.Point, Optional clicks As Integer = 1)
+        Raise(map, "MouseDown", New MouseEventArgs(MouseButtons.Left, clicks, pt.X, pt.Y, 0))
+    End Sub
+    Private Shared Sub Move(map As AxMap, pt As System.Drawing.Point)
+        Raise(map, "MouseMove", New MouseEventArgs(MouseButtons.None, 0, pt.X, pt.Y, 0))
+    End Sub
+    Private Shared Sub Up(map As AxMap, pt As System.Drawing.Point)
+        Raise(map, "MouseUp", New MouseEventArgs(MouseButtons.Left, 1, pt.X, pt.Y, 0))
+    End Sub
+    Private Shared Sub ClickAt(map As AxMap, pt As System.Drawing.Point)
+        Down(map, pt)
+        Up(map, pt)
+    End Sub
+    Private Shared Sub Drag(map As AxMap, a As System.Drawing.Point, b As System.Drawing.Point)
+        Down(map, a)
+        Raise(map, "MouseMove", New MouseEventArgs(MouseButtons.Left, 0, b.X, b.Y, 0))
+        Up(map, b)
+    End Sub
+
+    Private Shared Function Box(map As AxMap) As Double()
+        Dim e As Extents = map.Extents
+        Return {e.xMin, e.yMin, e.xMax, e.yMax}
+    End Function
+
+    Private Shared Sub Same(a As Double(), b As Double(), Optional tol As Double = 0.000001)
+        For i As Integer = 0 To 3
+            Assert.True(Math.Abs(a(i) - b(i)) <= tol * Math.Max(1, Math.Abs(a(2) - a(0))), String.Join(";", a) & " <> " & String.Join(";", b))
+        Next
+    End Sub
+
+    ''' <summary>The reference layer of the forms map and its points.</summary>
+    Private Shared Function Refs() As Shapefile
+        Return P().AxMap1.get_Shapefile(P().AxMap1.get_LayerHandle(0))
+    End Function
+
+    ''' <summary>Colour of the painted map at a pixel.</summary>
+    Private Shared Function Colour(map As AxMap, pt As System.Drawing.Point) As System.Drawing.Color
+        Using bmp As New System.Drawing.Bitmap(map.Width, map.Height)
+            map.DrawToBitmap(bmp, New System.Drawing.Rectangle(0, 0, map.Width, map.Height))
+            Return bmp.GetPixel(pt.X, pt.Y)
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub Zoom_pan_full_previous_and_next_work_with_the_mouse()
+        Loaded2()
+        Run(Sub()
+                Dim m = P().AxMap1
+                Press(P().ToolStripButton10)
+                Dim e0 = Box(m)
+                Dim w0 = e0(2) - e0(0)
+                Dim s = Refs().Shape(2).Point(0)
+                Dim c = Px(m, s.x, s.y)
+                Press(P().ToolStripButton20)
+                ClickAt(m, c)
+                Dim e1 = Box(m)
+                Assert.Equal(w0 / 2, e1(2) - e1(0), 6)
+                Dim c1 = Px(m, s.x, s.y)
+                Assert.True(Math.Abs(c1.X - c.X) <= 1 AndAlso Math.Abs(c1.Y - c.Y) <= 1)
+                Press(P().ToolStripButton2)
+                ClickAt(m, c)
+                Dim e2 = Box(m)
+                Assert.Equal(w0, e2(2) - e2(0), 6)
+                Press(P().ToolStripButton21)
+                Dim a = At(m, New System.Drawing.Point(100, 100))
+                Drag(m, New System.Drawing.Point(100, 100), New System.Drawing.Point(160, 130))
+                Dim e3 = Box(m)
+                Dim a3 = At(m, New System.Drawing.Point(160, 130))
+                Assert.Equal(a(0), a3(0), 6)
+                Assert.Equal(a(1), a3(1), 6)
+                Assert.Equal(w0, e3(2) - e3(0), 6)
+                Press(P().ToolStripButton11)
+                Same(e2, Box(m))
+                Press(P().ToolStripButton11)
+                Same(e1, Box(m))
+                Press(P().ToolStripButton46)
+                Same(e2, Box(m))
+                Press(P().ToolStripButton46)
+                Same(e3, Box(m))
+                Assert.False(P().ToolStripButton46.Enabled)
+                Press(P().ToolStripButton10)
+                Dim f = Box(m)
+                Dim r = Refs().Extents
+                Assert.True(f(0) <= r.xMin AndAlso f(1) <= r.yMin AndAlso f(2) >= r.xMax AndAlso f(3) >= r.yMax)
+                Press(P().ToolStripButton22)
+                Assert.Equal(tkCursorMode.cmNone, m.CursorMode)
+                Dim n = Box(P().AxMap2)
+                Press(P().ToolStripButton20)
+                ClickAt(P().AxMap2, New System.Drawing.Point(50, 60))
+                Assert.Equal((n(2) - n(0)) / 2, Box(P().AxMap2)(2) - Box(P().AxMap2)(0), 6)
+                Press(P().ToolStripButton22)
+            End Sub)
+    End Sub
+End Class
