@@ -1141,7 +1141,7 @@ Partial Public Class Chargement
 
                 Dim index2, nbchar As Integer
                 Dim chemfich, chposter As String
-                index2 = tablist1(ix).ToString.LastIndexOf("\")
+                index2 = tablist1(ix).ToString.LastIndexOfAny("\/".ToCharArray())
                 ' The name keeps its leading "\" and loses a three-letter extension. Example:
                 ' "C:\a\bg.shp" gives "\bg", saved as "\bg_BG.shp".
                 chposter = Microsoft.VisualBasic.Right(tablist1(ix), Len(tablist1(ix)) - index2)
@@ -1357,7 +1357,7 @@ Partial Public Class Chargement
             For inumlayer03 = (0) To (nbtablist2 - 1)
                 sfpplusgeo.Open(tablist2(inumlayer03))
                 Dim index2a, index2c As Integer
-                index2a = tablist2(inumlayer03).ToString.LastIndexOf("\")
+                index2a = tablist2(inumlayer03).ToString.LastIndexOfAny("\/".ToCharArray())
                 ProgressBar1.Maximum = (100)
                 ProgressBar1.Minimum = 0
                 ProgressBar1.Step = 1

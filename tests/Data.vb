@@ -80,4 +80,14 @@ Public Module Data
         zones.SaveAs(Path.Combine(dir, "zones.shp"))
         Return dir
     End Function
+
+    ''' <summary>The landmarks of image 1 alone (a type-1 project compares one image), written into a data folder.</summary>
+    Public Function WriteOneImage(dir As String) As String
+        Dim pts As Shapefile = Layer(ShpfileType.SHP_POINT, "Code_pt", "Code_img")
+        For k As Integer = 0 To 4
+            Add(pts, ShpfileType.SHP_POINT, ImagePoint(1, k), k + 1, 1)
+        Next
+        pts.SaveAs(Path.Combine(dir, "image1.shp"))
+        Return Path.Combine(dir, "image1.shp")
+    End Function
 End Module
