@@ -104,9 +104,13 @@ Public Class PipelineTests
         Return q
     End Function
 
-    ''' <summary>Eigenvalues of a symmetric matrix (cyclic Jacobi), largest first.</summary>
-    Private Shared Function ValeursPropres(a As Double(,)) As Double()
+    ''' <summary>Eigenvalues of a symmetric matrix (cyclic Jacobi), largest first, and their unit eigenvectors.</summary>
+    Private Shared Function ValeursPropres(a As Double(,), Optional ByRef vecteurs As Double()() = Nothing) As Double()
         Dim n As Integer = a.GetLength(0)
+        Dim v(n - 1, n - 1) As Double
+        For i As Integer = 0 To n - 1
+            v(i, i) = 1
+        Next
         For sweep As Integer = 1 To 100
             For p As Integer = 0 To n - 2
                 For q As Integer = p + 1 To n - 1
@@ -116,6 +120,8 @@ Public Class PipelineTests
                     For k As Integer = 0 To n - 1
                         Dim akp As Double = a(k, p), akq As Double = a(k, q)
                         a(k, p) = c * akp - s * akq : a(k, q) = s * akp + c * akq
+                        Dim vkp As Double = v(k, p), vkq As Double = v(k, q)
+                        v(k, p) = c * vkp - s * vkq : v(k, q) = s * vkp + c * vkq
                     Next
                     For k As Integer = 0 To n - 1
                         Dim apk As Double = a(p, k), aqk As Double = a(q, k)
@@ -124,8 +130,46 @@ Public Class PipelineTests
                 Next
             Next
         Next
-        Return Enumerable.Range(0, n).Select(Function(i) a(i, i)).OrderByDescending(Function(v) v).ToArray()
+        Dim ordre As Integer() = Enumerable.Range(0, n).OrderByDescending(Function(i) a(i, i)).ToArray()
+        vecteurs = ordre.Select(Function(j) Enumerable.Range(0, n).Select(Function(k) v(k, j)).ToArray()).ToArray()
+        Return ordre.Select(Function(i) a(i, i)).ToArray()
     End Function
+
+    ''' <summary>The adjusted (projected) coordinates of each image in image order, x and y by point code, and the reference's.</summary>
+    Private Shared Function Coordonnees(proj As String, ByRef ref As Double()) As Double()()
+        Dim pp As Shapefile = Ouvrir(Path.Combine(proj, "Images ajustées", "Points_images_projetés_AJ.shp"))
+        Dim lignes = Enumerable.Range(0, pp.NumShapes).Select(Function(i) New With {.img = CStr(pp.CellValue(1, i)), .code = CInt(pp.CellValue(0, i)), .x = pp.Shape(i).Point(0).x, .y = pp.Shape(i).Point(0).y}).ToList()
+        pp.Close()
+        Dim sr As Shapefile = Ouvrir(Path.Combine(proj, "Références", "Points_de_référence.shp"))
+        Dim champ As Integer = Enumerable.Range(0, sr.NumFields).Single(Function(f) sr.Field(f).Name = "Code_pt")
+        ref = Enumerable.Range(0, sr.NumShapes).OrderBy(Function(i) CInt(sr.CellValue(champ, i))).SelectMany(Function(i) {sr.Shape(i).Point(0).x, sr.Shape(i).Point(0).y}).ToArray()
+        sr.Close()
+        Return lignes.GroupBy(Function(l) l.img).OrderBy(Function(g) CInt(g.Key)).Select(Function(g) g.OrderBy(Function(l) l.code).SelectMany(Function(l) {l.x, l.y}).ToArray()).ToArray()
+    End Function
+
+    Private Shared Function Covariance(obs As Double()()) As Double(,)
+        Dim nv As Integer = obs(0).Length
+        Dim cov(nv - 1, nv - 1) As Double
+        For a As Integer = 0 To nv - 1
+            For b As Integer = 0 To nv - 1
+                Dim ma As Double = obs.Average(Function(o) o(a)), mb As Double = obs.Average(Function(o) o(b))
+                cov(a, b) = obs.Sum(Function(o) (o(a) - ma) * (o(b) - mb)) / obs.Length
+            Next
+        Next
+        Return cov
+    End Function
+
+    ''' <summary>Drags a selection box over the whole map, as a user does with the selection tool.</summary>
+    Private Shared Sub Encadrer(m As Control)
+        Dim t As Control = m
+        Do Until TypeOf t Is TabControl
+            t = t.Parent
+        Loop
+        GetType(Control).GetMethod("OnMouseEnter", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(t, {EventArgs.Empty})
+        For Each e In {("OnMouseDown", 1, 1), ("OnMouseMove", m.Width - 2, m.Height - 2), ("OnMouseUp", m.Width - 2, m.Height - 2)}
+            GetType(Control).GetMethod(e.Item1, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m, {New MouseEventArgs(MouseButtons.Left, 1, e.Item2, e.Item3, 0)})
+        Next
+    End Sub
 
     <Fact>
     Public Sub Ajustement_fits_each_image_to_the_reference_by_least_squares()
@@ -203,19 +247,11 @@ Public Class PipelineTests
         Dim proj As String = Acp(2)
         Assert.Empty(TakeMessages())
         'Covariance (sur n images) des coordonnées ajustées projetées, variables x, y par code de point
-        Dim pp As Shapefile = Ouvrir(Path.Combine(proj, "Images ajustées", "Points_images_projetés_AJ.shp"))
-        Dim lignes = Enumerable.Range(0, pp.NumShapes).Select(Function(i) New With {.img = CStr(pp.CellValue(1, i)), .code = CInt(pp.CellValue(0, i)), .x = pp.Shape(i).Point(0).x, .y = pp.Shape(i).Point(0).y}).ToList()
-        pp.Close()
-        Dim obs As Double()() = lignes.GroupBy(Function(l) l.img).Select(Function(g) g.OrderBy(Function(l) l.code).SelectMany(Function(l) {l.x, l.y}).ToArray()).ToArray()
+        Dim ref As Double() = Nothing
+        Dim obs As Double()() = Coordonnees(proj, ref)
         Assert.Equal(6, obs.Length)
         Dim nv As Integer = obs(0).Length
-        Dim cov(nv - 1, nv - 1) As Double
-        For a As Integer = 0 To nv - 1
-            For b As Integer = 0 To nv - 1
-                Dim ma As Double = obs.Average(Function(o) o(a)), mb As Double = obs.Average(Function(o) o(b))
-                cov(a, b) = obs.Sum(Function(o) (o(a) - ma) * (o(b) - mb)) / obs.Length
-            Next
-        Next
+        Dim cov As Double(,) = Covariance(obs)
         Dim trace As Double = Enumerable.Range(0, nv).Sum(Function(i) cov(i, i))
         Dim vp As Double() = ValeursPropres(cov)
         Dim rapport As String() = File.ReadAllLines(Path.Combine(proj, "ACP.txt"))
@@ -261,5 +297,38 @@ Public Class PipelineTests
         For k As Integer = 0 To 4
             Assert.Equal(vp(k) / trace * 100, serie(k), 4)
         Next
+    End Sub
+    <Fact>
+    Public Sub Model_shows_the_PCA_model_of_each_image_stepped_to()
+        Dim proj As String = Acp(2)
+        Run(Sub() MyProject.Forms.Principal.ToolStripButton55.PerformClick())
+        Assert.True(Run(Function() MyProject.Forms.TestEspaceTangent2.Visible))
+        Run(Sub()
+                Dim p = MyProject.Forms.Principal
+                p.ToolStripButton23.PerformClick()
+                Encadrer(p.AxMap2)
+                GetType(ToolStripItem).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(p.ToolStripButton22, {New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)})
+                p.ToolStripButton30.PerformClick()
+                p.ToolStripButton32.PerformClick()
+            End Sub)
+        Assert.Empty(TakeMessages())
+        Assert.Equal(1, Run(Function() MapMorphy.Module1.idcible))
+        Assert.EndsWith(": 2", Run(Function() MyProject.Forms.TestEspaceTangent2.Text))
+        'Modèle : référence + projection du résidu de l'image 2 sur F1, F2 ; la grille suit cette déformation
+        Dim ref As Double() = Nothing
+        Dim obs As Double()() = Coordonnees(proj, ref)
+        Dim v As Double()() = Nothing
+        ValeursPropres(Covariance(obs), v)
+        Dim r As Double() = obs(1).Select(Function(x, k) x - ref(k)).ToArray()
+        Dim pred As Double() = ref.Select(Function(x, k) x + Enumerable.Range(0, 2).Sum(Function(f) v(f)(k) * r.Select(Function(y, j) y * v(f)(j)).Sum())).ToArray()
+        Dim src As Complex() = Enumerable.Range(0, 5).Select(Function(k) New Complex(ref(2 * k), ref(2 * k + 1))).ToArray()
+        Dim dst As Complex() = Enumerable.Range(0, 5).Select(Function(k) New Complex(pred(2 * k), pred(2 * k + 1))).ToArray()
+        Dim g As Shapefile = Ouvrir(Path.Combine(proj, "Grilles", "Grille_G.shp"))
+        Dim expected As Complex = Deformer(src, dst, New Complex(g.Shape(23).Point(2).x, g.Shape(23).Point(2).y))
+        Assert.Equal(g.NumShapes, Run(Function() MapMorphy.Module2.sfgrillemodel.NumShapes))
+        g.Close()
+        Assert.Equal(expected.Real, Run(Function() MapMorphy.Module2.sfgrillemodel.Shape(23).Point(2).x), 6)
+        Assert.Equal(expected.Imaginary, Run(Function() MapMorphy.Module2.sfgrillemodel.Shape(23).Point(2).y), 6)
+        Assert.Equal(1, Run(Function() MyProject.Forms.TestEspaceTangent2.AxMap2.NumLayers))
     End Sub
 End Class
