@@ -49,7 +49,7 @@ Partial Public Class TestEspaceTangent2
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-
+        Test_espacetangent.Show()
     End Sub
 
     Private Sub ExporterLaGrilleToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExporterLaGrilleToolStripMenuItem.Click

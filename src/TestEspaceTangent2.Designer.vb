@@ -273,8 +273,8 @@ Partial Class TestEspaceTangent2
         Me.Button1.Name = "Button1"
         Me.Button1.Size = New System.Drawing.Size(75, 23)
         Me.Button1.TabIndex = 1
+        Me.Button1.Text = "Test"
         Me.Button1.UseVisualStyleBackColor = True
-        Me.Button1.Visible = False
         '
         'Splitter1
         '
