@@ -331,4 +331,31 @@ Public Class PipelineTests
         Assert.Equal(expected.Imaginary, Run(Function() MapMorphy.Module2.sfgrillemodel.Shape(23).Point(2).y), 6)
         Assert.Equal(1, Run(Function() MyProject.Forms.TestEspaceTangent2.AxMap2.NumLayers))
     End Sub
+    <Fact>
+    Public Sub Tangent_space_test_correlates_fitted_and_PCA_distances()
+        Dim proj As String = Acp(2)
+        Run(Sub()
+                MyProject.Forms.Principal.ToolStripButton55.PerformClick()
+                Click(MyProject.Forms.TestEspaceTangent2.Button1)
+            End Sub)
+        Assert.Empty(TakeMessages())
+        Assert.True(Run(Function() MyProject.Forms.Test_espacetangent.Visible))
+        'Distances entre images : somme des écarts des points ajustés, et distance des scores F1, F2
+        Dim ref As Double() = Nothing
+        Dim obs As Double()() = Coordonnees(proj, ref)
+        Dim em As Shapefile = Ouvrir(Path.Combine(proj, "ACP", "Images_EM.shp"))
+        Dim sc As Complex() = Enumerable.Range(0, 6).Select(Function(i) New Complex(em.Shape(i).Point(0).x, em.Shape(i).Point(0).y)).ToArray()
+        em.Close()
+        Dim x As New List(Of Double), y As New List(Of Double)
+        For i As Integer = 0 To 5
+            For k As Integer = 0 To 5
+                x.Add(Enumerable.Range(0, 5).Sum(Function(j) New Complex(obs(i)(2 * j) - obs(k)(2 * j), obs(i)(2 * j + 1) - obs(k)(2 * j + 1)).Magnitude))
+                y.Add((sc(i) - sc(k)).Magnitude)
+            Next
+        Next
+        Dim mx As Double = x.Average(), my As Double = y.Average()
+        Dim r As Double = Enumerable.Range(0, 36).Sum(Function(i) (x(i) - mx) * (y(i) - my)) / Math.Sqrt(x.Sum(Function(v) (v - mx) ^ 2) * y.Sum(Function(v) (v - my) ^ 2))
+        Assert.Equal(r, Double.Parse(Run(Function() MyProject.Forms.Test_espacetangent.Label4.Text)), 6)
+        Assert.True(File.Exists(Path.Combine(proj, "Test ACP", "test_pt.shp")))
+    End Sub
 End Class
