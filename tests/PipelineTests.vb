@@ -330,6 +330,20 @@ Public Class PipelineTests
         Assert.Equal(expected.Real, Run(Function() MapMorphy.Module2.sfgrillemodel.Shape(23).Point(2).x), 6)
         Assert.Equal(expected.Imaginary, Run(Function() MapMorphy.Module2.sfgrillemodel.Shape(23).Point(2).y), 6)
         Assert.Equal(1, Run(Function() MyProject.Forms.TestEspaceTangent2.AxMap2.NumLayers))
+        'Copie d'écran du modèle : titre de l'image, carte sous le titre
+        Dim png As String = Path.Combine(proj, "modele.png")
+        Dim titre As String = Run(Function()
+                                      MyProject.Forms.TestEspaceTangent2.ToolStripButton7.PerformClick()
+                                      Dim s = MyProject.Forms.Saisie_du_titre
+                                      Dim t As String = s.TextBox1.Text
+                                      s.SaveFileDialog1.FileName = png
+                                      Click(s.Button1)
+                                      Return t
+                                  End Function)
+        Assert.Equal("Code image :2", titre)
+        Using b As New Drawing.Bitmap(png)
+            Assert.Equal(Run(Function() MyProject.Forms.TestEspaceTangent2.AxMap2.Height) + 40, b.Height)
+        End Using
     End Sub
     <Fact>
     Public Sub Tangent_space_test_correlates_fitted_and_PCA_distances()
