@@ -603,7 +603,7 @@ Partial Public Class Chargement
         maxsel = OpenFileDialog1.FileNames
         indexmax = maxsel.Count
         For index As Integer = 0 To indexmax - 1
-            ListBox1.Items.Add(maxsel(index))
+            ListBox1.Items.Add(maxsel(index).Replace("/", "\"))
         Next
     End Sub
 
