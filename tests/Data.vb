@@ -59,6 +59,11 @@ Public Module Data
             Next
         Next
         pts.SaveAs(Path.Combine(dir, "points.shp"))
+        Dim pts1 As Shapefile = Layer(ShpfileType.SHP_POINT, "Code_pt", "Code_img")
+        For k As Integer = 0 To 4
+            Add(pts1, ShpfileType.SHP_POINT, ImagePoint(1, k), k + 1, 1)
+        Next
+        pts1.SaveAs(Path.Combine(dir, "image1.shp"))
         Dim ref As Shapefile = Layer(ShpfileType.SHP_POINT, "Code_pt")
         For k As Integer = 0 To 4
             Add(ref, ShpfileType.SHP_POINT, {RefX(k), RefY(k)}, k + 1)

@@ -11,9 +11,14 @@ Imports MapWinGIS
 Public Class PipelineTests
     ''' <summary>Loads a project and runs Ajustement with the given options (Nothing keeps the form's choice).</summary>
     Private Function Ajuster(type As Integer, Optional total As Boolean? = Nothing, Optional taille As Boolean? = Nothing) As String
-        'Principal, main form of the previous project, must not end the program when Reset closes it
-        Run(Sub() MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage)
+        'Principal, main form of the previous project, must not end the program when Reset closes it;
+        'the model is off, as in a program relaunched for a new project
+        Run(Sub()
+                MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
+                MapMorphy.Module1.model = False
+            End Sub)
         Dim data As String = Project.Load(type)
+        Run(Sub() MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage)
         TakeMessages()
         Run(Sub()
                 MyProject.Forms.Principal.AjustementToolStripMenuItem1.PerformClick()
@@ -371,5 +376,47 @@ Public Class PipelineTests
         Dim r As Double = Enumerable.Range(0, 36).Sum(Function(i) (x(i) - mx) * (y(i) - my)) / Math.Sqrt(x.Sum(Function(v) (v - mx) ^ 2) * y.Sum(Function(v) (v - my) ^ 2))
         Assert.Equal(r, Double.Parse(Run(Function() MyProject.Forms.Test_espacetangent.Label4.Text)), 6)
         Assert.True(File.Exists(Path.Combine(proj, "Test ACP", "test_pt.shp")))
+    End Sub
+    <Fact>
+    Public Sub Type_1_fits_the_image_and_warps_grid_and_illustration()
+        Run(Sub()
+                MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
+                MapMorphy.Module1.model = False
+            End Sub)
+        Dim data As String = Project.Start(1)
+        Project.Choose(Function() MyProject.Forms.Chargement.ButtonPOINT, Path.Combine(data, "image1.shp"))
+        Run(Sub() MyProject.Forms.Chargement.RadioButton1.Checked = True)
+        Project.Choose(Function() MyProject.Forms.Chargement.ButtonPOINTb, Path.Combine(data, "reference.shp"))
+        Run(Sub() Commit(MyProject.Forms.Chargement.ComboBox1b, "Code_pt"))
+        Project.Choose(Function() MyProject.Forms.Chargement.ButtonC, Path.Combine(data, "contour.shp"))
+        Run(Sub()
+                Click(MyProject.Forms.Chargement.Button3)
+                MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
+                MyProject.Forms.Principal.AjustementToolStripMenuItem1.PerformClick()
+                Click(MyProject.Forms.Ajustement.Button1)
+                Click(MyProject.Forms.Grilles.Button1)
+            End Sub)
+        Assert.Empty(TakeMessages())
+        Dim proj As String = Path.Combine(data, "essai")
+        'Similitude de moindres carrés de l'image sur la référence telle quelle
+        Dim src As Complex() = Enumerable.Range(0, 5).Select(Function(k) New Complex(MapMorphy.Tests.Data.RefX(k), MapMorphy.Tests.Data.RefY(k))).ToArray()
+        Dim img As Complex() = Enumerable.Range(0, 5).Select(Function(k) New Complex(MapMorphy.Tests.Data.ImagePoint(1, k)(0), MapMorphy.Tests.Data.ImagePoint(1, k)(1))).ToArray()
+        Dim ci As Complex = img.Aggregate(Function(a, b) a + b) / 5, cr As Complex = src.Aggregate(Function(a, b) a + b) / 5
+        Dim w As Complex = Enumerable.Range(0, 5).Select(Function(k) Complex.Conjugate(img(k) - ci) * (src(k) - cr)).Aggregate(Function(a, b) a + b) / img.Sum(Function(p) (p - ci).Magnitude ^ 2)
+        Dim row As Double() = Run(Function() MyProject.Forms.Principal.DataGridView1.Rows(0).Cells.Cast(Of DataGridViewCell).Skip(2).Select(Function(c) Double.Parse(CStr(c.Value))).ToArray())
+        Assert.Equal((cr - w * ci).Real, row(0), 9)
+        Assert.Equal((cr - w * ci).Imaginary, row(1), 9)
+        Assert.Equal(w.Magnitude, row(4), 9)
+        Assert.Equal(w.Phase * 180 / Math.PI, row(5), 7)
+        'Illustration : un sommet du contour suit la déformation de la référence vers l'image ajustée
+        Dim aj As Shapefile = Ouvrir(Path.Combine(proj, "Images ajustées", "Points_images_AJ.shp"))
+        Dim dst As Complex() = Enumerable.Range(0, 5).Select(Function(k) New Complex(aj.Shape(k).Point(0).x, aj.Shape(k).Point(0).y)).ToArray()
+        aj.Close()
+        Dim ill As Shapefile = Ouvrir(Path.Combine(proj, "Données interpolées", "contour_IL_ITP.shp"))
+        Dim expected As Complex = Deformer(src, dst, New Complex(9, 9))
+        Assert.Equal(expected.Real, ill.Shape(0).Point(2).x, 6)
+        Assert.Equal(expected.Imaginary, ill.Shape(0).Point(2).y, 6)
+        ill.Close()
+        Assert.True(File.Exists(Path.Combine(proj, "Données interpolées", "Grille_G_ITP.shp")))
     End Sub
 End Class
