@@ -11,9 +11,14 @@ Imports MapWinGIS
 Public Class PipelineTests
     ''' <summary>Loads a project and runs Ajustement with the given options (Nothing keeps the form's choice).</summary>
     Private Function Ajuster(type As Integer, Optional total As Boolean? = Nothing, Optional taille As Boolean? = Nothing) As String
-        'Principal, main form of the previous project, must not end the program when Reset closes it
-        Run(Sub() MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage)
+        'Principal, main form of the previous project, must not end the program when Reset closes it;
+        'the model is off, as in a program relaunched for a new project
+        Run(Sub()
+                MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
+                MapMorphy.Module1.model = False
+            End Sub)
         Dim data As String = Project.Load(type)
+        Run(Sub() MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage)
         TakeMessages()
         Run(Sub()
                 MyProject.Forms.Principal.AjustementToolStripMenuItem1.PerformClick()
@@ -104,9 +109,13 @@ Public Class PipelineTests
         Return q
     End Function
 
-    ''' <summary>Eigenvalues of a symmetric matrix (cyclic Jacobi), largest first.</summary>
-    Private Shared Function ValeursPropres(a As Double(,)) As Double()
+    ''' <summary>Eigenvalues of a symmetric matrix (cyclic Jacobi), largest first, and their unit eigenvectors.</summary>
+    Private Shared Function ValeursPropres(a As Double(,), Optional ByRef vecteurs As Double()() = Nothing) As Double()
         Dim n As Integer = a.GetLength(0)
+        Dim v(n - 1, n - 1) As Double
+        For i As Integer = 0 To n - 1
+            v(i, i) = 1
+        Next
         For sweep As Integer = 1 To 100
             For p As Integer = 0 To n - 2
                 For q As Integer = p + 1 To n - 1
@@ -116,6 +125,8 @@ Public Class PipelineTests
                     For k As Integer = 0 To n - 1
                         Dim akp As Double = a(k, p), akq As Double = a(k, q)
                         a(k, p) = c * akp - s * akq : a(k, q) = s * akp + c * akq
+                        Dim vkp As Double = v(k, p), vkq As Double = v(k, q)
+                        v(k, p) = c * vkp - s * vkq : v(k, q) = s * vkp + c * vkq
                     Next
                     For k As Integer = 0 To n - 1
                         Dim apk As Double = a(p, k), aqk As Double = a(q, k)
@@ -124,8 +135,46 @@ Public Class PipelineTests
                 Next
             Next
         Next
-        Return Enumerable.Range(0, n).Select(Function(i) a(i, i)).OrderByDescending(Function(v) v).ToArray()
+        Dim ordre As Integer() = Enumerable.Range(0, n).OrderByDescending(Function(i) a(i, i)).ToArray()
+        vecteurs = ordre.Select(Function(j) Enumerable.Range(0, n).Select(Function(k) v(k, j)).ToArray()).ToArray()
+        Return ordre.Select(Function(i) a(i, i)).ToArray()
     End Function
+
+    ''' <summary>The adjusted (projected) coordinates of each image in image order, x and y by point code, and the reference's.</summary>
+    Private Shared Function Coordonnees(proj As String, ByRef ref As Double()) As Double()()
+        Dim pp As Shapefile = Ouvrir(Path.Combine(proj, "Images ajustées", "Points_images_projetés_AJ.shp"))
+        Dim lignes = Enumerable.Range(0, pp.NumShapes).Select(Function(i) New With {.img = CStr(pp.CellValue(1, i)), .code = CInt(pp.CellValue(0, i)), .x = pp.Shape(i).Point(0).x, .y = pp.Shape(i).Point(0).y}).ToList()
+        pp.Close()
+        Dim sr As Shapefile = Ouvrir(Path.Combine(proj, "Références", "Points_de_référence.shp"))
+        Dim champ As Integer = Enumerable.Range(0, sr.NumFields).Single(Function(f) sr.Field(f).Name = "Code_pt")
+        ref = Enumerable.Range(0, sr.NumShapes).OrderBy(Function(i) CInt(sr.CellValue(champ, i))).SelectMany(Function(i) {sr.Shape(i).Point(0).x, sr.Shape(i).Point(0).y}).ToArray()
+        sr.Close()
+        Return lignes.GroupBy(Function(l) l.img).OrderBy(Function(g) CInt(g.Key)).Select(Function(g) g.OrderBy(Function(l) l.code).SelectMany(Function(l) {l.x, l.y}).ToArray()).ToArray()
+    End Function
+
+    Private Shared Function Covariance(obs As Double()()) As Double(,)
+        Dim nv As Integer = obs(0).Length
+        Dim cov(nv - 1, nv - 1) As Double
+        For a As Integer = 0 To nv - 1
+            For b As Integer = 0 To nv - 1
+                Dim ma As Double = obs.Average(Function(o) o(a)), mb As Double = obs.Average(Function(o) o(b))
+                cov(a, b) = obs.Sum(Function(o) (o(a) - ma) * (o(b) - mb)) / obs.Length
+            Next
+        Next
+        Return cov
+    End Function
+
+    ''' <summary>Drags a selection box over the whole map, as a user does with the selection tool.</summary>
+    Private Shared Sub Encadrer(m As Control)
+        Dim t As Control = m
+        Do Until TypeOf t Is TabControl
+            t = t.Parent
+        Loop
+        GetType(Control).GetMethod("OnMouseEnter", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(t, {EventArgs.Empty})
+        For Each e In {("OnMouseDown", 1, 1), ("OnMouseMove", m.Width - 2, m.Height - 2), ("OnMouseUp", m.Width - 2, m.Height - 2)}
+            GetType(Control).GetMethod(e.Item1, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(m, {New MouseEventArgs(MouseButtons.Left, 1, e.Item2, e.Item3, 0)})
+        Next
+    End Sub
 
     <Fact>
     Public Sub Ajustement_fits_each_image_to_the_reference_by_least_squares()
@@ -203,19 +252,11 @@ Public Class PipelineTests
         Dim proj As String = Acp(2)
         Assert.Empty(TakeMessages())
         'Covariance (sur n images) des coordonnées ajustées projetées, variables x, y par code de point
-        Dim pp As Shapefile = Ouvrir(Path.Combine(proj, "Images ajustées", "Points_images_projetés_AJ.shp"))
-        Dim lignes = Enumerable.Range(0, pp.NumShapes).Select(Function(i) New With {.img = CStr(pp.CellValue(1, i)), .code = CInt(pp.CellValue(0, i)), .x = pp.Shape(i).Point(0).x, .y = pp.Shape(i).Point(0).y}).ToList()
-        pp.Close()
-        Dim obs As Double()() = lignes.GroupBy(Function(l) l.img).Select(Function(g) g.OrderBy(Function(l) l.code).SelectMany(Function(l) {l.x, l.y}).ToArray()).ToArray()
+        Dim ref As Double() = Nothing
+        Dim obs As Double()() = Coordonnees(proj, ref)
         Assert.Equal(6, obs.Length)
         Dim nv As Integer = obs(0).Length
-        Dim cov(nv - 1, nv - 1) As Double
-        For a As Integer = 0 To nv - 1
-            For b As Integer = 0 To nv - 1
-                Dim ma As Double = obs.Average(Function(o) o(a)), mb As Double = obs.Average(Function(o) o(b))
-                cov(a, b) = obs.Sum(Function(o) (o(a) - ma) * (o(b) - mb)) / obs.Length
-            Next
-        Next
+        Dim cov As Double(,) = Covariance(obs)
         Dim trace As Double = Enumerable.Range(0, nv).Sum(Function(i) cov(i, i))
         Dim vp As Double() = ValeursPropres(cov)
         Dim rapport As String() = File.ReadAllLines(Path.Combine(proj, "ACP.txt"))
@@ -261,5 +302,121 @@ Public Class PipelineTests
         For k As Integer = 0 To 4
             Assert.Equal(vp(k) / trace * 100, serie(k), 4)
         Next
+    End Sub
+    <Fact>
+    Public Sub Model_shows_the_PCA_model_of_each_image_stepped_to()
+        Dim proj As String = Acp(2)
+        Run(Sub() MyProject.Forms.Principal.ToolStripButton55.PerformClick())
+        Assert.True(Run(Function() MyProject.Forms.TestEspaceTangent2.Visible))
+        Run(Sub()
+                Dim p = MyProject.Forms.Principal
+                p.ToolStripButton23.PerformClick()
+                Encadrer(p.AxMap2)
+                GetType(ToolStripItem).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(p.ToolStripButton22, {New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)})
+                p.ToolStripButton30.PerformClick()
+                p.ToolStripButton32.PerformClick()
+            End Sub)
+        Assert.Empty(TakeMessages())
+        Assert.Equal(1, Run(Function() MapMorphy.Module1.idcible))
+        Assert.EndsWith(": 2", Run(Function() MyProject.Forms.TestEspaceTangent2.Text))
+        'Modèle : référence + projection du résidu de l'image 2 sur F1, F2 ; la grille suit cette déformation
+        Dim ref As Double() = Nothing
+        Dim obs As Double()() = Coordonnees(proj, ref)
+        Dim v As Double()() = Nothing
+        ValeursPropres(Covariance(obs), v)
+        Dim r As Double() = obs(1).Select(Function(x, k) x - ref(k)).ToArray()
+        Dim pred As Double() = ref.Select(Function(x, k) x + Enumerable.Range(0, 2).Sum(Function(f) v(f)(k) * r.Select(Function(y, j) y * v(f)(j)).Sum())).ToArray()
+        Dim src As Complex() = Enumerable.Range(0, 5).Select(Function(k) New Complex(ref(2 * k), ref(2 * k + 1))).ToArray()
+        Dim dst As Complex() = Enumerable.Range(0, 5).Select(Function(k) New Complex(pred(2 * k), pred(2 * k + 1))).ToArray()
+        Dim g As Shapefile = Ouvrir(Path.Combine(proj, "Grilles", "Grille_G.shp"))
+        Dim expected As Complex = Deformer(src, dst, New Complex(g.Shape(23).Point(2).x, g.Shape(23).Point(2).y))
+        Assert.Equal(g.NumShapes, Run(Function() MapMorphy.Module2.sfgrillemodel.NumShapes))
+        g.Close()
+        Assert.Equal(expected.Real, Run(Function() MapMorphy.Module2.sfgrillemodel.Shape(23).Point(2).x), 6)
+        Assert.Equal(expected.Imaginary, Run(Function() MapMorphy.Module2.sfgrillemodel.Shape(23).Point(2).y), 6)
+        Assert.Equal(1, Run(Function() MyProject.Forms.TestEspaceTangent2.AxMap2.NumLayers))
+        'Copie d'écran du modèle : titre de l'image, carte sous le titre
+        Dim png As String = Path.Combine(proj, "modele.png")
+        Dim titre As String = Run(Function()
+                                      MyProject.Forms.TestEspaceTangent2.ToolStripButton7.PerformClick()
+                                      Dim s = MyProject.Forms.Saisie_du_titre
+                                      Dim t As String = s.TextBox1.Text
+                                      s.SaveFileDialog1.FileName = png
+                                      Click(s.Button1)
+                                      Return t
+                                  End Function)
+        Assert.Equal("Code image :2", titre)
+        Using b As New Drawing.Bitmap(png)
+            Assert.Equal(Run(Function() MyProject.Forms.TestEspaceTangent2.AxMap2.Height) + 40, b.Height)
+        End Using
+    End Sub
+    <Fact>
+    Public Sub Tangent_space_test_correlates_fitted_and_PCA_distances()
+        Dim proj As String = Acp(2)
+        Run(Sub()
+                MyProject.Forms.Principal.ToolStripButton55.PerformClick()
+                Click(MyProject.Forms.TestEspaceTangent2.Button1)
+            End Sub)
+        Assert.Empty(TakeMessages())
+        Assert.True(Run(Function() MyProject.Forms.Test_espacetangent.Visible))
+        'Distances entre images : somme des écarts des points ajustés, et distance des scores F1, F2
+        Dim ref As Double() = Nothing
+        Dim obs As Double()() = Coordonnees(proj, ref)
+        Dim em As Shapefile = Ouvrir(Path.Combine(proj, "ACP", "Images_EM.shp"))
+        Dim sc As Complex() = Enumerable.Range(0, 6).Select(Function(i) New Complex(em.Shape(i).Point(0).x, em.Shape(i).Point(0).y)).ToArray()
+        em.Close()
+        Dim x As New List(Of Double), y As New List(Of Double)
+        For i As Integer = 0 To 5
+            For k As Integer = 0 To 5
+                x.Add(Enumerable.Range(0, 5).Sum(Function(j) New Complex(obs(i)(2 * j) - obs(k)(2 * j), obs(i)(2 * j + 1) - obs(k)(2 * j + 1)).Magnitude))
+                y.Add((sc(i) - sc(k)).Magnitude)
+            Next
+        Next
+        Dim mx As Double = x.Average(), my As Double = y.Average()
+        Dim r As Double = Enumerable.Range(0, 36).Sum(Function(i) (x(i) - mx) * (y(i) - my)) / Math.Sqrt(x.Sum(Function(v) (v - mx) ^ 2) * y.Sum(Function(v) (v - my) ^ 2))
+        Assert.Equal(r, Double.Parse(Run(Function() MyProject.Forms.Test_espacetangent.Label4.Text)), 6)
+        Assert.True(File.Exists(Path.Combine(proj, "Test ACP", "test_pt.shp")))
+    End Sub
+    <Fact>
+    Public Sub Type_1_fits_the_image_and_warps_grid_and_illustration()
+        Run(Sub()
+                MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
+                MapMorphy.Module1.model = False
+            End Sub)
+        Dim data As String = Project.Start(1)
+        Project.Choose(Function() MyProject.Forms.Chargement.ButtonPOINT, Path.Combine(data, "image1.shp"))
+        Run(Sub() MyProject.Forms.Chargement.RadioButton1.Checked = True)
+        Project.Choose(Function() MyProject.Forms.Chargement.ButtonPOINTb, Path.Combine(data, "reference.shp"))
+        Run(Sub() Commit(MyProject.Forms.Chargement.ComboBox1b, "Code_pt"))
+        Project.Choose(Function() MyProject.Forms.Chargement.ButtonC, Path.Combine(data, "contour.shp"))
+        Run(Sub()
+                Click(MyProject.Forms.Chargement.Button3)
+                MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
+                MyProject.Forms.Principal.AjustementToolStripMenuItem1.PerformClick()
+                Click(MyProject.Forms.Ajustement.Button1)
+                Click(MyProject.Forms.Grilles.Button1)
+            End Sub)
+        Assert.Empty(TakeMessages())
+        Dim proj As String = Path.Combine(data, "essai")
+        'Similitude de moindres carrés de l'image sur la référence telle quelle
+        Dim src As Complex() = Enumerable.Range(0, 5).Select(Function(k) New Complex(MapMorphy.Tests.Data.RefX(k), MapMorphy.Tests.Data.RefY(k))).ToArray()
+        Dim img As Complex() = Enumerable.Range(0, 5).Select(Function(k) New Complex(MapMorphy.Tests.Data.ImagePoint(1, k)(0), MapMorphy.Tests.Data.ImagePoint(1, k)(1))).ToArray()
+        Dim ci As Complex = img.Aggregate(Function(a, b) a + b) / 5, cr As Complex = src.Aggregate(Function(a, b) a + b) / 5
+        Dim w As Complex = Enumerable.Range(0, 5).Select(Function(k) Complex.Conjugate(img(k) - ci) * (src(k) - cr)).Aggregate(Function(a, b) a + b) / img.Sum(Function(p) (p - ci).Magnitude ^ 2)
+        Dim row As Double() = Run(Function() MyProject.Forms.Principal.DataGridView1.Rows(0).Cells.Cast(Of DataGridViewCell).Skip(2).Select(Function(c) Double.Parse(CStr(c.Value))).ToArray())
+        Assert.Equal((cr - w * ci).Real, row(0), 9)
+        Assert.Equal((cr - w * ci).Imaginary, row(1), 9)
+        Assert.Equal(w.Magnitude, row(4), 9)
+        Assert.Equal(w.Phase * 180 / Math.PI, row(5), 7)
+        'Illustration : un sommet du contour suit la déformation de la référence vers l'image ajustée
+        Dim aj As Shapefile = Ouvrir(Path.Combine(proj, "Images ajustées", "Points_images_AJ.shp"))
+        Dim dst As Complex() = Enumerable.Range(0, 5).Select(Function(k) New Complex(aj.Shape(k).Point(0).x, aj.Shape(k).Point(0).y)).ToArray()
+        aj.Close()
+        Dim ill As Shapefile = Ouvrir(Path.Combine(proj, "Données interpolées", "contour_IL_ITP.shp"))
+        Dim expected As Complex = Deformer(src, dst, New Complex(9, 9))
+        Assert.Equal(expected.Real, ill.Shape(0).Point(2).x, 6)
+        Assert.Equal(expected.Imaginary, ill.Shape(0).Point(2).y, 6)
+        ill.Close()
+        Assert.True(File.Exists(Path.Combine(proj, "Données interpolées", "Grille_G_ITP.shp")))
     End Sub
 End Class
