@@ -14,6 +14,19 @@ Public Class ProjectTests
                    End Function)
     End Function
 
+    ''' <summary>A type-3 project: image points, their locations (code field Code_img) and a geographic layer on Chargement's first tab, then OK.</summary>
+    Private Shared Function Localized(ln As String, Optional onChargement As Action = Nothing) As String
+        Dim data As String = Project.Start(3, ln)
+        If onChargement IsNot Nothing Then onChargement()
+        Project.Choose(Function() MyProject.Forms.Chargement.ButtonPOINT, Path.Combine(data, "points.shp"))
+        Project.Choose(Function() MyProject.Forms.Chargement.Button5, Path.Combine(data, "locations.shp"))
+        Run(Sub() Project.Commit(MyProject.Forms.Chargement.ComboBox2, "Code_img"))
+        Project.Choose(Function() MyProject.Forms.Chargement.Button2, Path.Combine(data, "zones.shp"))
+        Replies.Enqueue(DialogResult.Yes)
+        Run(Sub() Project.Click(MyProject.Forms.Chargement.Button3))
+        Return data
+    End Function
+
     <Fact>
     Public Sub A_type_1_and_a_type_3_project_reach_Principal_with_their_layers()
         Dim data As String = Project.Start(1)
@@ -25,14 +38,7 @@ Public Class ProjectTests
         Assert.Equal("contour_IL (0/1),Points_de_référence (0/5)//", Views())
         Assert.True(Run(Function() MyProject.Forms.Principal.Visible AndAlso MyProject.Forms.Principal.SplitContainer1.Panel2Collapsed AndAlso MyProject.Forms.Principal.ACPToolStripMenuItem.IsDisposed))
 
-        data = Project.Start(3, "EN")
-        Assert.Equal({"Data loading", "Geographic data"}, Run(Function() {MyProject.Forms.Chargement.Text, MyProject.Forms.Chargement.TabControl1.TabPages(0).Text}))
-        Project.Choose(Function() MyProject.Forms.Chargement.ButtonPOINT, Path.Combine(data, "points.shp"))
-        Project.Choose(Function() MyProject.Forms.Chargement.Button5, Path.Combine(data, "locations.shp"))
-        Run(Sub() Project.Commit(MyProject.Forms.Chargement.ComboBox2, "Code_img"))
-        Project.Choose(Function() MyProject.Forms.Chargement.Button2, Path.Combine(data, "zones.shp"))
-        Replies.Enqueue(DialogResult.Yes)
-        Run(Sub() Project.Click(MyProject.Forms.Chargement.Button3))
+        data = Localized("EN", Sub() Assert.Equal({"Data loading", "Geographic data"}, Run(Function() {MyProject.Forms.Chargement.Text, MyProject.Forms.Chargement.TabControl1.TabPages(0).Text})))
         Assert.Equal("//zones (0/1)", Views())
         Assert.True(File.Exists(Path.Combine(data, "essai", "Geographic data", "zones.shp")))
         Assert.Equal({"MapMorphy - essai", "File", "Save", "Exit", "Help", "About", "Mapping"}, Run(Function()
@@ -58,5 +64,104 @@ Public Class ProjectTests
             Assert.Equal({"Indiquez le nom et le dossier du projet."}, TakeMessages())
             Assert.True(Run(Function() MyProject.Forms.Démarrage.Visible))
         Next
+    End Sub
+
+    <Fact>
+    Public Sub A_saved_project_opens_again_from_Démarrage_with_its_layers_and_step()
+        Dim proj As String = Path.Combine(Project.Load(2), "essai")
+        Dim saved As String = Views()
+        Run(Sub() MyProject.Forms.Principal.EnregistrerToolStripMenuItem.PerformClick())
+        Dim file As String = Path.Combine(proj, "essai.mmp")
+        Assert.True(IO.File.Exists(file))
+        Dim other As String = Path.Combine(proj, "notes.mmp")
+        IO.File.WriteAllText(other, "notes")
+        TakeMessages()
+        For Each f As String In {other, file}
+            Run(Sub()
+                    Project.Reset()
+                    Dim d = MyProject.Forms.Démarrage
+                    d.Show()
+                    d.TabControl1.SelectedIndex = 1
+                    d.OpenFileDialog1.FileName = f
+                    Project.Click(d.Button3)
+                    Project.Click(d.Button4)
+                End Sub)
+        Next
+        Assert.Equal({"Ce fichier n'est pas un projet."}, TakeMessages())
+        Assert.Equal(saved, Views())
+        Assert.Equal({True, False, False}, Run(Function() {MyProject.Forms.Principal.AjustementToolStripMenuItem1.Enabled, MyProject.Forms.Principal.InterpolationToolStripMenuItem1.Enabled, MyProject.Forms.Démarrage.Visible}))
+        Assert.Equal(1, Run(Function() MyProject.Forms.Contrôle.Legend1.Layers.Count))
+    End Sub
+
+    <Fact>
+    Public Sub Quitter_closes_with_a_notice_before_the_PCA_and_asks_through_Form_Quitter_after_it()
+        Project.Load(2)
+        TakeMessages()
+        ' Closing Principal ends the program; Démarrage is made the main form so the test run goes on.
+        Run(Sub() MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage)
+        Run(Sub() MyProject.Forms.Principal.QuitterToolStripMenuItem.PerformClick())
+        Assert.Equal({"Traitements des données incomplet. Le logiciel va quitter."}, TakeMessages())
+        Assert.False(Run(Function() Application.OpenForms.OfType(Of MapMorphy.Principal).Any(Function(p) p.Visible)))
+
+        Project.Load(2)
+        ' What the end of the PCA sets (ACP.2.vb:2742); the PCA itself is tested with ACP.
+        MapMorphy.Module1.quittb = True
+        Run(Sub() MyProject.Forms.Principal.QuitterToolStripMenuItem.PerformClick())
+        Assert.True(Run(Function() MyProject.Forms.Form_Quitter.Visible AndAlso MyProject.Forms.Principal.Visible))
+        Run(Sub() Project.Click(MyProject.Forms.Form_Quitter.Button3))
+        Assert.True(Run(Function() Not MyProject.Forms.Form_Quitter.Visible AndAlso MyProject.Forms.Principal.Visible))
+        Run(Sub() MyProject.Forms.Principal.QuitterToolStripMenuItem.PerformClick())
+        Run(Sub() MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage)
+        Run(Sub() Project.Click(MyProject.Forms.Form_Quitter.Button2))
+        Assert.True(MapMorphy.Module1.quitta)
+        Assert.False(Run(Function() Application.OpenForms.OfType(Of MapMorphy.Principal).Any(Function(p) p.Visible)))
+        MapMorphy.Module1.quittb = False
+        MapMorphy.Module1.quitta = False
+    End Sub
+
+    <Fact>
+    Public Sub Aide_À_propos_and_Nouveau_or_Ouvrir_asking_to_save_first()
+        Project.Load(2)
+        Run(Sub() MyProject.Forms.Principal.AProposToolStripMenuItem.PerformClick())
+        Assert.Equal("MapMorphy" & vbCrLf & "Version 1.0.0.0", Run(Function() MyProject.Forms.A_propos.Label1.Text))
+        TakeMessages()
+        For Each m As Func(Of ToolStripMenuItem) In {Function() MyProject.Forms.Principal.NouveauToolStripMenuItem, Function() MyProject.Forms.Principal.OuvrirToolStripMenuItem}
+            Replies.Enqueue(DialogResult.Cancel)
+            Run(Sub() m().PerformClick())
+            Assert.Equal({"Voulez-vous enregistrer ?"}, TakeMessages())
+            Assert.True(Run(Function() MyProject.Forms.Principal.Visible))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Every_form_opens_and_the_re_imaged_buttons_change()
+        Project.Load(2)
+        Dim errors As New List(Of String)
+        Dim onError As Threading.ThreadExceptionEventHandler = Sub(o, e) errors.Add(e.Exception.ToString())
+        Run(Sub() AddHandler System.Windows.Forms.Application.ThreadException, onError)
+        Dim names As String() = GetType(MyProject.MyForms).GetProperties().Where(Function(p) GetType(Form).IsAssignableFrom(p.PropertyType)).Select(Function(p) p.Name).ToArray()
+        Dim opened As New List(Of String)
+        For Each n As String In names
+            Run(Sub()
+                    Dim f As Form = CType(GetType(MyProject.MyForms).GetProperty(n).GetValue(MyProject.Forms), Form)
+                    If Not f.Visible Then f.Show()
+                    opened.Add(n)
+                End Sub)
+        Next
+        For Each n As String In names.Except({"Principal", "Contrôle", "Démarrage"})
+            Run(Sub() CType(GetType(MyProject.MyForms).GetProperty(n).GetValue(MyProject.Forms), Form).Close())
+        Next
+        Run(Sub() RemoveHandler System.Windows.Forms.Application.ThreadException, onError)
+        Assert.Equal(names, opened)
+        Assert.DoesNotContain(errors, Function(x) x.Contains("Resource") OrElse x.Contains("InitializeComponent"))
+        Localized("FR")
+        Dim images = Run(Function()
+                             Dim p = MyProject.Forms.Principal
+                             Dim before = {p.ToolStripButton5.Image, p.ToolStripButton8.Image}
+                             p.ToolStripButton5.PerformClick()
+                             Return {before(0), before(1), p.ToolStripButton5.Image, p.ToolStripButton8.Image}
+                         End Function)
+        Assert.NotSame(images(0), images(2))
+        Assert.NotSame(images(1), images(3))
     End Sub
 End Class

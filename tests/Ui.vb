@@ -65,7 +65,8 @@ Public Module Ui
                         Messages.Add(CStr(boxType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d)))
                         If Replies.Count > 0 Then
                             Dim r As DialogResult = Replies.Dequeue()
-                            b = CType(boxType.GetField("buttons", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d), Button()).First(Function(x) x IsNot Nothing AndAlso (x.DialogResult = r OrElse x.Text = r.ToString()))
+                            Dim bs As Button() = CType(boxType.GetField("buttons", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d), Button())
+                            b = If(bs.FirstOrDefault(Function(x) x IsNot Nothing AndAlso x.Text = r.ToString()), bs.First(Function(x) x IsNot Nothing AndAlso x.DialogResult = r))
                         End If
                     End SyncLock
                 End If
