@@ -164,4 +164,22 @@ Public Class ProjectTests
         Assert.NotSame(images(0), images(2))
         Assert.NotSame(images(1), images(3))
     End Sub
+
+    <Fact>
+    Public Sub The_tables_edit_button_is_re_imaged_when_editing_starts_and_ends()
+        Project.Load(2)
+        Dim edit = Run(Function()
+                           MyProject.Forms.Principal.ToolStripButton53.PerformClick()
+                           Dim t = Application.OpenForms.OfType(Of MapMorphy.Table).Last()
+                           Dim r As New List(Of Drawing.Image) From {t.ToolStripButton5.Image, t.ToolStripButton7.Image}
+                           t.ToolStripButton5.PerformClick()
+                           r.AddRange({t.ToolStripButton5.Image, t.ToolStripButton7.Image})
+                           t.ToolStripButton7.PerformClick()
+                           r.Add(t.ToolStripButton5.Image)
+                           t.Close()
+                           Return r
+                       End Function)
+        Assert.Equal(3, {edit(0), edit(2), edit(4)}.Distinct().Count())
+        Assert.NotSame(edit(1), edit(3))
+    End Sub
 End Class
