@@ -14,6 +14,7 @@ Public Class MapTests
     Private Shared Sub Loaded2()
         If Not loaded OrElse Run(Function() MyProject.Forms.Principal.AxMap1.NumLayers) = 0 Then Project.Load(2)
         loaded = True
+        Run(Sub() Raise(P().TabControl1, "MouseEnter", EventArgs.Empty))
     End Sub
 
     Private Shared Function P() As MapMorphy.Principal
@@ -79,11 +80,19 @@ Public Class MapTests
         Return P().AxMap1.get_Shapefile(P().AxMap1.get_LayerHandle(0))
     End Function
 
-    ''' <summary>Colour of the painted map at a pixel.</summary>
-    Private Shared Function Colour(map As AxMap, pt As System.Drawing.Point) As System.Drawing.Color
+    ''' <summary>Whether the painted map shows a colour near a pixel (within 2 pixels; tol allows for the blend of thin smoothed lines).</summary>
+    Private Shared Function Shows(map As AxMap, pt As System.Drawing.Point, c As System.Drawing.Color, Optional tol As Integer = 60) As Boolean
         Using bmp As New System.Drawing.Bitmap(map.Width, map.Height)
-            map.DrawToBitmap(bmp, New System.Drawing.Rectangle(0, 0, map.Width, map.Height))
-            Return bmp.GetPixel(pt.X, pt.Y)
+            Using g = System.Drawing.Graphics.FromImage(bmp)
+                Raise(map, "Paint", New PaintEventArgs(g, New System.Drawing.Rectangle(0, 0, map.Width, map.Height)))
+            End Using
+            For x As Integer = pt.X - 2 To pt.X + 2
+                For y As Integer = pt.Y - 2 To pt.Y + 2
+                    Dim k = bmp.GetPixel(x, y)
+                    If Math.Abs(CInt(k.R) - c.R) + Math.Abs(CInt(k.G) - c.G) + Math.Abs(CInt(k.B) - c.B) < tol Then Return True
+                Next
+            Next
+            Return False
         End Using
     End Function
 
@@ -137,4 +146,37 @@ Public Class MapTests
                 Press(P().ToolStripButton22)
             End Sub)
     End Sub
+    <Fact>
+    Public Sub A_click_and_a_box_select_points_which_Identifier_shows()
+        Loaded2()
+        Run(Sub()
+                Dim m = P().AxMap1
+                Press(P().ToolStripButton10)
+                Press(P().ToolStripButton23)
+                Dim sf = Refs()
+                Dim s = sf.Shape(2).Point(0)
+                Dim c = Px(m, s.x, s.y)
+                Move(m, c)
+                Assert.True(Shows(m, New System.Drawing.Point(c.X + 7, c.Y), System.Drawing.Color.Red, 300))
+                ClickAt(m, c)
+                Assert.Equal(1, sf.NumSelected)
+                Assert.True(sf.ShapeSelected(2))
+                Assert.EndsWith("(1/5)", m.get_LayerName(m.get_LayerHandle(0)))
+                Assert.True(Shows(m, c, System.Drawing.Color.FromArgb(255, 255, 50)))
+                Press(P().ToolStripButton50)
+                Assert.True(MyProject.Forms.Identifier.Visible)
+                Assert.Equal({CStr(sf.CellValue(0, 2))}, MyProject.Forms.Identifier.ListBox1.Items.Cast(Of Object).Select(Function(o) CStr(o)).ToArray())
+                Dim lo = Refs().Shape(0).Point(0), hi = Refs().Shape(1).Point(0)
+                Dim a = Px(m, Math.Min(lo.x, hi.x), Math.Max(lo.y, hi.y)), b = Px(m, Math.Max(lo.x, hi.x), Math.Min(lo.y, hi.y))
+                Drag(m, New System.Drawing.Point(a.X - 5, a.Y - 5), New System.Drawing.Point(b.X + 5, b.Y + 5))
+                Assert.Equal({0, 1}, Enumerable.Range(0, 5).Where(Function(i) sf.ShapeSelected(i)).ToArray())
+                Assert.EndsWith("(2/5)", m.get_LayerName(m.get_LayerHandle(0)))
+                Assert.Equal(2, MyProject.Forms.Identifier.ListBox1.Items.Count)
+                MyProject.Forms.Identifier.Close()
+                Press(P().ToolStripButton25)
+                Assert.Equal(0, sf.NumSelected)
+                Assert.False(MapMorphy.Module1.selectok)
+            End Sub)
+    End Sub
 End Class
+
