@@ -72,7 +72,7 @@ Namespace MapWinGIS
     End Enum
     Public Enum tkCursor
         crsrMapDefault = 0
-        crsrCross = 1
+        crsrCross = 3
     End Enum
     Public Enum tkDrawReferenceList
         dlScreenReferencedList = 0
