@@ -178,5 +178,63 @@ Public Class MapTests
                 Assert.False(MapMorphy.Module1.selectok)
             End Sub)
     End Sub
-End Class
 
+    ''' <summary>Clicks the points of a measure on the forms map and returns their map coordinates.</summary>
+    Private Shared Function Measure(item As ToolStripItem, ParamArray pts As System.Drawing.Point()) As Double()()
+        Raise(item, "Click", EventArgs.Empty)
+        Assert.True(MyProject.Forms.Mesure.Visible)
+        Dim r As New List(Of Double())
+        For Each pt In pts
+            ClickAt(P().AxMap1, pt)
+            r.Add(At(P().AxMap1, pt))
+        Next
+        Return r.ToArray()
+    End Function
+
+    Private Shared Function Dist(a As Double(), b As Double()) As Double
+        Return Math.Sqrt((a(0) - b(0)) ^ 2 + (a(1) - b(1)) ^ 2)
+    End Function
+
+    <Fact>
+    Public Sub Measured_lengths_and_areas_are_those_of_the_clicked_points()
+        Loaded2()
+        Run(Sub()
+                Dim m = P().AxMap1
+                Press(P().ToolStripButton10)
+                Dim q = Measure(P().UnePolyligneToolStripMenuItem, New System.Drawing.Point(100, 120), New System.Drawing.Point(250, 160), New System.Drawing.Point(300, 400))
+                Dim t = MyProject.Forms.Mesure.RichTextBox1.Text
+                Dim d1 = Dist(q(0), q(1)), d2 = Dist(q(1), q(2))
+                Assert.Contains("Segment 1 : " & CStr(Math.Round(d1, 4)), t)
+                Assert.Contains("Segment 2 : " & CStr(Math.Round(d2, 4)), t)
+                Assert.EndsWith("Longueur totale : " & CStr(Math.Round(d1 + d2, 4)), t.TrimEnd())
+                Assert.Equal(2, MapMorphy.Module1.mesureligne.NumShapes)
+                Move(m, New System.Drawing.Point(400, 400))
+                Assert.True(Shows(m, New System.Drawing.Point(350, 400), System.Drawing.Color.Red, 300))
+                Raise(m, "DoubleClick", EventArgs.Empty)
+                Assert.Equal("", MyProject.Forms.Mesure.RichTextBox1.Text)
+                Assert.Equal(0, MapMorphy.Module1.mesureligne.NumShapes)
+                Project.Click(MyProject.Forms.Mesure.Button3)
+                ClickAt(m, New System.Drawing.Point(100, 120))
+                ClickAt(m, New System.Drawing.Point(250, 160))
+                Assert.Contains("Segment 1 : " & CStr(Math.Round(d1, 4)), MyProject.Forms.Mesure.RichTextBox1.Text)
+                MyProject.Forms.Mesure.Close()
+                Assert.False(MapMorphy.Module1.mesureok)
+
+                q = Measure(P().UnpolygoneToolStripMenuItem1, New System.Drawing.Point(100, 100), New System.Drawing.Point(300, 120), New System.Drawing.Point(320, 300), New System.Drawing.Point(90, 280))
+                Dim area = 0.0, perim = 0.0
+                For i As Integer = 0 To 3
+                    Dim j = (i + 1) Mod 4
+                    area += q(i)(0) * q(j)(1) - q(j)(0) * q(i)(1)
+                    perim += Dist(q(i), q(j))
+                Next
+                t = MyProject.Forms.Mesure.RichTextBox1.Text
+                Assert.Contains("Points : 4", t)
+                Assert.Contains("Périmètre : " & CStr(Math.Round(perim, 4)), t)
+                Assert.Contains("Surface : " & CStr(Math.Round(Math.Abs(area) / 2, 4)), t)
+                Assert.Equal(5, MapMorphy.Module1.mesureligne.Shape(0).numPoints)
+                Raise(P().UnePolyligneToolStripMenuItem, "Click", EventArgs.Empty)
+                Assert.Equal("Polygon", MapMorphy.Module1.typemesure)
+                MyProject.Forms.Mesure.Close()
+            End Sub)
+    End Sub
+End Class
