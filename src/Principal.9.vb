@@ -451,7 +451,15 @@ Partial Public Class Principal
 
     'Disposition des vues
     Private Sub TabControl1_DoubleClick(sender As Object, e As EventArgs) Handles TabControl1.DoubleClick
+        vueforme()
+    End Sub
+
+    ' formprinc's level blocks set the tools of a new project (ACP enables them later); here only the view changes.
+    Private Sub vueforme()
+        Dim niveau As Integer = Interfacex
+        Interfacex = 0
         formprinc()
+        Interfacex = niveau
     End Sub
 
     Private Sub TabControl2_DoubleClick(sender As Object, e As EventArgs) Handles TabControl2.DoubleClick
@@ -535,7 +543,7 @@ Partial Public Class Principal
         Dim panneau As SplitterPanel = SplitContainer2.Panel1
         If sender Is ToolStripButton9 Then panneau = SplitContainer2.Panel2
         If TabControl1.Parent Is panneau Then
-            formprinc()
+            vueforme()
         ElseIf TabControl2.Parent Is panneau Then
             acpprinc()
         ElseIf TabControl3.Parent Is panneau Then

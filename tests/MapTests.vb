@@ -237,4 +237,38 @@ Public Class MapTests
                 MyProject.Forms.Mesure.Close()
             End Sub)
     End Sub
+
+    <Fact>
+    Public Sub A_double_click_makes_a_view_the_main_one()
+        Loaded2()
+        Run(Sub()
+                Raise(P().TabControl2, "DoubleClick", EventArgs.Empty)
+                Assert.Equal("acp", MapMorphy.Module1.princ)
+                Assert.Same(P().SplitContainer1.Panel1, P().TabControl2.Parent)
+                Assert.Same(P().SplitContainer2.Panel1, P().TabControl1.Parent)
+                Assert.True(P().ToolStripButton30.Visible)
+                Raise(P().TabControl1, "DoubleClick", EventArgs.Empty)
+                Assert.Equal("form", MapMorphy.Module1.princ)
+                Assert.Same(P().SplitContainer1.Panel1, P().TabControl1.Parent)
+                Assert.True(P().ToolStripButton20.Enabled)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Quitter_asks_once_processing_is_complete_and_warns_before()
+        Loaded2()
+        TakeMessages()
+        Run(Sub() Raise(P(), "FormClosing", New FormClosingEventArgs(CloseReason.UserClosing, False)))
+        Assert.Contains("Traitements des données incomplet. Le logiciel va quitter.", TakeMessages())
+        Run(Sub()
+                MapMorphy.Module1.quittb = True
+                Raise(P().QuitterToolStripMenuItem, "Click", EventArgs.Empty)
+                Assert.True(MyProject.Forms.Form_Quitter.Visible)
+                Assert.True(P().Visible)
+                Project.Click(MyProject.Forms.Form_Quitter.Button3)
+                Assert.False(MyProject.Forms.Form_Quitter.Visible)
+                Assert.True(P().Visible)
+                MapMorphy.Module1.quittb = False
+            End Sub)
+    End Sub
 End Class
