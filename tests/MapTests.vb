@@ -14,6 +14,7 @@ Public Class MapTests
     Private Shared Sub Loaded2()
         If Not loaded OrElse Run(Function() MyProject.Forms.Principal.AxMap1.NumLayers) = 0 Then Project.Load(2)
         loaded = True
+        Run(Sub() Raise(P().TabControl1, "MouseEnter", EventArgs.Empty))
     End Sub
 
     Private Shared Function P() As MapMorphy.Principal
@@ -79,11 +80,19 @@ Public Class MapTests
         Return P().AxMap1.get_Shapefile(P().AxMap1.get_LayerHandle(0))
     End Function
 
-    ''' <summary>Colour of the painted map at a pixel.</summary>
-    Private Shared Function Colour(map As AxMap, pt As System.Drawing.Point) As System.Drawing.Color
+    ''' <summary>Whether the painted map shows a colour near a pixel (within 2 pixels; tol allows for the blend of thin smoothed lines).</summary>
+    Private Shared Function Shows(map As AxMap, pt As System.Drawing.Point, c As System.Drawing.Color, Optional tol As Integer = 60) As Boolean
         Using bmp As New System.Drawing.Bitmap(map.Width, map.Height)
-            map.DrawToBitmap(bmp, New System.Drawing.Rectangle(0, 0, map.Width, map.Height))
-            Return bmp.GetPixel(pt.X, pt.Y)
+            Using g = System.Drawing.Graphics.FromImage(bmp)
+                Raise(map, "Paint", New PaintEventArgs(g, New System.Drawing.Rectangle(0, 0, map.Width, map.Height)))
+            End Using
+            For x As Integer = pt.X - 2 To pt.X + 2
+                For y As Integer = pt.Y - 2 To pt.Y + 2
+                    Dim k = bmp.GetPixel(x, y)
+                    If Math.Abs(CInt(k.R) - c.R) + Math.Abs(CInt(k.G) - c.G) + Math.Abs(CInt(k.B) - c.B) < tol Then Return True
+                Next
+            Next
+            Return False
         End Using
     End Function
 
@@ -135,6 +144,131 @@ Public Class MapTests
                 ClickAt(P().AxMap2, New System.Drawing.Point(50, 60))
                 Assert.Equal((n(2) - n(0)) / 2, Box(P().AxMap2)(2) - Box(P().AxMap2)(0), 6)
                 Press(P().ToolStripButton22)
+            End Sub)
+    End Sub
+    <Fact>
+    Public Sub A_click_and_a_box_select_points_which_Identifier_shows()
+        Loaded2()
+        Run(Sub()
+                Dim m = P().AxMap1
+                Press(P().ToolStripButton10)
+                Press(P().ToolStripButton23)
+                Dim sf = Refs()
+                Dim s = sf.Shape(2).Point(0)
+                Dim c = Px(m, s.x, s.y)
+                Move(m, c)
+                Assert.True(Shows(m, New System.Drawing.Point(c.X + 7, c.Y), System.Drawing.Color.Red, 300))
+                ClickAt(m, c)
+                Assert.Equal(1, sf.NumSelected)
+                Assert.True(sf.ShapeSelected(2))
+                Assert.EndsWith("(1/5)", m.get_LayerName(m.get_LayerHandle(0)))
+                Assert.True(Shows(m, c, System.Drawing.Color.FromArgb(255, 255, 50)))
+                Press(P().ToolStripButton50)
+                Assert.True(MyProject.Forms.Identifier.Visible)
+                Assert.Equal({CStr(sf.CellValue(0, 2))}, MyProject.Forms.Identifier.ListBox1.Items.Cast(Of Object).Select(Function(o) CStr(o)).ToArray())
+                Dim lo = Refs().Shape(0).Point(0), hi = Refs().Shape(1).Point(0)
+                Dim a = Px(m, Math.Min(lo.x, hi.x), Math.Max(lo.y, hi.y)), b = Px(m, Math.Max(lo.x, hi.x), Math.Min(lo.y, hi.y))
+                Drag(m, New System.Drawing.Point(a.X - 5, a.Y - 5), New System.Drawing.Point(b.X + 5, b.Y + 5))
+                Assert.Equal({0, 1}, Enumerable.Range(0, 5).Where(Function(i) sf.ShapeSelected(i)).ToArray())
+                Assert.EndsWith("(2/5)", m.get_LayerName(m.get_LayerHandle(0)))
+                Assert.Equal(2, MyProject.Forms.Identifier.ListBox1.Items.Count)
+                MyProject.Forms.Identifier.Close()
+                Press(P().ToolStripButton25)
+                Assert.Equal(0, sf.NumSelected)
+                Assert.False(MapMorphy.Module1.selectok)
+            End Sub)
+    End Sub
+
+    ''' <summary>Clicks the points of a measure on the forms map and returns their map coordinates.</summary>
+    Private Shared Function Measure(item As ToolStripItem, ParamArray pts As System.Drawing.Point()) As Double()()
+        Raise(item, "Click", EventArgs.Empty)
+        Assert.True(MyProject.Forms.Mesure.Visible)
+        Dim r As New List(Of Double())
+        For Each pt In pts
+            ClickAt(P().AxMap1, pt)
+            r.Add(At(P().AxMap1, pt))
+        Next
+        Return r.ToArray()
+    End Function
+
+    Private Shared Function Dist(a As Double(), b As Double()) As Double
+        Return Math.Sqrt((a(0) - b(0)) ^ 2 + (a(1) - b(1)) ^ 2)
+    End Function
+
+    <Fact>
+    Public Sub Measured_lengths_and_areas_are_those_of_the_clicked_points()
+        Loaded2()
+        Run(Sub()
+                Dim m = P().AxMap1
+                Press(P().ToolStripButton10)
+                Dim q = Measure(P().UnePolyligneToolStripMenuItem, New System.Drawing.Point(100, 120), New System.Drawing.Point(250, 160), New System.Drawing.Point(300, 400))
+                Dim t = MyProject.Forms.Mesure.RichTextBox1.Text
+                Dim d1 = Dist(q(0), q(1)), d2 = Dist(q(1), q(2))
+                Assert.Contains("Segment 1 : " & CStr(Math.Round(d1, 4)), t)
+                Assert.Contains("Segment 2 : " & CStr(Math.Round(d2, 4)), t)
+                Assert.EndsWith("Longueur totale : " & CStr(Math.Round(d1 + d2, 4)), t.TrimEnd())
+                Assert.Equal(2, MapMorphy.Module1.mesureligne.NumShapes)
+                Move(m, New System.Drawing.Point(400, 400))
+                Assert.True(Shows(m, New System.Drawing.Point(350, 400), System.Drawing.Color.Red, 300))
+                Raise(m, "DoubleClick", EventArgs.Empty)
+                Assert.Equal("", MyProject.Forms.Mesure.RichTextBox1.Text)
+                Assert.Equal(0, MapMorphy.Module1.mesureligne.NumShapes)
+                Project.Click(MyProject.Forms.Mesure.Button3)
+                ClickAt(m, New System.Drawing.Point(100, 120))
+                ClickAt(m, New System.Drawing.Point(250, 160))
+                Assert.Contains("Segment 1 : " & CStr(Math.Round(d1, 4)), MyProject.Forms.Mesure.RichTextBox1.Text)
+                MyProject.Forms.Mesure.Close()
+                Assert.False(MapMorphy.Module1.mesureok)
+
+                q = Measure(P().UnpolygoneToolStripMenuItem1, New System.Drawing.Point(100, 100), New System.Drawing.Point(300, 120), New System.Drawing.Point(320, 300), New System.Drawing.Point(90, 280))
+                Dim area = 0.0, perim = 0.0
+                For i As Integer = 0 To 3
+                    Dim j = (i + 1) Mod 4
+                    area += q(i)(0) * q(j)(1) - q(j)(0) * q(i)(1)
+                    perim += Dist(q(i), q(j))
+                Next
+                t = MyProject.Forms.Mesure.RichTextBox1.Text
+                Assert.Contains("Points : 4", t)
+                Assert.Contains("Périmètre : " & CStr(Math.Round(perim, 4)), t)
+                Assert.Contains("Surface : " & CStr(Math.Round(Math.Abs(area) / 2, 4)), t)
+                Assert.Equal(5, MapMorphy.Module1.mesureligne.Shape(0).numPoints)
+                Raise(P().UnePolyligneToolStripMenuItem, "Click", EventArgs.Empty)
+                Assert.Equal("Polygon", MapMorphy.Module1.typemesure)
+                MyProject.Forms.Mesure.Close()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub A_double_click_makes_a_view_the_main_one()
+        Loaded2()
+        Run(Sub()
+                Raise(P().TabControl2, "DoubleClick", EventArgs.Empty)
+                Assert.Equal("acp", MapMorphy.Module1.princ)
+                Assert.Same(P().SplitContainer1.Panel1, P().TabControl2.Parent)
+                Assert.Same(P().SplitContainer2.Panel1, P().TabControl1.Parent)
+                Assert.True(P().ToolStripButton30.Visible)
+                Raise(P().TabControl1, "DoubleClick", EventArgs.Empty)
+                Assert.Equal("form", MapMorphy.Module1.princ)
+                Assert.Same(P().SplitContainer1.Panel1, P().TabControl1.Parent)
+                Assert.True(P().ToolStripButton20.Enabled)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Quitter_asks_once_processing_is_complete_and_warns_before()
+        Loaded2()
+        TakeMessages()
+        Run(Sub() Raise(P(), "FormClosing", New FormClosingEventArgs(CloseReason.UserClosing, False)))
+        Assert.Contains("Traitements des données incomplet. Le logiciel va quitter.", TakeMessages())
+        Run(Sub()
+                MapMorphy.Module1.quittb = True
+                Raise(P().QuitterToolStripMenuItem, "Click", EventArgs.Empty)
+                Assert.True(MyProject.Forms.Form_Quitter.Visible)
+                Assert.True(P().Visible)
+                Project.Click(MyProject.Forms.Form_Quitter.Button3)
+                Assert.False(MyProject.Forms.Form_Quitter.Visible)
+                Assert.True(P().Visible)
+                MapMorphy.Module1.quittb = False
             End Sub)
     End Sub
 End Class
