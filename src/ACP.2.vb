@@ -1196,6 +1196,24 @@ Partial Public Class ACP
             My.Forms.Contrôle.Legend2.SelectedLayer = Module1.lay
             DirectCast(My.Forms.Contrôle.Legend2, Control).Refresh()
         End If
+        ' Geographic image layer (type 3): the table of Images_EM, each image at its location
+        If Module1.Interfacex = 3 Then
+            Module2.sfploc2 = Module2.sfACP_P.Clone()
+            For image As Integer = 0 To Module2.sfACP_P.NumShapes - 1
+                For location As Integer = 0 To Module2.sfploc.NumShapes - 1
+                    If Module2.sfploc.CellValue(Module2.fieldpointID_loc, location) = Module2.sfACP_P.CellValue(1, image) Then Module2.sfploc2.EditInsertShape(Module2.sfploc.Shape(location), image)
+                Next
+                For field As Integer = 0 To Module2.sfACP_P.NumFields - 1
+                    Module2.sfploc2.EditCellValue(field, image, Module2.sfACP_P.CellValue(field, image))
+                Next
+            Next
+            Module2.sfploc2.SaveAs(Module2.PathPROJET & If(ModuleACP.LN = "FR", "\Localisation", "\Location") & "\images_EG.shp")
+            Module1.selshapefile2 = Module2.sfploc2
+            Module1.selshapefile3 = Module2.sfACP_P
+            My.Forms.Contrôle.Legend3.Map = CType(My.Forms.Principal.AxMap3.GetOcx(), MapWinGIS.Map)
+            Module1.sellayb = My.Forms.Contrôle.Legend3.Layers.Add(Module2.sfploc2, True, 0)
+            My.Forms.Contrôle.Legend3.Map.LayerName(Module1.sellayb) = "images_EG (0/" & Module2.sfploc2.NumShapes.ToString() & ")"
+        End If
 
         ' Labels of the image points
         red = Module1.prop18.R
