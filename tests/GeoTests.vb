@@ -1,0 +1,123 @@
+Imports System.IO
+Imports MapMorphy.My
+Imports MapWinGIS
+
+''' <summary>
+''' A type-3 project: Ajustement, Grilles and ACP, the geographic image layer images_EG, then
+''' Cartographie (Grille_géo): the grid of averaged scores, its classes, colours and statistics.
+''' </summary>
+Public Class GeoTests
+    ''' <summary>Images, external reference, locations (Code_img) and a geographic layer loaded, then Ajustement, Grilles and ACP.</summary>
+    Private Shared Function Acp3() As String
+        Run(Sub()
+                MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
+                MapMorphy.Module1.model = False
+            End Sub)
+        Dim data As String = Project.Start(3)
+        Project.Choose(Function() MyProject.Forms.Chargement.ButtonPOINT, Path.Combine(data, "points.shp"))
+        Run(Sub() MyProject.Forms.Chargement.RadioButton1.Checked = True)
+        Project.Choose(Function() MyProject.Forms.Chargement.ButtonPOINTb, Path.Combine(data, "reference.shp"))
+        Run(Sub() Project.Commit(MyProject.Forms.Chargement.ComboBox1b, "Code_pt"))
+        Project.Choose(Function() MyProject.Forms.Chargement.Button5, Path.Combine(data, "locations.shp"))
+        Run(Sub() Project.Commit(MyProject.Forms.Chargement.ComboBox2, "Code_img"))
+        Project.Choose(Function() MyProject.Forms.Chargement.Button2, Path.Combine(data, "zones.shp"))
+        Replies.Enqueue(DialogResult.Yes)
+        Run(Sub()
+                Click(MyProject.Forms.Chargement.Button3)
+                MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
+            End Sub)
+        'Sans illustration, seule la grille sera déformée : Oui
+        Assert.Single(TakeMessages())
+        Run(Sub()
+                MyProject.Forms.Principal.AjustementToolStripMenuItem1.PerformClick()
+                Click(MyProject.Forms.Ajustement.Button1)
+                Click(MyProject.Forms.Grilles.Button1)
+                MyProject.Forms.Principal.ACPToolStripMenuItem.PerformClick()
+                MyProject.Forms.ACP.CheckBox3.Checked = True
+                MyProject.Forms.ACP.ComboBox6.SelectedIndex = 2
+                Click(MyProject.Forms.ACP.Button1)
+            End Sub)
+        Return Path.Combine(data, "essai")
+    End Function
+
+    ''' <summary>Cartographie → Grille_géo, a grid of the given number of cells built (Button2).</summary>
+    Private Shared Function Grille(mailles As String) As String
+        Dim proj As String = Acp3()
+        Run(Sub()
+                MyProject.Forms.Principal.CartographieToolStripMenuItem.PerformClick()
+                MyProject.Forms.Grille_géo.TextBox2.Text = mailles
+                Click(MyProject.Forms.Grille_géo.Button2)
+            End Sub)
+        Return proj
+    End Function
+
+    Private Shared Function Ouvrir(chemin As String) As Shapefile
+        Dim sf As New Shapefile
+        Assert.True(sf.Open(chemin), chemin)
+        Return sf
+    End Function
+
+    Private Shared Function Champ(sf As Shapefile, nom As String) As Integer
+        Return Enumerable.Range(0, sf.NumFields).Single(Function(f) sf.Field(f).Name = nom)
+    End Function
+
+    <Fact>
+    Public Sub ACP_of_a_type_3_project_places_each_image_at_its_location_in_images_EG()
+        Dim proj As String = Acp3()
+        Assert.Empty(TakeMessages())
+        Dim em As Shapefile = Ouvrir(Path.Combine(proj, "ACP", "Images_EM.shp"))
+        Dim eg As Shapefile = Ouvrir(Path.Combine(proj, "Localisation", "images_EG.shp"))
+        Assert.Equal(6, eg.NumShapes)
+        Assert.Equal(Enumerable.Range(0, em.NumFields).Select(Function(f) em.Field(f).Name), Enumerable.Range(0, eg.NumFields).Select(Function(f) eg.Field(f).Name))
+        Assert.Contains("F5", Enumerable.Range(0, eg.NumFields).Select(Function(f) eg.Field(f).Name))
+        For i As Integer = 0 To 5
+            Dim code As Integer = CInt(eg.CellValue(1, i))
+            Assert.Equal(100 + 10 * (code Mod 3), eg.Shape(i).Point(0).x)
+            Assert.Equal(200 + 10 * (code \ 3), eg.Shape(i).Point(0).y)
+            For f As Integer = 0 To em.NumFields - 1
+                Assert.Equal(em.CellValue(f, i), eg.CellValue(f, i))
+            Next
+        Next
+        Assert.Equal(New HashSet(Of Integer)({1, 2, 3, 4, 5, 6}), New HashSet(Of Integer)(Enumerable.Range(0, 6).Select(Function(i) CInt(eg.CellValue(1, i)))))
+        em.Close()
+        eg.Close()
+        Assert.Equal("images_EG (0/6)", Run(Function() MyProject.Forms.Principal.AxMap3.get_LayerName(MapMorphy.Module1.sellayb)))
+        Assert.Equal(6, Run(Function() MapMorphy.Module1.selshapefile2.NumShapes))
+    End Sub
+
+    <Fact>
+    Public Sub Grille_géo_averages_the_scores_of_the_images_in_each_cell()
+        Dim proj As String = Grille("5")
+        Assert.Empty(TakeMessages())
+        Dim eg As Shapefile = Ouvrir(Path.Combine(proj, "Localisation", "images_EG.shp"))
+        Dim g As Shapefile = Ouvrir(Path.Combine(proj, "Grilles", "Grillegeo_G.shp"))
+        Assert.Equal({"ID", "Fact1", "Fact2", "Fact3", "Fact4", "Fact5", "Fact6"}, Enumerable.Range(0, g.NumFields).Select(Function(f) g.Field(f).Name).ToArray())
+        'Étendue des localisations (100–120, 200–220) élargie de 10 : mailles de 40 / 5 = 8, 40 / 8 + 0,5 arrondi à 6 par côté
+        Assert.Equal(36, g.NumShapes)
+        Dim sources As String() = {"F1", "F2", "F3", "F4", "F5", "ID_image"}
+        Dim attendu As New List(Of Double())
+        For c As Integer = 0 To g.NumShapes - 1
+            Dim e As Extents = g.Shape(c).Extents
+            Assert.Equal(8, e.xMax - e.xMin, 6)
+            Dim dedans = Enumerable.Range(0, eg.NumShapes).Where(Function(i) eg.Shape(i).Point(0).x > e.xMin AndAlso eg.Shape(i).Point(0).x < e.xMax AndAlso eg.Shape(i).Point(0).y > e.yMin AndAlso eg.Shape(i).Point(0).y < e.yMax).ToList()
+            Assert.Equal(CDbl(c), CDbl(g.CellValue(0, c)))
+            For f As Integer = 1 To 6
+                Dim k As Integer = Champ(eg, sources(f - 1))
+                Assert.Equal(If(dedans.Count = 0, 0, dedans.Average(Function(i) CDbl(eg.CellValue(k, i)))), CDbl(g.CellValue(f, c)), 9)
+            Next
+            If dedans.Count > 0 Then attendu.Add(Enumerable.Range(1, 6).Select(Function(f) CDbl(g.CellValue(f, c))).ToArray())
+        Next
+        Assert.Equal(6, attendu.Count)
+        'Grillegeo2 : les seules mailles renseignées, renumérotées
+        Dim g2 As Shapefile = Ouvrir(Path.Combine(proj, "Grilles", "Grillegeo2_G.shp"))
+        Assert.Equal(6, g2.NumShapes)
+        For c As Integer = 0 To 5
+            Assert.Equal(CDbl(c), CDbl(g2.CellValue(0, c)))
+            Assert.Equal(attendu(c), Enumerable.Range(1, 6).Select(Function(f) CDbl(g2.CellValue(f, c))).ToArray())
+        Next
+        eg.Close()
+        g.Close()
+        g2.Close()
+        Assert.True(Run(Function() MyProject.Forms.Grille_géo.GroupBox2.Enabled AndAlso CStr(MyProject.Forms.Grille_géo.ComboBox2.SelectedItem) = "Fact1"))
+    End Sub
+End Class
