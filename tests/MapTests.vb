@@ -8,12 +8,9 @@ Imports AxMapWinGIS
 ''' identify, table, measures, view layout and Quitter.
 ''' </summary>
 Public Class MapTests
-    Private Shared loaded As Boolean
-
-    ''' <summary>A type-2 project loaded once for these tests; each test leaves the main map as it found it.</summary>
+    ''' <summary>The loaded type-2 project (one is loaded when none is); the pointer is put on the forms view.</summary>
     Private Shared Sub Loaded2()
-        If Not loaded OrElse Run(Function() MyProject.Forms.Principal.AxMap1.NumLayers) = 0 Then Project.Load(2)
-        loaded = True
+        If Run(Function() MapMorphy.Module1.Interfacex <> 2 OrElse MyProject.Forms.Principal.AxMap1.NumLayers = 0) Then Project.Load(2)
         Run(Sub() Raise(P().TabControl1, "MouseEnter", EventArgs.Empty))
     End Sub
 
