@@ -12,8 +12,24 @@ Public Module Project
         GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cb, {EventArgs.Empty})
     End Sub
 
-    ''' <summary>Closes the windows of the previous project, as a relaunch of the program does.</summary>
+    Private initial As Dictionary(Of FieldInfo, Object)
+
+    ''' <summary>The modules' fields as the program starts: values, and a new object where one is made.</summary>
+    Private Sub Remember()
+        initial = New Dictionary(Of FieldInfo, Object)
+        For Each t As Type In GetType(MapMorphy.Démarrage).Assembly.GetTypes()
+            If t.GetCustomAttributes(GetType(Microsoft.VisualBasic.CompilerServices.StandardModuleAttribute), False).Length = 0 Then Continue For
+            For Each f As FieldInfo In t.GetFields(BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Static)
+                If f.IsLiteral OrElse f.IsInitOnly Then Continue For
+                Dim v As Object = f.GetValue(Nothing)
+                initial(f) = If(v Is Nothing OrElse f.FieldType.IsValueType OrElse TypeOf v Is String, v, If(TypeOf v Is Array, CType(v, Array).Clone(), v.GetType()))
+            Next
+        Next
+    End Sub
+
+    ''' <summary>Closes the windows of the previous project and gives the modules back their first state, as a relaunch of the program does.</summary>
     Public Sub Reset()
+        If initial Is Nothing Then Remember()
         MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
         For Each p As PropertyInfo In GetType(MyProject.MyForms).GetProperties()
             If p.Name <> "Démarrage" AndAlso GetType(Form).IsAssignableFrom(p.PropertyType) Then
@@ -21,11 +37,16 @@ Public Module Project
                 If f IsNot Nothing AndAlso f.GetValue(MyProject.Forms) IsNot Nothing Then p.SetValue(MyProject.Forms, Nothing)
             End If
         Next
+        For Each kv As KeyValuePair(Of FieldInfo, Object) In initial
+            If TypeOf kv.Value IsNot Type Then kv.Key.SetValue(Nothing, If(TypeOf kv.Value Is Array, CType(kv.Value, Array).Clone(), kv.Value))
+        Next
     End Sub
 
     ''' <summary>Démarrage → Chargement; returns the data set's folder.</summary>
     Public Function Start(type As Integer, Optional ln As String = "FR") As String
         Dim data As String = MapMorphy.Tests.Data.Write()
+        TakeMessages()
+        Replies.Clear()
         Run(Sub()
                 Reset()
                 Dim d = MyProject.Forms.Démarrage

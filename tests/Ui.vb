@@ -80,12 +80,18 @@ Public Module Ui
 
     ''' <summary>Runs a step on the program's thread and returns its result.</summary>
     Public Function Run(Of T)(f As Func(Of T)) As T
-        Return DirectCast(StartForm().Invoke(f), T)
+        Dim m As Form = StartForm()
+        Dim r As IAsyncResult = m.BeginInvoke(f)
+        If Not r.AsyncWaitHandle.WaitOne(TimeSpan.FromMinutes(3)) Then Throw New TimeoutException("The program did not answer within 3 minutes.")
+        Return DirectCast(m.EndInvoke(r), T)
     End Function
 
     ''' <summary>Runs a step on the program's thread.</summary>
     Public Sub Run(a As Action)
-        StartForm().Invoke(a)
+        Run(Function()
+                a()
+                Return True
+            End Function)
     End Sub
 
     ''' <summary>The message boxes shown since the last call.</summary>
