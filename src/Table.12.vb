@@ -8,7 +8,7 @@ Partial Public Class Table
     ''' selected rows, locks the target table's menus and opens Calculatrice. Run again, it builds
     ''' fresh DataTables, so no column or row is added twice.
     ''' </summary>
-    Private Sub ToolStripButton4_Click(sender As Object, e As EventArgs) Handles ToolStripButton4.Click
+    Private Sub ToolStripButton4_Click(sender As Object, e As EventArgs) Handles ToolStripButton4.Click, CalculerToolStripMenuItem.Click
 
 
         table_vuesel = False

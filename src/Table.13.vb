@@ -279,7 +279,7 @@ Partial Public Class Table
     ''' <summary>
     ''' Same steps as ToolStripButton9_Click, except that it opens the Géométrie dialog.
     ''' </summary>
-    Private Sub ToolStripButton10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton10.Click
+    Private Sub ToolStripButton10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripButton10.Click, GéométrieToolStripMenuItem.Click
 
 
         table_vuesel = False

@@ -1,0 +1,120 @@
+Imports System.IO
+Imports System.Reflection
+Imports MapMorphy.My
+
+Public Class TableTests
+    Implements IDisposable
+
+    ''' <summary>Closes the tables, as a user does before the next project.</summary>
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Run(Sub()
+                For Each f In Application.OpenForms.OfType(Of MapMorphy.Table)().ToArray()
+                    f.Close()
+                Next
+            End Sub)
+    End Sub
+
+    ''' <summary>Makes the layer named so active in Contrôle's legend (tab Formes) by a click on its row.</summary>
+    Private Shared Sub Activate(name As String)
+        Dim c = MyProject.Forms.Contrôle
+        c.TabControl1.SelectedIndex = 0
+        Dim m = MyProject.Forms.Principal.AxMap1
+        For i = 0 To m.NumLayers - 1
+            Dim h = m.LayerHandle(i)
+            If m.LayerName(h).StartsWith(name) Then
+                Dim e As New MouseEventArgs(MouseButtons.Left, 1, 60, (m.NumLayers - 1 - i) * 20 + 5, 0)
+                GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c.Legend1, {e})
+                GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c.Legend1, {e})
+            End If
+        Next
+    End Sub
+
+    Private Shared Sub Press(item As ToolStripItem)
+        GetType(ToolStripItem).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(item, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Loads a type-2 project and opens the reference points' table with Principal's table button.</summary>
+    Private Shared Function Open() As MapMorphy.Table
+        Project.Load(2)
+        TakeMessages()
+        Return Run(Function()
+                       Activate("Points_de_référence")
+                       Press(MyProject.Forms.Principal.ToolStripButton53)
+                       Return Application.OpenForms.OfType(Of MapMorphy.Table)().Last()
+                   End Function)
+    End Function
+
+    Private Shared Function Cells(t As MapMorphy.Table, col As String) As String
+        Return String.Join(",", t.DataGridView1.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(col).Value)))
+    End Function
+
+    Private Shared Function Reopen(file As String) As MapWinGIS.Shapefile
+        Dim sf As New MapWinGIS.Shapefile
+        sf.Open(file)
+        Return sf
+    End Function
+
+    Private Shared Function Value(sf As MapWinGIS.Shapefile, field As String, shape As Integer) As Object
+        For f = 0 To sf.NumFields - 1
+            If sf.Field(f).Name = field Then Return sf.CellValue(f, shape)
+        Next
+        Return Nothing
+    End Function
+
+    <Fact>
+    Public Sub The_table_shows_the_layer_values_and_an_edit_saved_is_in_the_dbf()
+        Dim t = Open()
+        Assert.Equal("1,2,3,4,5", Run(Function() Cells(t, "Code_pt")))
+        Dim file As String = Run(Function()
+                                     Press(t.ToolStripButton5)
+                                     t.DataGridView1.Rows(2).Cells("Code_pt").Value = 33
+                                     Press(t.ToolStripButton5)
+                                     Return MapMorphy.Module1.activshapefile.Filename
+                                 End Function)
+        Dim sf = Reopen(file)
+        Assert.Equal(33, CInt(Value(sf, "Code_pt", 2)))
+        Assert.False(Run(Function() t.ToolStripButton5.Checked))
+    End Sub
+
+    <Fact>
+    Public Sub Cancel_edit_leaves_the_dbf_as_it_was()
+        Dim t = Open()
+        Dim file As String = Run(Function()
+                                     Press(t.ToolStripButton5)
+                                     t.DataGridView1.Rows(1).Cells("Code_pt").Value = 44
+                                     Press(t.ToolStripButton7)
+                                     Return MapMorphy.Module1.activshapefile.Filename
+                                 End Function)
+        Dim sf = Reopen(file)
+        Assert.Equal(2, CInt(Value(sf, "Code_pt", 1)))
+        Assert.Equal("1,2,3,4,5", Run(Function() Cells(t, "Code_pt")))
+        Assert.True(Run(Function() t.ToolStripButton5.Enabled AndAlso Not t.ToolStripButton5.Checked))
+    End Sub
+
+    <Fact>
+    Public Sub Selection_by_expression_selects_the_matching_rows_and_shapes()
+        Dim t = Open()
+        Dim r = Run(Function()
+                        Press(t.Expression_selToolStripMenuItem)
+                        Dim q = MyProject.Forms.RequêteSQL
+                        q.requête.Text = "[Code_pt] >= 4"
+                        Project.Click(q.Button16)
+                        Dim sf = MapMorphy.Module1.activshapefile
+                        Dim shapes = String.Join(",", Enumerable.Range(0, sf.NumShapes).Where(Function(i) sf.ShapeSelected(i)))
+                        Dim rows = String.Join(",", t.DataGridView1.SelectedRows.Cast(Of DataGridViewRow).Select(Function(x) CStr(x.Cells("Code_pt").Value)).OrderBy(Function(x) x))
+                        Return shapes & "|" & rows
+                    End Function)
+        Assert.Equal("3,4|4,5", r)
+    End Sub
+
+    <Fact>
+    Public Sub A_wrong_expression_gets_its_message()
+        Dim t = Open()
+        Run(Sub()
+                Press(t.Expression_selToolStripMenuItem)
+                MyProject.Forms.RequêteSQL.requête.Text = "[Code_pt] >>= "
+                Project.Click(MyProject.Forms.RequêteSQL.Button16)
+            End Sub)
+        Assert.Contains("Requête non valide ou sans résultat", TakeMessages())
+    End Sub
+End Class
