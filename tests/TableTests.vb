@@ -117,4 +117,140 @@ Public Class TableTests
             End Sub)
         Assert.Contains("Requête non valide ou sans résultat", TakeMessages())
     End Sub
+
+    Private Shared Function Columns(t As MapMorphy.Table) As String
+        Return String.Join(",", t.DataGridView1.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.Name))
+    End Function
+
+    Private Shared Function Fields(file As String) As String
+        Dim sf = Reopen(file)
+        Return String.Join(",", Enumerable.Range(0, sf.NumFields).Select(Function(f) sf.Field(f).Name & ":" & CInt(sf.Field(f).Type)))
+    End Function
+
+    <Fact>
+    Public Sub A_field_is_added_but_not_with_an_empty_or_existing_name()
+        Dim t = Open()
+        Dim file As String = Run(Function()
+                                     Press(t.AjouterUnChampToolStripMenuItem)
+                                     Dim d = MyProject.Forms.Ajouter_un_champ
+                                     Project.Click(d.Button1)
+                                     d.TextBox1.Text = "code_PT"
+                                     Project.Click(d.Button1)
+                                     d.TextBox1.Text = "Surf"
+                                     d.ComboBox1.SelectedIndex = 2
+                                     Project.Click(d.Button1)
+                                     Return MapMorphy.Module1.activshapefile.Filename
+                                 End Function)
+        Assert.Equal({"Saisissez le nom du champ", "Le champ code_PT existe déjà"}, TakeMessages())
+        Assert.Equal("ID,Code_pt,Surf", Run(Function() Columns(t)))
+        Assert.Equal("ID:1,Code_pt:1,Surf:2", Fields(file))
+    End Sub
+
+    <Fact>
+    Public Sub A_field_is_deleted_but_not_with_none_ticked()
+        Dim t = Open()
+        Dim file As String = Run(Function()
+                                     Press(t.SupprimerUnChampToolStripMenuItem)
+                                     Dim d = MyProject.Forms.Supprimer_un_champ
+                                     Project.Click(d.Button1)
+                                     d.CheckedListBox1.SetItemChecked(1, True)
+                                     Project.Click(d.Button1)
+                                     Return MapMorphy.Module1.activshapefile.Filename
+                                 End Function)
+        Assert.Equal({"Cochez le ou les champs à supprimer"}, TakeMessages())
+        Assert.Equal("ID", Run(Function() Columns(t)))
+        Assert.Equal("ID:1", Fields(file))
+    End Sub
+
+    <Fact>
+    Public Sub A_field_is_renamed_but_not_to_an_empty_or_existing_name()
+        Dim t = Open()
+        Dim file As String = Run(Function()
+                                     Press(t.RenommerUnChampToolStripMenuItem)
+                                     Dim d = MyProject.Forms.Modifiernomchamp
+                                     d.ComboBox1.SelectedIndex = 1
+                                     Project.Click(d.Button1)
+                                     d.TextBox1.Text = "id"
+                                     Project.Click(d.Button1)
+                                     d.TextBox1.Text = "Repere"
+                                     Project.Click(d.Button1)
+                                     Return MapMorphy.Module1.activshapefile.Filename
+                                 End Function)
+        Assert.Equal({"Saisissez le nouveau nom du champ", "Le champ id existe déjà"}, TakeMessages())
+        Assert.Equal("1,2,3,4,5", Run(Function() Cells(t, "Repere")))
+        Assert.Equal("ID:1,Repere:1", Fields(file))
+        Assert.Equal(4, CInt(Value(Reopen(file), "Repere", 3)))
+    End Sub
+
+    <Fact>
+    Public Sub A_field_type_is_changed_with_its_values_but_not_to_the_same_type()
+        Dim t = Open()
+        Dim file As String = Run(Function()
+                                     Press(t.ModifierLeTypeDunChampToolStripMenuItem)
+                                     Dim d = MyProject.Forms.modifertypechamp
+                                     d.ComboBox1.SelectedIndex = 1
+                                     d.ComboBox2.SelectedIndex = 1
+                                     Project.Click(d.Button1)
+                                     d.ComboBox2.SelectedIndex = 0
+                                     Project.Click(d.Button1)
+                                     Return MapMorphy.Module1.activshapefile.Filename
+                                 End Function)
+        Assert.Equal({"Le champ est déjà de ce type"}, TakeMessages())
+        Assert.Equal("ID:1,Code_pt:0", Fields(file))
+        Assert.Equal("3", Value(Reopen(file), "Code_pt", 2))
+        Assert.Equal(GetType(String), Run(Function() t.DataGridView1.Columns("Code_pt").ValueType))
+    End Sub
+
+    <Fact>
+    Public Sub A_function_fills_a_field_but_wants_numeric_arguments()
+        Dim t = Open()
+        Dim file As String = Run(Function()
+                                     Press(t.FonctionToolStripMenuItem)
+                                     Dim d = MyProject.Forms.Fonctions
+                                     d.ListBox1.SelectedIndex = 3
+                                     d.ComboBox1.SelectedIndex = 1
+                                     d.ComboBox2.SelectedIndex = 1
+                                     d.TextBox1.Text = "deux"
+                                     Project.Click(d.Button2)
+                                     d.TextBox1.Text = "2"
+                                     Project.Click(d.Button2)
+                                     Return MapMorphy.Module1.activshapefile.Filename
+                                 End Function)
+        Assert.Equal({"L'argument 1 doit être numérique"}, TakeMessages())
+        Assert.Equal("1,4,9,16,25", Run(Function() Cells(t, "Code_pt")))
+        Assert.Equal(25, CInt(Value(Reopen(file), "Code_pt", 4)))
+    End Sub
+
+    <Fact>
+    Public Sub Geometry_writes_the_centroid_into_a_field_but_wants_a_field()
+        Dim t = Open()
+        Dim file As String = Run(Function()
+                                     Press(t.AjouterUnChampToolStripMenuItem)
+                                     MyProject.Forms.Ajouter_un_champ.TextBox1.Text = "Yc"
+                                     MyProject.Forms.Ajouter_un_champ.ComboBox1.SelectedIndex = 2
+                                     Project.Click(MyProject.Forms.Ajouter_un_champ.Button1)
+                                     Press(t.GéométrieToolStripMenuItem)
+                                     Dim d = MyProject.Forms.Géométrie
+                                     d.ComboBox1.SelectedIndex = 1
+                                     Project.Click(d.Button1)
+                                     d.ComboBox2.SelectedIndex = 2
+                                     Project.Click(d.Button1)
+                                     Return MapMorphy.Module1.activshapefile.Filename
+                                 End Function)
+        Assert.Equal({"Choisissez la mesure et le champ où l'écrire"}, TakeMessages())
+        Dim sf = Reopen(file)
+        Dim ys = Enumerable.Range(0, 5).Select(Function(i) sf.Shape(i).Point(0).y).ToArray()
+        Assert.Equal(ys, Enumerable.Range(0, 5).Select(Function(i) CDbl(Value(sf, "Yc", i))).ToArray(), New Tolerance())
+        Assert.Equal(ys(4), Run(Function() CDbl(t.DataGridView1.Rows(4).Cells("Yc").Value)), 6)
+    End Sub
+
+    Private Class Tolerance
+        Implements IEqualityComparer(Of Double)
+        Public Overloads Function Equals(x As Double, y As Double) As Boolean Implements IEqualityComparer(Of Double).Equals
+            Return Math.Abs(x - y) < 0.000001
+        End Function
+        Public Overloads Function GetHashCode(obj As Double) As Integer Implements IEqualityComparer(Of Double).GetHashCode
+            Return 0
+        End Function
+    End Class
 End Class
