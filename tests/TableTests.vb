@@ -244,6 +244,183 @@ Public Class TableTests
         Assert.Equal(ys(4), Run(Function() CDbl(t.DataGridView1.Rows(4).Cells("Yc").Value)), 6)
     End Sub
 
+    ''' <summary>Types a file name into the next file dialog the program opens (one it makes itself); Enter is pressed by Ui.</summary>
+    Private Shared Sub NameNextFile(file As String)
+        Dim w As New Threading.Thread(Sub()
+                                          For n = 1 To 100
+                                              Threading.Thread.Sleep(50)
+                                              Dim f As Form = Nothing
+                                              Try
+                                                  f = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(x) x.Visible AndAlso x.GetType().Name = "DialogForm")
+                                              Catch
+                                              End Try
+                                              If f Is Nothing Then Continue For
+                                              Dim d As Object = f.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f)
+                                              Dim cb = CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d), ComboBox)
+                                              f.Invoke(Sub() cb.Text = file)
+                                              Return
+                                          Next
+                                      End Sub)
+        w.IsBackground = True
+        w.Start()
+    End Sub
+
+    Private Shared Sub Query(t As MapMorphy.Table, expression As String)
+        Press(t.Expression_selToolStripMenuItem)
+        MyProject.Forms.RequêteSQL.requête.Text = expression
+        Project.Click(MyProject.Forms.RequêteSQL.Button16)
+    End Sub
+
+    Private Shared Function Selected(t As MapMorphy.Table) As String
+        Return String.Join(",", t.DataGridView1.SelectedRows.Cast(Of DataGridViewRow).Select(Function(x) CStr(x.Cells("Code_pt").Value)).OrderBy(Function(x) x))
+    End Function
+
+    Private Shared Function Chosen() As String
+        Dim sf = MapMorphy.Module1.activshapefile
+        Return String.Join(",", Enumerable.Range(0, sf.NumShapes).Where(Function(i) sf.ShapeSelected(i)))
+    End Function
+
+    <Fact>
+    Public Sub The_calculator_computes_a_field_and_refuses_a_wrong_expression()
+        Dim t = Open()
+        Dim file As String = Run(Function()
+                                     Press(t.CalculerToolStripMenuItem)
+                                     Dim d = MyProject.Forms.Calculatrice
+                                     d.Calcul.Text = "[Code_pt] * 10 + [ID]"
+                                     Project.Click(d.Button8)
+                                     d.ComboBox1.SelectedIndex = 0
+                                     d.Calcul.Text = "[Code_pt] * * 10"
+                                     Project.Click(d.Button8)
+                                     d.Calcul.Text = "[Code_pt] * 10 + [ID]"
+                                     Project.Click(d.Button8)
+                                     Return MapMorphy.Module1.activshapefile.Filename
+                                 End Function)
+        Assert.Equal({"Choisissez un champ de destination pour le calcul", "Calcul invalide"}, TakeMessages())
+        Assert.Equal("10,21,32,43,54", Run(Function() Cells(t, "Code_pt")))
+        Assert.Equal(54, CInt(Value(Reopen(file), "Code_pt", 4)))
+    End Sub
+
+    <Fact>
+    Public Sub Fields_are_reordered_but_ID_stays_first()
+        Dim t = Open()
+        Dim file As String = Run(Function()
+                                     Press(t.AjouterUnChampToolStripMenuItem)
+                                     MyProject.Forms.Ajouter_un_champ.TextBox1.Text = "Nom"
+                                     Project.Click(MyProject.Forms.Ajouter_un_champ.Button1)
+                                     Press(t.RéorganiserLesChampsToolStripMenuItem)
+                                     Dim d = MyProject.Forms.Réorganiserchamps
+                                     d.ListBox1.SelectedIndex = 0
+                                     Project.Click(d.Button4)
+                                     d.ListBox1.SelectedIndex = 2
+                                     Project.Click(d.Button3)
+                                     Return MapMorphy.Module1.activshapefile.Filename
+                                 End Function)
+        Assert.Equal({"Le champ ID ne peut être déplacé."}, TakeMessages())
+        Assert.Equal("ID,Nom,Code_pt", Run(Function() Columns(t)))
+        Assert.Equal("ID:1,Nom:0,Code_pt:1", Fields(file))
+        Assert.Equal(5, CInt(Value(Reopen(file), "Code_pt", 4)))
+    End Sub
+
+    <Fact>
+    Public Sub A_tab_separated_file_is_joined_on_a_key_into_a_new_shapefile()
+        Dim t = Open()
+        Dim dir As String = Path.GetDirectoryName(Run(Function() MapMorphy.Module1.activshapefile.Filename).Replace("\", "/"))
+        Dim txt As String = Path.Combine(dir, "noms.txt"), output As String = Path.Combine(dir, "joint.shp")
+        File.WriteAllText(txt, "Code" & vbTab & "Nom" & vbLf & "2" & vbTab & "deux" & vbLf & "4" & vbTab & "quatre" & vbLf)
+        Run(Sub()
+                Press(t.JoindreToolStripMenuItem)
+                Dim d = MyProject.Forms.Jointure_attrib
+                d.OpenFileDialog1.FileName = txt
+                Project.Click(d.Button1)
+                d.ComboBox1.SelectedIndex = 1
+                d.ComboBox2.SelectedIndex = 0
+                d.SaveFileDialog1.FileName = output
+                Project.Click(d.Button3)
+            End Sub)
+        Dim sf = Reopen(output)
+        Assert.Equal(5, sf.NumShapes)
+        Assert.Equal("ID:1,Code_pt:1,Code:0,Nom:0", Fields(output))
+        Assert.Equal("deux", Value(sf, "Nom", 1))
+        Assert.Equal("quatre", Value(sf, "Nom", 3))
+        Assert.True(String.IsNullOrEmpty(CStr(Value(sf, "Nom", 0))))
+    End Sub
+
+    <Fact>
+    Public Sub The_layer_and_then_its_selection_are_exported()
+        Dim t = Open()
+        Dim dir As String = Path.GetDirectoryName(Run(Function() MapMorphy.Module1.activshapefile.Filename).Replace("\", "/"))
+        Dim all As String = Path.Combine(dir, "tout.shp"), part As String = Path.Combine(dir, "partie.shp")
+        Run(Sub()
+                NameNextFile(all)
+                Press(t.ExporterToolStripMenuItem)
+                Query(t, "[Code_pt] >= 4")
+                NameNextFile(part)
+                Press(t.ExporterToolStripMenuItem)
+            End Sub)
+        Assert.Equal({1, 2, 3, 4, 5}, Enumerable.Range(0, 5).Select(Function(i) CInt(Value(Reopen(all), "Code_pt", i))))
+        Dim sf = Reopen(part)
+        Assert.Equal(2, sf.NumShapes)
+        Assert.Equal({4, 5}, Enumerable.Range(0, 2).Select(Function(i) CInt(Value(sf, "Code_pt", i))))
+        Assert.Equal(Reopen(all).Shape(4).Point(0).y, sf.Shape(1).Point(0).y)
+    End Sub
+
+    <Fact>
+    Public Sub The_menu_sorts_the_reference_field_descending_then_ascending()
+        Dim t = Open()
+        Dim r = Run(Function()
+                        t.ToolStripComboBox1.SelectedIndex = 1
+                        Press(t.TriDescendantDuChampToolStripMenuItem)
+                        Dim down = Cells(t, "Code_pt")
+                        Press(t.TriAscendantDuChampToolStripMenuItem)
+                        Return down & "|" & Cells(t, "Code_pt")
+                    End Function)
+        Assert.Equal("5,4,3,2,1|1,2,3,4,5", r)
+    End Sub
+
+    <Fact>
+    Public Sub A_row_header_click_selects_the_shape_and_a_map_click_selects_the_row()
+        Dim t = Open()
+        Dim r = Run(Function()
+                        Dim g = t.DataGridView1
+                        Dim c = g.GetCellDisplayRectangle(-1, 1, False)
+                        Dim e As New MouseEventArgs(MouseButtons.Left, 1, c.X + c.Width \ 2, c.Y + c.Height \ 2, 0)
+                        GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {e})
+                        GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {e})
+                        Dim fromGrid = Chosen() & " " & MyProject.Forms.Principal.AxMap1.get_LayerName(MyProject.Forms.Principal.AxMap1.get_LayerHandle(0))
+                        Dim p = MyProject.Forms.Principal
+                        Press(p.ToolStripButton10)
+                        Press(p.ToolStripButton23)
+                        Dim s = MapMorphy.Module1.activshapefile.Shape(3).Point(0)
+                        Dim a, b As Double
+                        p.AxMap1.ProjToPixel(s.x, s.y, a, b)
+                        Dim m As New MouseEventArgs(MouseButtons.Left, 1, CInt(a), CInt(b), 0)
+                        p.AxMap1.GetType().GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {GetType(MouseEventArgs)}, Nothing).Invoke(p.AxMap1, {m})
+                        p.AxMap1.GetType().GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {GetType(MouseEventArgs)}, Nothing).Invoke(p.AxMap1, {m})
+                        Return fromGrid & "|" & Chosen() & " " & Selected(t)
+                    End Function)
+        Assert.Equal("1 Points_de_référence (1/5)|3 4", r)
+    End Sub
+
+    <Fact>
+    Public Sub Zoom_to_the_selection_and_limit_the_grid_to_it()
+        Dim t = Open()
+        Dim r = Run(Function()
+                        Press(t.ToolStripButton1)
+                        Query(t, "[Code_pt] <= 2")
+                        Dim m = MyProject.Forms.Principal.AxMap1
+                        Press(t.ToolStripButton1)
+                        Dim ex As MapWinGIS.Extents = m.Extents
+                        Dim sf = MapMorphy.Module1.activshapefile
+                        Dim inside = Enumerable.Range(0, 5).Select(Function(i) sf.Shape(i).Point(0)).Select(Function(q) q.y >= ex.yMin AndAlso q.y <= ex.yMax)
+                        Press(t.ToolStripButton2)
+                        Dim limited = Cells(t, "Code_pt")
+                        Press(t.ToolStripButton3)
+                        Return String.Join(",", inside) & "|" & limited & "|" & Cells(t, "Code_pt") & " " & Selected(t)
+                    End Function)
+        Assert.Equal({"La sélection est vide dans la couche active !"}, TakeMessages())
+        Assert.Equal("True,True,False,False,False|1,2|1,2,3,4,5 1,2", r)
+    End Sub
+
     Private Class Tolerance
         Implements IEqualityComparer(Of Double)
         Public Overloads Function Equals(x As Double, y As Double) As Boolean Implements IEqualityComparer(Of Double).Equals
