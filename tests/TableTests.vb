@@ -421,6 +421,40 @@ Public Class TableTests
         Assert.Equal("True,True,False,False,False|1,2|1,2,3,4,5 1,2", r)
     End Sub
 
+    <Fact>
+    Public Sub Contrôle_s_layer_menu_opens_the_table_and_closing_it_gives_the_openers_back()
+        Project.Load(2)
+        Dim r = Run(Function()
+                        Activate("Points_de_référence")
+                        Dim c = MyProject.Forms.Contrôle, p = MyProject.Forms.Principal
+                        Press(c.menu_table)
+                        Dim t = Application.OpenForms.OfType(Of MapMorphy.Table)().Single()
+                        Dim opened = t.Text & " " & t.DataGridView1.RowCount & " " & c.menu_table.Enabled & " " & p.ToolStripButton53.Enabled
+                        t.Close()
+                        Return opened & "|" & c.menu_table.Enabled & " " & p.ToolStripButton53.Enabled
+                    End Function)
+        Assert.Equal("Points_de_référence 5 False False|True True", r)
+    End Sub
+
+    <Fact>
+    Public Sub A_wrong_value_typed_in_edit_mode_gets_its_message_and_blocks_the_save_until_mended()
+        Dim t = Open()
+        Dim r = Run(Function()
+                        Press(t.ToolStripButton5)
+                        Dim g = t.DataGridView1
+                        g.CurrentCell = g.Rows(0).Cells("Code_pt")
+                        g.BeginEdit(True)
+                        g.EditingControl.Text = "abc"
+                        g.EndEdit()
+                        Dim blocked = t.ToolStripButton5.Enabled & " " & t.ToolStripButton7.Enabled
+                        g.EditingControl.Text = "7"
+                        g.EndEdit()
+                        Return blocked & "|" & t.ToolStripButton5.Enabled & " " & CStr(g.Rows(0).Cells("Code_pt").Value)
+                    End Function)
+        Assert.Equal({"erreur de saisie"}, TakeMessages())
+        Assert.Equal("False False|True 7", r)
+    End Sub
+
     Private Class Tolerance
         Implements IEqualityComparer(Of Double)
         Public Overloads Function Equals(x As Double, y As Double) As Boolean Implements IEqualityComparer(Of Double).Equals
