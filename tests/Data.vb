@@ -78,6 +78,14 @@ Public Module Data
         Dim zones As Shapefile = Layer(ShpfileType.SHP_POLYGON, "Zone")
         Add(zones, ShpfileType.SHP_POLYGON, {95, 195, 95, 225, 125, 225, 125, 195, 95, 195}, 1)
         zones.SaveAs(Path.Combine(dir, "zones.shp"))
+        Dim tracks As Shapefile = Layer(ShpfileType.SHP_POLYLINE, "Code")
+        Dim parcels As Shapefile = Layer(ShpfileType.SHP_POLYGON, "Surf")
+        For k As Integer = 1 To 4
+            Add(tracks, ShpfileType.SHP_POLYLINE, {0, 3 * k, 10, 3 * k + 1}, k)
+            Add(parcels, ShpfileType.SHP_POLYGON, {3 * k, 0, 3 * k, 2, 3 * k + 2, 2, 3 * k + 2, 0, 3 * k, 0}, 10 * k)
+        Next
+        tracks.SaveAs(Path.Combine(dir, "tracks.shp"))
+        parcels.SaveAs(Path.Combine(dir, "parcels.shp"))
         Return dir
     End Function
 End Module
