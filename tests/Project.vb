@@ -14,6 +14,7 @@ Public Module Project
 
     ''' <summary>Closes the windows of the previous project, as a relaunch of the program does.</summary>
     Public Sub Reset()
+        MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
         For Each p As PropertyInfo In GetType(MyProject.MyForms).GetProperties()
             If p.Name <> "Démarrage" AndAlso GetType(Form).IsAssignableFrom(p.PropertyType) Then
                 Dim f As FieldInfo = GetType(MyProject.MyForms).GetField("m_" & p.Name, BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance)
