@@ -375,12 +375,12 @@ Partial Public Class Grille_géo
                         Label10.Text = "Valeur maximum dépassée"
                     End If
                     '-Concaténation de tous les éléments sous format texte-----
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
                     ' Only the last class uses '<=', so a shape equal to max is caught there when
                     ' no break was clamped. The outer edges come from min and max, which were read
                     ' from the data itself.
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '---------------Insériion des valeurs dans le Shapefile
                     shpgrillegeo2.Categories.Add(b1)
                     ' Add creates the category with b1 as its name, and Expression still has to be
@@ -445,10 +445,10 @@ Partial Public Class Grille_géo
                         Label10.Text = "Valeur maximum dépassée"
                     End If
                     '-----------------Concaténation de tous les éléments sous format texte-----------------------
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString
-                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString("R")
+                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '--------------------Insério des valeurs dans le Shapefile---------------
                     shpgrillegeo2.Categories.Add(b1)
                     shpgrillegeo2.Categories.Item(0).Name = b1
@@ -519,11 +519,11 @@ Partial Public Class Grille_géo
                     End If
 
                     '-----------------Concaténation de tous les éléments sous format texte-----------------------
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString
-                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString
-                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString("R")
+                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString("R")
+                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '--------------------Insério des valeurs dans le Shapefile--------------------------
                     shpgrillegeo2.Categories.Add(b1)
                     shpgrillegeo2.Categories.Item(0).Name = b1
@@ -606,12 +606,12 @@ Partial Public Class Grille_géo
                         Label10.Text = "Valeur maximum dépassée"
                     End If
                     '-----------------Concaténation de tous les éléments sous format texte-----------------------
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString
-                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString
-                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString
-                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString("R")
+                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString("R")
+                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString("R")
+                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '--------------------Insério des valeurs dans le Shapefile--------------------------
                     shpgrillegeo2.Categories.Add(b1)
                     shpgrillegeo2.Categories.Item(0).Name = b1
@@ -707,13 +707,13 @@ Partial Public Class Grille_géo
                         Label10.Text = "Valeur maximum dépassée"
                     End If
                     '-----------------Concaténation de tous les éléments sous format texte-----------------------
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString
-                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString
-                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString
-                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss6.ToString
-                    Dim b7 As String = "[" & NomCol & "]" & ">=" & bonss6.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString("R")
+                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString("R")
+                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString("R")
+                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss6.ToString("R")
+                    Dim b7 As String = "[" & NomCol & "]" & ">=" & bonss6.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '--------------------Insério des valeurs dans le Shapefile--------------------------
                     shpgrillegeo2.Categories.Add(b1)
                     shpgrillegeo2.Categories.Item(0).Name = b1
@@ -824,14 +824,14 @@ Partial Public Class Grille_géo
                         Label10.Text = "Valeur maximum dépassée"
                     End If
                     '-----------------Concaténation de tous les éléments sous format texte-----------------------
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString
-                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString
-                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString
-                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss6.ToString
-                    Dim b7 As String = "[" & NomCol & "]" & ">=" & bonss6.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss7.ToString
-                    Dim b8 As String = "[" & NomCol & "]" & ">=" & bonss7.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString("R")
+                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString("R")
+                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString("R")
+                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss6.ToString("R")
+                    Dim b7 As String = "[" & NomCol & "]" & ">=" & bonss6.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss7.ToString("R")
+                    Dim b8 As String = "[" & NomCol & "]" & ">=" & bonss7.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '--------------------Insério des valeurs dans le Shapefile--------------------------
                     shpgrillegeo2.Categories.Add(b1)
                     shpgrillegeo2.Categories.Item(0).Name = b1
@@ -948,9 +948,9 @@ Partial Public Class Grille_géo
                         Label10.Text = "Valeur maximum dépassée"
                     End If
                     '-Concaténation de tous les éléments sous format texte-----
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '---------------Insériion des valeurs dans le Shapefile
                     shpgrillegeo2.Categories.Add(b1)
                     shpgrillegeo2.Categories.Item(0).Name = b1
@@ -1004,10 +1004,10 @@ Partial Public Class Grille_géo
                         Label10.Text = "Valeur maximum dépassée"
                     End If
                     '-----------------Concaténation de tous les éléments sous format texte-----------------------
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString
-                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString("R")
+                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '--------------------Insério des valeurs dans le Shapefile---------------
                     shpgrillegeo2.Categories.Add(b1)
                     shpgrillegeo2.Categories.Item(0).Name = b1
@@ -1077,11 +1077,11 @@ Partial Public Class Grille_géo
                     End If
 
                     '-----------------Concaténation de tous les éléments sous format texte-----------------------
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString
-                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString
-                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString("R")
+                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString("R")
+                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '--------------------Insério des valeurs dans le Shapefile--------------------------
                     shpgrillegeo2.Categories.Add(b1)
                     shpgrillegeo2.Categories.Item(0).Name = b1
@@ -1164,12 +1164,12 @@ Partial Public Class Grille_géo
                         Label10.Text = "Valeur maximum dépassée"
                     End If
                     '-----------------Concaténation de tous les éléments sous format texte-----------------------
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString
-                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString
-                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString
-                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString("R")
+                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString("R")
+                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString("R")
+                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '--------------------Insério des valeurs dans le Shapefile--------------------------
                     shpgrillegeo2.Categories.Add(b1)
                     shpgrillegeo2.Categories.Item(0).Name = b1
@@ -1265,13 +1265,13 @@ Partial Public Class Grille_géo
                         Label10.Text = "Valeur maximum dépassée"
                     End If
                     '-----------------Concaténation de tous les éléments sous format texte-----------------------
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString
-                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString
-                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString
-                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss6.ToString
-                    Dim b7 As String = "[" & NomCol & "]" & ">=" & bonss6.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString("R")
+                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString("R")
+                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString("R")
+                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss6.ToString("R")
+                    Dim b7 As String = "[" & NomCol & "]" & ">=" & bonss6.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '--------------------Insério des valeurs dans le Shapefile--------------------------
                     shpgrillegeo2.Categories.Add(b1)
                     shpgrillegeo2.Categories.Item(0).Name = b1
@@ -1384,14 +1384,14 @@ Partial Public Class Grille_géo
                         Label10.Text = "Valeur maximum dépassée"
                     End If
                     '-----------------Concaténation de tous les éléments sous format texte-----------------------
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString
-                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString
-                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString
-                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss6.ToString
-                    Dim b7 As String = "[" & NomCol & "]" & ">=" & bonss6.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss7.ToString
-                    Dim b8 As String = "[" & NomCol & "]" & ">=" & bonss7.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString("R")
+                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString("R")
+                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString("R")
+                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss6.ToString("R")
+                    Dim b7 As String = "[" & NomCol & "]" & ">=" & bonss6.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss7.ToString("R")
+                    Dim b8 As String = "[" & NomCol & "]" & ">=" & bonss7.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '--------------------Insério des valeurs dans le Shapefile--------------------------
                     shpgrillegeo2.Categories.Add(b1)
                     shpgrillegeo2.Categories.Item(0).Name = b1
@@ -1509,9 +1509,9 @@ Partial Public Class Grille_géo
                         Label10.Text = "Valeur maximum dépassée"
                     End If
                     '-Concaténation de tous les éléments sous format texte-----
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '---------------Insériion des valeurs dans le Shapefile
                     shpgrillegeo2.Categories.Add(b1)
                     shpgrillegeo2.Categories.Item(0).Name = b1
@@ -1565,10 +1565,10 @@ Partial Public Class Grille_géo
                         Label10.Text = "Valeur maximum dépassée"
                     End If
                     '-----------------Concaténation de tous les éléments sous format texte-----------------------
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString
-                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString("R")
+                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '--------------------Insério des valeurs dans le Shapefile---------------
                     shpgrillegeo2.Categories.Add(b1)
                     shpgrillegeo2.Categories.Item(0).Name = b1
@@ -1638,11 +1638,11 @@ Partial Public Class Grille_géo
                     End If
 
                     '-----------------Concaténation de tous les éléments sous format texte-----------------------
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString
-                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString
-                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString("R")
+                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString("R")
+                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '--------------------Insério des valeurs dans le Shapefile--------------------------
                     shpgrillegeo2.Categories.Add(b1)
                     shpgrillegeo2.Categories.Item(0).Name = b1
@@ -1725,12 +1725,12 @@ Partial Public Class Grille_géo
                         Label10.Text = "Valeur maximum dépassée"
                     End If
                     '-----------------Concaténation de tous les éléments sous format texte-----------------------
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString
-                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString
-                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString
-                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString("R")
+                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString("R")
+                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString("R")
+                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '--------------------Insério des valeurs dans le Shapefile--------------------------
                     shpgrillegeo2.Categories.Add(b1)
                     shpgrillegeo2.Categories.Item(0).Name = b1
@@ -1826,13 +1826,13 @@ Partial Public Class Grille_géo
                         Label10.Text = "Valeur maximum dépassée"
                     End If
                     '-----------------Concaténation de tous les éléments sous format texte-----------------------
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString
-                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString
-                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString
-                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss6.ToString
-                    Dim b7 As String = "[" & NomCol & "]" & ">=" & bonss6.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString("R")
+                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString("R")
+                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString("R")
+                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss6.ToString("R")
+                    Dim b7 As String = "[" & NomCol & "]" & ">=" & bonss6.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '--------------------Insério des valeurs dans le Shapefile--------------------------
                     shpgrillegeo2.Categories.Add(b1)
                     shpgrillegeo2.Categories.Item(0).Name = b1
@@ -1945,14 +1945,14 @@ Partial Public Class Grille_géo
                         Label10.Text = "Valeur maximum dépassée"
                     End If
                     '-----------------Concaténation de tous les éléments sous format texte-----------------------
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString
-                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString
-                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString
-                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss6.ToString
-                    Dim b7 As String = "[" & NomCol & "]" & ">=" & bonss6.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss7.ToString
-                    Dim b8 As String = "[" & NomCol & "]" & ">=" & bonss7.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString("R")
+                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString("R")
+                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString("R")
+                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss6.ToString("R")
+                    Dim b7 As String = "[" & NomCol & "]" & ">=" & bonss6.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss7.ToString("R")
+                    Dim b8 As String = "[" & NomCol & "]" & ">=" & bonss7.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '--------------------Insério des valeurs dans le Shapefile--------------------------
                     shpgrillegeo2.Categories.Add(b1)
                     shpgrillegeo2.Categories.Item(0).Name = b1
@@ -2066,9 +2066,9 @@ Partial Public Class Grille_géo
                         Label10.Text = "Valeur maximum dépassée"
                     End If
                     '-Concaténation de tous les éléments sous format texte-----
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '---------------Insériion des valeurs dans le Shapefile
                     shpgrillegeo2.Categories.Add(b1)
                     shpgrillegeo2.Categories.Item(0).Name = b1
@@ -2122,10 +2122,10 @@ Partial Public Class Grille_géo
                         Label10.Text = "Valeur maximum dépassée"
                     End If
                     '-----------------Concaténation de tous les éléments sous format texte-----------------------
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString
-                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString("R")
+                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '--------------------Insério des valeurs dans le Shapefile---------------
                     shpgrillegeo2.Categories.Add(b1)
                     shpgrillegeo2.Categories.Item(0).Name = b1
@@ -2195,11 +2195,11 @@ Partial Public Class Grille_géo
                     End If
 
                     '-----------------Concaténation de tous les éléments sous format texte-----------------------
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString
-                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString
-                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString("R")
+                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString("R")
+                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '--------------------Insério des valeurs dans le Shapefile--------------------------
                     shpgrillegeo2.Categories.Add(b1)
                     shpgrillegeo2.Categories.Item(0).Name = b1
@@ -2282,12 +2282,12 @@ Partial Public Class Grille_géo
                         Label10.Text = "Valeur maximum dépassée"
                     End If
                     '-----------------Concaténation de tous les éléments sous format texte-----------------------
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString
-                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString
-                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString
-                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString("R")
+                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString("R")
+                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString("R")
+                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '--------------------Insério des valeurs dans le Shapefile--------------------------
                     shpgrillegeo2.Categories.Add(b1)
                     shpgrillegeo2.Categories.Item(0).Name = b1
@@ -2383,13 +2383,13 @@ Partial Public Class Grille_géo
                         Label10.Text = "Valeur maximum dépassée"
                     End If
                     '-----------------Concaténation de tous les éléments sous format texte-----------------------
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString
-                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString
-                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString
-                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss6.ToString
-                    Dim b7 As String = "[" & NomCol & "]" & ">=" & bonss6.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString("R")
+                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString("R")
+                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString("R")
+                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss6.ToString("R")
+                    Dim b7 As String = "[" & NomCol & "]" & ">=" & bonss6.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '--------------------Insério des valeurs dans le Shapefile--------------------------
                     shpgrillegeo2.Categories.Add(b1)
                     shpgrillegeo2.Categories.Item(0).Name = b1
@@ -2499,14 +2499,14 @@ Partial Public Class Grille_géo
                         Label10.Text = "Valeur maximum dépassée"
                     End If
                     '-----------------Concaténation de tous les éléments sous format texte-----------------------
-                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString
-                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString
-                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString
-                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString
-                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString
-                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss6.ToString
-                    Dim b7 As String = "[" & NomCol & "]" & ">=" & bonss6.ToString & " AND " & "[" & NomCol & "]" & "<" & bonss7.ToString
-                    Dim b8 As String = "[" & NomCol & "]" & ">=" & bonss7.ToString & " AND " & "[" & NomCol & "]" & "<=" & max.ToString
+                    Dim b1 As String = "[" & NomCol & "]" & ">=" & min.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss1.ToString("R")
+                    Dim b2 As String = "[" & NomCol & "]" & ">=" & bonss1.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss2.ToString("R")
+                    Dim b3 As String = "[" & NomCol & "]" & ">=" & bonss2.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss3.ToString("R")
+                    Dim b4 As String = "[" & NomCol & "]" & ">=" & bonss3.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss4.ToString("R")
+                    Dim b5 As String = "[" & NomCol & "]" & ">=" & bonss4.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss5.ToString("R")
+                    Dim b6 As String = "[" & NomCol & "]" & ">=" & bonss5.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss6.ToString("R")
+                    Dim b7 As String = "[" & NomCol & "]" & ">=" & bonss6.ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonss7.ToString("R")
+                    Dim b8 As String = "[" & NomCol & "]" & ">=" & bonss7.ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & max.ToString("R")
                     '--------------------Insério des valeurs dans le Shapefile--------------------------
                     shpgrillegeo2.Categories.Add(b1)
                     shpgrillegeo2.Categories.Item(0).Name = b1
@@ -2689,7 +2689,7 @@ Partial Public Class Grille_géo
                         ' Breaks go into the expression without rounding, unlike in the band
                         ' branches. They are shortened to two decimals only in the label pass
                         ' below.
-                        bornes1 = "[" & NomCol & "]" & ">=" & bonsl(tv) & " AND " & "[" & NomCol & "]" & "<" & bonsl(tv + 1)
+                        bornes1 = "[" & NomCol & "]" & ">=" & bonsl(tv).ToString("R") & " AND " & "[" & NomCol & "]" & "<" & bonsl(tv + 1).ToString("R")
 
                         shpgrillegeo2.Categories.Add(bornes1)
                         ' Item(tv) is the category just added, because the collection was emptied
@@ -2698,7 +2698,7 @@ Partial Public Class Grille_géo
                         shpgrillegeo2.Categories.Item(tv).Expression = bornes1
                     Else
                         ' The last class uses '<=', so shapes equal to max are included.
-                        bornes1 = "[" & NomCol & "]" & ">=" & bonsl(tv) & " AND " & "[" & NomCol & "]" & "<=" & bonsl(tv + 1)
+                        bornes1 = "[" & NomCol & "]" & ">=" & bonsl(tv).ToString("R") & " AND " & "[" & NomCol & "]" & "<=" & bonsl(tv + 1).ToString("R")
                         shpgrillegeo2.Categories.Add(bornes1)
                         shpgrillegeo2.Categories.Item(tv).Name = bornes1
                         shpgrillegeo2.Categories.Item(tv).Expression = bornes1
