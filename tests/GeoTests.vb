@@ -120,4 +120,97 @@ Public Class GeoTests
         g2.Close()
         Assert.True(Run(Function() MyProject.Forms.Grille_géo.GroupBox2.Enabled AndAlso CStr(MyProject.Forms.Grille_géo.ComboBox2.SelectedItem) = "Fact1"))
     End Sub
+    ''' <summary>The rows of Grille_géo's class table: colour, name, expression, count.</summary>
+    Private Shared Function Classes() As (couleur As Drawing.Color, nom As String, expr As String, n As Integer)()
+        Return Run(Function() MyProject.Forms.Grille_géo.DataGridView2.Rows.Cast(Of DataGridViewRow).Select(Function(r) (r.Cells(0).Style.BackColor, CStr(r.Cells(1).Value), CStr(r.Cells(2).Value), CInt(r.Cells(3).Value))).ToArray())
+    End Function
+
+    ''' <summary>Classifies Fact1 of Grillegeo2 in 3 classes with the method at index m of ComboBox3 (Générer).</summary>
+    Private Shared Sub Classer(m As Integer)
+        Run(Sub()
+                Dim g = MyProject.Forms.Grille_géo
+                g.ComboBox2.SelectedItem = "Fact1"
+                g.ComboBox3.SelectedIndex = m
+                g.ComboBox4.SelectedItem = "3"
+                Click(g.Button5)
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Grille_géo_classifies_the_scores_with_each_method()
+        Dim proj As String = Grille("5")
+        Dim v As Double() = Run(Function() Enumerable.Range(0, MapMorphy.Module2.shpgrillegeo2.NumShapes).Select(Function(i) CDbl(MapMorphy.Module2.shpgrillegeo2.CellValue(1, i))).ToArray())
+        Dim s As Double() = v.OrderBy(Function(x) x).ToArray()
+        Dim mn As Double = s(0), mx As Double = s(5)
+        Dim moy As Double = v.Sum() / 6
+        Dim et As Double = Math.Sqrt(v.Sum(Function(x) (x - moy) ^ 2) / 6)
+        Dim compter = Function(b As Double()) Enumerable.Range(0, 3).Select(Function(k) v.Count(Function(x) x >= b(k) AndAlso If(k = 2, x <= b(3), x < b(k + 1)))).ToArray()
+        Dim expressions = Function(b As Object()) Enumerable.Range(0, 3).Select(Function(k) "[Fact1]>=" & CDbl(b(k)).ToString("R") & " AND [Fact1]<" & If(k = 2, "=", "") & CDbl(b(k + 1)).ToString("R")).ToArray()
+        'Quantiles, égale amplitude, Jenks : trois classes qui couvrent toutes les mailles
+        Classer(0)
+        Assert.Equal({2, 2, 2}, Classes().Select(Function(c) c.n).ToArray())
+        Classer(1)
+        Assert.Equal(compter({mn, mn + (mx - mn) / 3, mn + 2 * (mx - mn) / 3, mx}), Classes().Select(Function(c) c.n).ToArray())
+        Classer(6)
+        Assert.Equal(3, Classes().Length)
+        Assert.Equal(6, Classes().Sum(Function(c) c.n))
+        'Écarts types autour de la moyenne ou de 0 (demi-largeur 1/2 ou 1/4 d'écart type), bornes hors valeurs ramenées
+        For Each cas In {(2, moy, 0.5), (3, moy, 0.25), (4, 0.0, 0.5), (5, 0.0, 0.25)}
+            Classer(cas.Item1)
+            Dim b1 As Double = Math.Max(Math.Round(cas.Item2 - cas.Item3 * et, 7), mn)
+            Dim b2 As Double = Math.Round(cas.Item2 + cas.Item3 * et, 7)
+            If b2 > mx Then b2 = mx + 1
+            Dim c = Classes()
+            Assert.Equal(expressions({mn, b1, b2, mx}), c.Select(Function(x) x.expr).ToArray())
+            Assert.Equal(compter({mn, b1, b2, mx}), c.Select(Function(x) x.n).ToArray())
+            Assert.Equal(6, c.Sum(Function(x) x.n))
+        Next
+        'Progression arithmétique : largeurs 1, 2, 3 fois l'étendue / 6
+        Classer(7)
+        Dim t As Double = (mx - mn) / 6
+        Dim p As Double() = {mn, mn + t, mn + t + 2 * t, mx}
+        Assert.Equal(expressions({p(0), p(1), p(2), p(3)}), Classes().Select(Function(x) x.expr).ToArray())
+        Assert.Equal(compter(p), Classes().Select(Function(x) x.n).ToArray())
+        'Manuelle : trois classes à saisir
+        Classer(8)
+        Assert.Equal({" [Saisir les deux bornes séparées par un ';']", " [Saisir les deux bornes séparées par un ';']", " [Saisir les deux bornes séparées par un ';']"}, Classes().Select(Function(x) x.expr).ToArray())
+        Assert.Equal(0, Classes().Sum(Function(c) c.n))
+        Assert.Empty(TakeMessages())
+    End Sub
+    <Fact>
+    Public Sub Grille_géo_colours_the_classes_with_the_chosen_ramp_and_gives_their_statistics()
+        Grille("5")
+        'Dégradé 9 (vert, jaune, rouge) choisi avec Button4, puis classes d'égale amplitude
+        Run(Sub()
+                Click(MyProject.Forms.Grille_géo.Button4)
+                MyProject.Forms.couleurs_classées.ListBox1.SelectedIndex = 8
+                Click(MyProject.Forms.couleurs_classées.Button1)
+            End Sub)
+        Classer(1)
+        Dim c = Classes()
+        Assert.Equal({"0,140,0", "255,255,0", "220,0,0"}, c.Select(Function(x) x.couleur.R & "," & x.couleur.G & "," & x.couleur.B).ToArray())
+        Dim fill As UInteger() = Run(Function() Enumerable.Range(0, 3).Select(Function(i) MapMorphy.Module2.shpgrillegeo2.Categories(i).DrawingOptions.FillColor).ToArray())
+        Assert.Equal(c.Select(Function(x) CUInt(Drawing.ColorTranslator.ToWin32(x.couleur))).ToArray(), fill)
+        'Statistiques (Button1) : effectif, extrêmes, moyenne, médiane, variance, variances inter et intra-classes
+        Dim v As Double() = Run(Function() Enumerable.Range(0, 6).Select(Function(i) CDbl(MapMorphy.Module2.shpgrillegeo2.CellValue(1, i))).ToArray())
+        Dim classe As Integer() = Run(Function() Enumerable.Range(0, 6).Select(Function(i) MapMorphy.Module2.shpgrillegeo2.ShapeCategory(i)).ToArray())
+        Dim texte As String = Run(Function()
+                                      Click(MyProject.Forms.Grille_géo.Button1)
+                                      Return MyProject.Forms.Statdiscret.RichTextBox1.Text
+                                  End Function)
+        Dim lu As Dictionary(Of String, Double) = texte.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries).ToDictionary(Function(l) l.Split(":"c)(0).Trim(), Function(l) Double.Parse(l.Split(":"c)(1).Trim()))
+        Dim s As Double() = v.OrderBy(Function(x) x).ToArray()
+        Dim moy As Double = v.Average()
+        Dim groupes = Enumerable.Range(0, 3).Select(Function(k) Enumerable.Range(0, 6).Where(Function(i) classe(i) = k).Select(Function(i) v(i)).ToArray()).ToArray()
+        Assert.Equal(6, lu("Effectif"))
+        Assert.Equal(s(0), lu("Minimum"), 12)
+        Assert.Equal(s(5), lu("Maximum"), 12)
+        Assert.Equal(moy, lu("Moyenne"), 1.0E-6)
+        Assert.Equal((s(2) + s(3)) / 2, lu("Médiane"), 1.0E-6)
+        Assert.Equal(v.Sum(Function(x) (x - moy) ^ 2) / 6, lu("Variance"), 1.0E-6)
+        Assert.Equal(Math.Sqrt(v.Sum(Function(x) (x - moy) ^ 2) / 6), lu("Ecart type"), 1.0E-6)
+        Assert.Equal(groupes.Sum(Function(g) g.Length * (g.Average() - moy) ^ 2) / 2, lu("Variance intergroupe"), 1.0E-6)
+        Assert.Equal(groupes.Sum(Function(g) g.Sum(Function(x) (x - g.Average()) ^ 2)) / 3, lu("Variance intragroupe"), 1.0E-6)
+        Assert.Empty(TakeMessages())
+    End Sub
 End Class
