@@ -14,6 +14,7 @@ Public Class GeoTests
                 MapMorphy.Module1.model = False
             End Sub)
         Dim data As String = Project.Start(3)
+        TakeMessages()
         Project.Choose(Function() MyProject.Forms.Chargement.ButtonPOINT, Path.Combine(data, "points.shp"))
         Run(Sub() MyProject.Forms.Chargement.RadioButton1.Checked = True)
         Project.Choose(Function() MyProject.Forms.Chargement.ButtonPOINTb, Path.Combine(data, "reference.shp"))
