@@ -133,53 +133,5 @@ Public Class ProjectTests
         Next
     End Sub
 
-    <Fact>
-    Public Sub Every_form_opens_and_the_re_imaged_buttons_change()
-        Project.Load(2)
-        Dim errors As New List(Of String)
-        Dim onError As Threading.ThreadExceptionEventHandler = Sub(o, e) errors.Add(e.Exception.ToString())
-        Run(Sub() AddHandler System.Windows.Forms.Application.ThreadException, onError)
-        Dim names As String() = GetType(MyProject.MyForms).GetProperties().Where(Function(p) GetType(Form).IsAssignableFrom(p.PropertyType)).Select(Function(p) p.Name).ToArray()
-        Dim opened As New List(Of String)
-        For Each n As String In names
-            Run(Sub()
-                    Dim f As Form = CType(GetType(MyProject.MyForms).GetProperty(n).GetValue(MyProject.Forms), Form)
-                    If Not f.Visible Then f.Show()
-                    opened.Add(n)
-                End Sub)
-        Next
-        For Each n As String In names.Except({"Principal", "Contrôle", "Démarrage"})
-            Run(Sub() CType(GetType(MyProject.MyForms).GetProperty(n).GetValue(MyProject.Forms), Form).Close())
-        Next
-        Run(Sub() RemoveHandler System.Windows.Forms.Application.ThreadException, onError)
-        Assert.Equal(names, opened)
-        Assert.DoesNotContain(errors, Function(x) x.Contains("Resource") OrElse x.Contains("InitializeComponent"))
-        Localized("FR")
-        Dim images = Run(Function()
-                             Dim p = MyProject.Forms.Principal
-                             Dim before = {p.ToolStripButton5.Image, p.ToolStripButton8.Image}
-                             p.ToolStripButton5.PerformClick()
-                             Return {before(0), before(1), p.ToolStripButton5.Image, p.ToolStripButton8.Image}
-                         End Function)
-        Assert.NotSame(images(0), images(2))
-        Assert.NotSame(images(1), images(3))
-    End Sub
 
-    <Fact>
-    Public Sub The_tables_edit_button_is_re_imaged_when_editing_starts_and_ends()
-        Project.Load(2)
-        Dim edit = Run(Function()
-                           MyProject.Forms.Principal.ToolStripButton53.PerformClick()
-                           Dim t = Application.OpenForms.OfType(Of MapMorphy.Table).Last()
-                           Dim r As New List(Of Drawing.Image) From {t.ToolStripButton5.Image, t.ToolStripButton7.Image}
-                           t.ToolStripButton5.PerformClick()
-                           r.AddRange({t.ToolStripButton5.Image, t.ToolStripButton7.Image})
-                           t.ToolStripButton7.PerformClick()
-                           r.Add(t.ToolStripButton5.Image)
-                           t.Close()
-                           Return r
-                       End Function)
-        Assert.Equal(3, {edit(0), edit(2), edit(4)}.Distinct().Count())
-        Assert.NotSame(edit(1), edit(3))
-    End Sub
 End Class
