@@ -10,7 +10,7 @@ Imports AxMapWinGIS
 Public Class MapTests
     ''' <summary>The loaded type-2 project (one is loaded when none is); the pointer is put on the forms view.</summary>
     Private Shared Sub Loaded2()
-        If Run(Function() MapMorphy.Module1.Interfacex <> 2 OrElse MyProject.Forms.Principal.AxMap1.NumLayers = 0) Then Project.Load(2)
+        Project.Load(2)
         Run(Sub() Raise(P().TabControl1, "MouseEnter", EventArgs.Empty))
     End Sub
 
