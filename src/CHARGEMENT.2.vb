@@ -1541,7 +1541,7 @@ Partial Public Class Chargement
         Contrôle.Visible = False
         Principal.Show()
         Principal.Activate()
-        Contrôle.Visible = False
+        Contrôle.Visible = True
         axmap1coul()
 
         Principal.ToolStripButton23.Enabled = False
