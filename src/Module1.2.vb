@@ -387,9 +387,9 @@ L0:
     End Sub
 
     ''' <summary>
-    ''' Sets the active-layer globals from the legend selection of the current tab. Only tab 0, and
-    ''' tab 1 when Interfacex is 2, are handled. In any other case, including a map with no layers,
-    ''' the previous values are kept.
+    ''' Sets the active-layer globals from the legend selection of the current tab. Tab 1 is handled
+    ''' when Interfacex is 2 or 3, tab 2 when it is 3. With a map with no layers, the previous
+    ''' values are kept.
     ''' </summary>
     Public Sub layactif()
 
@@ -415,7 +415,7 @@ L0:
 
         Else
 
-            If Interfacex = 2 And Contrôle.TabControl1.SelectedIndex = 1 And Principal.AxMap2.NumLayers > 0 Then
+            If (Interfacex = 2 Or Interfacex = 3) And Contrôle.TabControl1.SelectedIndex = 1 And Principal.AxMap2.NumLayers > 0 Then
 
                 posit = Principal.AxMap2.LayerPosition(Contrôle.Legend2.SelectedLayer)
                 lay = Principal.AxMap2.LayerHandle(posit)
@@ -427,6 +427,19 @@ L0:
                 nom = RTrim(nom)
                 axmapx = "axmap2"
                 codeactiv = "1" & lay
+
+            ElseIf Interfacex = 3 And Contrôle.TabControl1.SelectedIndex = 2 And Principal.AxMap3.NumLayers > 0 Then
+
+                posit = Principal.AxMap3.LayerPosition(Contrôle.Legend3.SelectedLayer)
+                lay = Principal.AxMap3.LayerHandle(posit)
+
+                activshapefile = Principal.AxMap3.GetObject(lay)
+                nom = Principal.AxMap3.LayerName(lay)
+                Dim J As Integer = nom.LastIndexOf(" (")
+                nom = Left(nom, J)
+                nom = RTrim(nom)
+                axmapx = "axmap3"
+                codeactiv = "2" & lay
 
             End If
 

@@ -199,15 +199,19 @@ Public Class LegendTests
     End Sub
 
     <Fact>
-    Public Sub The_geography_legend_menu_renames_the_group()
+    Public Sub The_geography_legend_menu_opens_the_table_and_renames_the_group()
         Load3()
         Run(Sub()
                 Dim c = MyProject.Forms.Contrôle
                 Assert.True(c.Visible)
                 Assert.True(Ax(3).NumLayers > 0)
                 Assert.Equal(Ax(3).NumLayers, c.Legend3.Layers.Count)
-                Press(Ax(3).LayerName(Ax(3).LayerHandle(0)), MouseButtons.Right, k:=3)
+                Dim name = Ax(3).LayerName(Ax(3).LayerHandle(0))
+                Press(name, MouseButtons.Right, k:=3)
                 Assert.True(c.ContextMenuStrip3g.Visible)
+                MenuClick(c.TableToolStripMenuItem3)
+                Assert.Equal("2" & Ax(3).LayerHandle(0), MapMorphy.Module1.codeactiv)
+                Assert.Contains(Application.OpenForms.OfType(Of MapMorphy.Table)(), Function(t) name.StartsWith(t.Text & " ("))
                 MenuClick(c.RenommerLeGroupeToolStripMenuItem)
                 Dim g = MyProject.Forms.RenommerGroupe
                 g.TextBox1.Text = "Localisation"

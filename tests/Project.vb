@@ -38,6 +38,7 @@ Public Module Project
             End If
         Next
         For Each kv As KeyValuePair(Of FieldInfo, Object) In initial
+            If kv.Value Is Nothing AndAlso kv.Key.FieldType Is GetType(String) Then kv.Key.SetValue(Nothing, Nothing)
             If kv.Value IsNot Nothing AndAlso (kv.Value.GetType().IsValueType OrElse TypeOf kv.Value Is String) Then kv.Key.SetValue(Nothing, If(TypeOf kv.Value Is Array, CType(kv.Value, Array).Clone(), kv.Value))
         Next
     End Sub
