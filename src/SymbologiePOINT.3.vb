@@ -395,6 +395,13 @@ Partial Public Class SymbologiePOINT
         memodiscret = ComboBox3.SelectedIndex
     End Sub
 
+    Private Sub TabPage3_Enter(sender As Object, e As EventArgs) Handles TabPage3.Enter
+        If ComboBox2.Items.Count > 0 Then Exit Sub
+        For k As Integer = 0 To activshapefile.NumFields - 1
+            If activshapefile.Field(k).Type = FieldType.DOUBLE_FIELD Or activshapefile.Field(k).Type = FieldType.INTEGER_FIELD Then ComboBox2.Items.Add(activshapefile.Field(k).Name)
+        Next
+    End Sub
+
     Private Sub Button8_Click(sender As Object, e As EventArgs) Handles Button8.Click
         ' NumericUpDown.Value throws if the current line width lies outside that control's
         ' Minimum–Maximum range.

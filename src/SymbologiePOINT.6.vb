@@ -149,6 +149,7 @@ Partial Public Class SymbologiePOINT
 
     Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedIndexChanged
         champqual = ComboBox1.SelectedIndex
+        Button4.Enabled = ComboBox1.SelectedIndex <> -1
     End Sub
 
     Private Sub ComboBox4_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBox4.SelectedIndexChanged
@@ -207,6 +208,7 @@ Partial Public Class SymbologiePOINT
 
     Private Sub SymbologiePOINT_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
         Principal.Enabled = True
+        Contrôle.TabControl1.Enabled = True
     End Sub
 
     Private Sub SymbologiePOINT_RegionChanged(sender As Object, e As EventArgs)

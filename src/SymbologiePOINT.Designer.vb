@@ -437,6 +437,7 @@ Partial Class SymbologiePOINT
         Me.TextBox7.Location = New System.Drawing.Point(240, 213)
         Me.TextBox7.Name = "TextBox7"
         Me.TextBox7.Size = New System.Drawing.Size(90, 20)
+        Me.TextBox7.Text = "0"
         Me.CheckBox12.AutoSize = True
         Me.CheckBox12.Location = New System.Drawing.Point(10, 240)
         Me.CheckBox12.Name = "CheckBox12"

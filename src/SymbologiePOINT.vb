@@ -281,4 +281,21 @@ Partial Public Class SymbologiePOINT
         insertSTART = -1
     End Sub
 
+    Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
+        activshapefile.Categories.Generate(champqual, tkClassificationType.ctUniqueValues, 0)
+        activshapefile.Categories.ApplyExpressions()
+        scheme.Clear()
+        scheme.AddBreak(0, Convert.ToUInt32(RGB(255, 255, 0)))
+        scheme.AddBreak(1, Convert.ToUInt32(RGB(0, 0, 255)))
+        activshapefile.Categories.ApplyColorScheme(tkColorSchemeType.ctSchemeGraduated, scheme)
+        DataGridView1.Rows.Clear()
+        TabPage2_Enter(sender, e)
+    End Sub
+
+    Private Sub DataGridView1_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView1.CellClick
+        If e.RowIndex < 0 Or (e.ColumnIndex <> 1 And e.ColumnIndex <> 2) Then Exit Sub
+        rowindex = e.RowIndex
+        Symboles.Show()
+    End Sub
+
 End Class
