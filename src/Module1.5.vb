@@ -188,14 +188,13 @@ champ:
         Dim indexchamp As Integer
         Dim namefld As String
 
-        ' Only Point and Polygon pick a field. Any other value leaves namefld empty, so no field
-        ' name matches.
+        ' Points take the field of SymbologiePOINT, lines and polygons that of SymSURFACE.
         If [myClass] = "Point" Then
             namefld = SymbologiePOINT.ComboBox2.SelectedItem
         End If
 
         'carto choroplèthe (polygones)
-        If [myClass] = "Polygon" Then
+        If [myClass] = "Polygon" Or [myClass] = "Line" Then
             namefld = SymSURFACE.ComboBox1.SelectedItem
         End If
 

@@ -127,6 +127,12 @@ Public Class SymbologyTests
                 Assert.Equal(6.0F, sf.DefaultDrawingOptions.LineWidth)
                 Assert.Equal(MapWinGIS.tkDashStyle.dsDot, sf.DefaultDrawingOptions.LineStipple)
                 Assert.Equal(Win32(Color.FromArgb(0, 90, 30)), sf.DefaultDrawingOptions.LineColor)
+                'Quantiles en 2 classes sur Code (1, 2, 3, 4)
+                s.ComboBox1.SelectedItem = "Code"
+                s.ComboBox2.SelectedIndex = 0
+                s.ComboBox3.SelectedItem = "2"
+                Click(s.Button3)
+                Assert.Equal({0, 0, 1, 1}, Enumerable.Range(0, 4).Select(Function(i) sf.ShapeCategory(i)).ToArray())
                 Click(s.Button5)
                 Assert.False(s.Visible)
             End Sub)
