@@ -474,14 +474,13 @@ Partial Public Class TestEspaceTangent2
             pointA1_x = 0
             pointA1_y = 0
             pointA2_x = CDbl(max_pc)
-            pointA2_y = slope * CDbl(max_pc) + intercept
+            pointA2_y = slope * CDbl(max_pc)
 
             pointB1_x = 0
             pointB1_y = 0
             pointB2_x = CDbl(max_pc)
-            ' Second line, shown as the slope-1 reference. Its end point is raised by the
-            ' intercept.
-            pointB2_y = CDbl(max_pc) + intercept
+            ' Second line, shown as the slope-1 reference.
+            pointB2_y = CDbl(max_pc)
 
             Dim Droitanalys As New MapWinGIS.Shape
             Dim droitepourcent As New MapWinGIS.Shape

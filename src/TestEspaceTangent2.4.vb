@@ -104,7 +104,7 @@ Partial Public Class TestEspaceTangent2
                         hdle2data = Principal.AxMap1.LayerHandle(lpos2data)
                         shp2 = Principal.AxMap1.Shapefile(hdle2data)
 
-                        If shp2.Filename = aaa Then
+                        If shp2.Filename = aaa AndAlso shp2.Categories.Count > 0 Then
                             ' Only the first category's drawing options are read, so other
                             ' categories of the interpolated layer do not affect the copied style.
                             fcolor = shp2.Categories.Item(0).DrawingOptions.FillColor
@@ -167,7 +167,7 @@ Partial Public Class TestEspaceTangent2
                         hdle2data = Principal.AxMap1.LayerHandle(lpos2data)
                         shp2 = Principal.AxMap1.Shapefile(hdle2data)
 
-                        If shp2.Filename = aaa Then
+                        If shp2.Filename = aaa AndAlso shp2.Categories.Count > 0 Then
                             fcolorbis = shp2.Categories.Item(0).DrawingOptions.LineColor
 
                             If shp2.Categories.Item(0).DrawingOptions.LineVisible = True Then
@@ -215,7 +215,7 @@ Partial Public Class TestEspaceTangent2
                         hdle2data = Principal.AxMap1.LayerHandle(lpos2data)
                         shp2 = Principal.AxMap1.Shapefile(hdle2data)
 
-                        If shp2.Filename = aaa Then
+                        If shp2.Filename = aaa AndAlso shp2.Categories.Count > 0 Then
                             fcolor = shp2.Categories.Item(0).DrawingOptions.FillColor
                             fcolorbis = shp2.Categories.Item(0).DrawingOptions.LineColor
                             If shp2.Categories.Item(0).DrawingOptions.LineVisible = True Then
