@@ -103,4 +103,24 @@ Public Module Data
         pts.SaveAs(Path.Combine(dir, "image1.shp"))
         Return Path.Combine(dir, "image1.shp")
     End Function
+
+    ''' <summary>The same six images with a sixth landmark (12, 6), and its reference: points6.shp and reference6.shp in a data folder.</summary>
+    Public Sub WriteSixLandmarks(dir As String)
+        Dim rx As Double() = RefX.Concat({12.0}).ToArray(), ry As Double() = RefY.Concat({6.0}).ToArray()
+        Dim pts As Shapefile = Layer(ShpfileType.SHP_POINT, "Code_pt", "Code_img")
+        For i As Integer = 1 To Images
+            For k As Integer = 0 To 5
+                Dim a As Double = 0.1 * i, s As Double = 1 + 0.05 * i
+                Dim bx As Double = rx(k) + 0.3 * ((i * 7 + k * 3) Mod 5 - 2)
+                Dim by As Double = ry(k) + 0.2 * ((i * 3 + k * 5) Mod 7 - 3)
+                Add(pts, ShpfileType.SHP_POINT, {s * (Math.Cos(a) * bx - Math.Sin(a) * by) + 3 * i, s * (Math.Sin(a) * bx + Math.Cos(a) * by) - 2 * i}, k + 1, i)
+            Next
+        Next
+        pts.SaveAs(Path.Combine(dir, "points6.shp"))
+        Dim ref As Shapefile = Layer(ShpfileType.SHP_POINT, "Code_pt")
+        For k As Integer = 0 To 5
+            Add(ref, ShpfileType.SHP_POINT, {rx(k), ry(k)}, k + 1)
+        Next
+        ref.SaveAs(Path.Combine(dir, "reference6.shp"))
+    End Sub
 End Module

@@ -46,7 +46,7 @@ Public Class PipelineTests
         Return proj
     End Function
 
-    Private Shared Function Ouvrir(chemin As String) As Shapefile
+    Friend Shared Function Ouvrir(chemin As String) As Shapefile
         Dim sf As New Shapefile
         Assert.True(sf.Open(chemin), chemin)
         Return sf
@@ -92,7 +92,7 @@ Public Class PipelineTests
     End Function
 
     ''' <summary>The distance-weighted warp that takes the points src onto dst, applied to p.</summary>
-    Private Shared Function Deformer(src As Complex(), dst As Complex(), p As Complex) As Complex
+    Friend Shared Function Deformer(src As Complex(), dst As Complex(), p As Complex) As Complex
         Dim n As Integer = src.Length
         Dim d(n - 1, n - 1) As Double
         For i As Integer = 0 To n - 1
@@ -110,7 +110,7 @@ Public Class PipelineTests
     End Function
 
     ''' <summary>Eigenvalues of a symmetric matrix (cyclic Jacobi), largest first, and their unit eigenvectors.</summary>
-    Private Shared Function ValeursPropres(a As Double(,), Optional ByRef vecteurs As Double()() = Nothing) As Double()
+    Friend Shared Function ValeursPropres(a As Double(,), Optional ByRef vecteurs As Double()() = Nothing) As Double()
         Dim n As Integer = a.GetLength(0)
         Dim v(n - 1, n - 1) As Double
         For i As Integer = 0 To n - 1
@@ -141,18 +141,18 @@ Public Class PipelineTests
     End Function
 
     ''' <summary>The adjusted (projected) coordinates of each image in image order, x and y by point code, and the reference's.</summary>
-    Private Shared Function Coordonnees(proj As String, ByRef ref As Double()) As Double()()
+    Friend Shared Function Coordonnees(proj As String, ByRef ref As Double()) As Double()()
         Dim pp As Shapefile = Ouvrir(Path.Combine(proj, "Images ajustées", "Points_images_projetés_AJ.shp"))
         Dim lignes = Enumerable.Range(0, pp.NumShapes).Select(Function(i) New With {.img = CStr(pp.CellValue(1, i)), .code = CInt(pp.CellValue(0, i)), .x = pp.Shape(i).Point(0).x, .y = pp.Shape(i).Point(0).y}).ToList()
         pp.Close()
         Dim sr As Shapefile = Ouvrir(Path.Combine(proj, "Références", "Points_de_référence.shp"))
-        Dim champ As Integer = Enumerable.Range(0, sr.NumFields).Single(Function(f) sr.Field(f).Name = "Code_pt")
+        Dim champ As Integer = Enumerable.Range(0, sr.NumFields).Single(Function(f) sr.Field(f).Name = "Code_pt" OrElse sr.Field(f).Name = "CODE_POINT")
         ref = Enumerable.Range(0, sr.NumShapes).OrderBy(Function(i) CInt(sr.CellValue(champ, i))).SelectMany(Function(i) {sr.Shape(i).Point(0).x, sr.Shape(i).Point(0).y}).ToArray()
         sr.Close()
         Return lignes.GroupBy(Function(l) l.img).OrderBy(Function(g) CInt(g.Key)).Select(Function(g) g.OrderBy(Function(l) l.code).SelectMany(Function(l) {l.x, l.y}).ToArray()).ToArray()
     End Function
 
-    Private Shared Function Covariance(obs As Double()()) As Double(,)
+    Friend Shared Function Covariance(obs As Double()()) As Double(,)
         Dim nv As Integer = obs(0).Length
         Dim cov(nv - 1, nv - 1) As Double
         For a As Integer = 0 To nv - 1
@@ -165,7 +165,7 @@ Public Class PipelineTests
     End Function
 
     ''' <summary>Drags a selection box over the whole map, as a user does with the selection tool.</summary>
-    Private Shared Sub Encadrer(m As Control)
+    Friend Shared Sub Encadrer(m As Control)
         Dim t As Control = m
         Do Until TypeOf t Is TabControl
             t = t.Parent

@@ -16,6 +16,8 @@ Public Module Ui
     Public ReadOnly Messages As New List(Of String)
     ''' <summary>Answers for the next message boxes (Yes, No, Cancel…); Enter when empty.</summary>
     Public ReadOnly Replies As New Queue(Of DialogResult)
+    ''' <summary>Names typed into the next file dialogs before Enter (for dialogs the program makes itself); the dialog's own name when empty.</summary>
+    Public ReadOnly FileNames As New Queue(Of String)
 
     Public Function StartForm() As Form
         If Not started Then
@@ -69,6 +71,12 @@ Public Module Ui
                             b = If(bs.FirstOrDefault(Function(x) x IsNot Nothing AndAlso x.Text = r.ToString()), bs.First(Function(x) x IsNot Nothing AndAlso x.DialogResult = r))
                         End If
                     End SyncLock
+                End If
+                Dim owner As Object = d.GetType().GetField("owner", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(d)
+                If TypeOf owner Is FileDialog AndAlso FileNames.Count > 0 Then
+                    Dim box As ComboBox = CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(owner), ComboBox)
+                    Dim name As String = FileNames.Dequeue()
+                    d.Invoke(Sub() box.Text = name)
                 End If
                 Try
                     d.Invoke(Sub() b.PerformClick())
