@@ -418,7 +418,7 @@ Partial Public Class Table
         ' Copied text always starts with the column headers, so pasted data keeps its field names.
         DataGridView1.ClipboardCopyMode = DataGridViewClipboardCopyMode.EnableAlwaysIncludeHeaderText
         ' When no cell is selected the clipboard is left as it was.
-        If DataGridView1.GetCellCount(DataGridViewElementStates.Selected) > 0 Then
+        If DataGridView1.SelectedCells.Count > 0 Then
 
             System.Windows.Forms.Clipboard.SetDataObject((DataGridView1.GetClipboardContent))
 

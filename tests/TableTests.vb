@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Drawing
 Imports System.Reflection
 Imports MapMorphy.My
 
@@ -453,6 +454,107 @@ Public Class TableTests
                     End Function)
         Assert.Equal({"erreur de saisie"}, TakeMessages())
         Assert.Equal("False False|True 7", r)
+    End Sub
+
+    Private Shared Sub Mouse(c As Control, x As Integer, y As Integer, name As String)
+        GetType(Control).GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
+    End Sub
+
+    ''' <summary>Mouse down (and up unless told not to) on a cell of the grid.</summary>
+    Private Shared Sub ClickCell(g As DataGridView, col As Integer, row As Integer, Optional up As Boolean = True)
+        Dim c = g.GetCellDisplayRectangle(col, row, False)
+        Mouse(g, c.X + c.Width \ 2, c.Y + c.Height \ 2, "OnMouseDown")
+        If up Then Mouse(g, c.X + c.Width \ 2, c.Y + c.Height \ 2, "OnMouseUp")
+    End Sub
+
+    ''' <summary>The pixel of shape k of the active layer on the map's picture (dx to its right; atTop: on the top edge above it).</summary>
+    Private Shared Function Pixel(k As Integer, Optional dx As Integer = 0, Optional atTop As Boolean = False) As Color
+        Dim m = MyProject.Forms.Principal.AxMap1
+        Dim p = MapMorphy.Module1.activshapefile.Shape(k).Point(0)
+        Dim a, b As Double
+        m.ProjToPixel(p.x, p.y, a, b)
+        Using bmp As New Bitmap(m.Width, m.Height)
+            m.DrawToBitmap(bmp, New Rectangle(0, 0, m.Width, m.Height))
+            Return bmp.GetPixel(CInt(a) + dx, If(atTop, 2, CInt(b)))
+        End Using
+    End Function
+
+    Private Shared Function View() As String
+        Dim ex As MapWinGIS.Extents = MyProject.Forms.Principal.AxMap1.Extents
+        Return Math.Round((ex.xMin + ex.xMax) / 2, 6) & ";" & Math.Round((ex.yMin + ex.yMax) / 2, 6) & ";" & Math.Round(ex.xMax - ex.xMin, 6)
+    End Function
+
+    <Fact>
+    Public Sub A_cell_click_on_a_selected_row_zooms_to_moves_to_or_locates_its_shape()
+        Dim t = Open()
+        Dim r = Run(Function()
+                        Dim g = t.DataGridView1, sf = MapMorphy.Module1.activshapefile
+                        Dim at = Function(k As Integer, w As String) Math.Round(sf.Shape(k).Point(0).x, 6) & ";" & Math.Round(sf.Shape(k).Point(0).y, 6) & ";" & w
+                        Press(t.Tout_selToolStripMenuItem)
+                        Dim width = View().Split(";"c)(2)
+                        Press(t.ZoomerToolStripMenuItem1)
+                        ClickCell(g, 1, 2)
+                        Dim zoom = View() = at(2, width)
+                        Dim item = t.ToolStripSplitButton2.DropDownItems(0)
+                        item.Select()
+                        item.PerformClick()
+                        ClickCell(g, 1, 0)
+                        Dim move = View() = at(0, width) AndAlso t.ToolStripSplitButton2.Text = "Se déplacer"
+                        Press(t.SituerToolStripMenuItem)
+                        ClickCell(g, 1, 3, False)
+                        Dim red = Function(c As Color) c.R > 200 AndAlso c.G < 200 AndAlso c.B < 200
+                        Dim cross = red(Pixel(3, 0, True)) AndAlso Not red(Pixel(3, 3, True))
+                        Mouse(g, 0, 0, "OnMouseUp")
+                        Return zoom & " " & move & " " & (View() = at(0, width)) & " " & cross & " " & red(Pixel(3, 0, True))
+                    End Function)
+        Assert.Equal("True True True True False", r)
+    End Sub
+
+    <Fact>
+    Public Sub The_view_freezes_columns_goes_to_the_bottom_and_top_and_to_the_reference_field()
+        Dim t = Open()
+        Dim r = Run(Function()
+                        Dim g = t.DataGridView1
+                        t.Size = New Size(200, 190)
+                        Press(t.AllerEnBasToolStripMenuItem)
+                        Dim rows = g.FirstDisplayedScrollingRowIndex.ToString
+                        Press(t.AllerEnHautToolStripMenuItem)
+                        rows &= " " & g.FirstDisplayedScrollingRowIndex
+                        t.ToolStripComboBox1.SelectedIndex = 1
+                        g.FirstDisplayedScrollingColumnIndex = 0
+                        Press(t.ToolStripButton8)
+                        Dim field = g.FirstDisplayedScrollingColumnIndex & "," & t.ToolStripLabel3.Text
+                        Press(t.FigerÀGaucheToolStripMenuItem)
+                        Dim frozen = String.Join(",", g.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderCell.Style.BackColor.Name)) & "," & g.Columns(1).Frozen
+                        Press(t.LibérerToolStripMenuItem)
+                        Return rows & " " & field & " " & frozen & " " & String.Join(",", g.Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.Frozen))
+                    End Function)
+        Assert.Equal("4 0 1,INTEGER_FIELD Orchid,Orchid,True False,False", r)
+    End Sub
+
+    <Fact>
+    Public Sub Copy_puts_the_selected_rows_with_their_headers_on_the_clipboard()
+        Dim t = Open()
+        Dim r = Run(Function()
+                        Clipboard.SetText("avant")
+                        Press(t.CopierToolStripMenuItem)
+                        Dim before = Clipboard.GetText()
+                        Query(t, "[Code_pt] >= 4")
+                        Press(t.CopierToolStripMenuItem)
+                        Return before & "|" & Clipboard.GetText().Replace(vbCr, "").Replace(vbLf, "/").Replace(vbTab, " ")
+                    End Function)
+        Assert.Equal("avant| ID Code_pt/ 3 4/ 4 5", r)
+    End Sub
+
+    <Fact>
+    Public Sub The_image_button_shows_only_the_clicked_row_s_category_in_red()
+        Dim t = Open()
+        Dim r = Run(Function()
+                        ClickCell(t.DataGridView1, 1, 3)
+                        Press(t.ToolStripButton11)
+                        Return String.Join(",", Enumerable.Range(0, 5).Select(Function(k) Pixel(k).ToArgb() And &HFFFFFF))
+                    End Function)
+        Assert.Equal("16711422,16711422,10223616,16711422,16711422", r)
     End Sub
 
     Private Class Tolerance
