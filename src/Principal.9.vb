@@ -529,10 +529,12 @@ Partial Public Class Principal
         If sender Is ToolStripButton8 Then cible = bas
         ToolStripButton5.Image = My.Resources.applicationgris
         ToolStripButton8.Image = My.Resources.applicationgris
-        If SplitContainer2.SplitterDistance = cible Then
+        ' The container may keep the splitter a pixel short of the target: a press that moves nothing gives the view back.
+        Dim avant As Integer = SplitContainer2.SplitterDistance
+        SplitContainer2.SplitterDistance = cible
+        If SplitContainer2.SplitterDistance = avant Then
             SplitContainer2.SplitterDistance = CInt(SplitContainer2.Height / 2)
         Else
-            SplitContainer2.SplitterDistance = cible
             CType(sender, ToolStripButton).Image = My.Resources.applicationvert
         End If
         croixpremEMEG()

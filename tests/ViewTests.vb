@@ -1,0 +1,219 @@
+Imports System.IO
+Imports System.Reflection
+Imports MapMorphy.My
+Imports MapWinGIS
+Imports AxMapWinGIS
+
+''' <summary>
+''' Principal's view tools on a type-3 project (three maps): the detached view window (Vue), going to
+''' X/Y coordinates (XY), the panel buttons of the view layout, and every form opening once.
+''' </summary>
+Public Class ViewTests
+    Private Shared Function P() As MapMorphy.Principal
+        Return MyProject.Forms.Principal
+    End Function
+
+    Private Shared Sub Raise(target As Object, what As String, e As EventArgs)
+        target.GetType().GetMethod("On" & what, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(target, {e})
+    End Sub
+
+    Private Shared Sub Press(item As ToolStripItem)
+        Raise(item, "Click", EventArgs.Empty)
+    End Sub
+
+    ''' <summary>Images, external reference and locations loaded in a new type-3 project; with the analysis (Ajustement, Grilles, ACP) if asked.</summary>
+    Private Shared Function Load3(Optional acp As Boolean = False) As String
+        Run(Sub()
+                MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
+                MapMorphy.Module1.model = False
+            End Sub)
+        Dim data As String = Project.Start(3)
+        Project.Choose(Function() MyProject.Forms.Chargement.ButtonPOINT, Path.Combine(data, "points.shp"))
+        Run(Sub() MyProject.Forms.Chargement.RadioButton1.Checked = True)
+        Project.Choose(Function() MyProject.Forms.Chargement.ButtonPOINTb, Path.Combine(data, "reference.shp"))
+        Run(Sub() Commit(MyProject.Forms.Chargement.ComboBox1b, "Code_pt"))
+        Project.Choose(Function() MyProject.Forms.Chargement.Button5, Path.Combine(data, "locations.shp"))
+        Run(Sub() Commit(MyProject.Forms.Chargement.ComboBox2, "Code_img"))
+        Replies.Enqueue(DialogResult.Yes)
+        Run(Sub()
+                Click(MyProject.Forms.Chargement.Button3)
+                MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
+                If acp Then
+                    P().AjustementToolStripMenuItem1.PerformClick()
+                    Click(MyProject.Forms.Ajustement.Button1)
+                    Click(MyProject.Forms.Grilles.Button1)
+                    P().ACPToolStripMenuItem.PerformClick()
+                    MyProject.Forms.ACP.CheckBox3.Checked = True
+                    MyProject.Forms.ACP.ComboBox6.SelectedIndex = 2
+                    Click(MyProject.Forms.ACP.Button1)
+                End If
+                Raise(P().TabControl1, "MouseEnter", EventArgs.Empty)
+            End Sub)
+        TakeMessages()
+        Return Path.Combine(data, "essai")
+    End Function
+
+    Private Shared Function Box(map As AxMap) As Double()
+        Dim e As Extents = map.Extents
+        Return {e.xMin, e.yMin, e.xMax, e.yMax}
+    End Function
+
+    ''' <summary>The pixel of a map point.</summary>
+    Private Shared Function Px(map As AxMap, x As Double, y As Double) As Drawing.Point
+        Dim a, b As Double
+        map.ProjToPixel(x, y, a, b)
+        Return New Drawing.Point(CInt(Math.Round(a)), CInt(Math.Round(b)))
+    End Function
+
+    ''' <summary>Whether the painted map shows red (blended for thin smoothed lines) within 2 pixels of a pixel.</summary>
+    Private Shared Function Red(map As AxMap, pt As Drawing.Point) As Boolean
+        Using bmp As New Drawing.Bitmap(map.Width, map.Height)
+            Using g = Drawing.Graphics.FromImage(bmp)
+                Raise(map, "Paint", New PaintEventArgs(g, New Drawing.Rectangle(0, 0, map.Width, map.Height)))
+            End Using
+            For x As Integer = pt.X - 2 To pt.X + 2
+                For y As Integer = pt.Y - 2 To pt.Y + 2
+                    Dim k = bmp.GetPixel(x, y)
+                    If k.R > 180 AndAlso CInt(k.R) - k.G > 90 AndAlso CInt(k.R) - k.B > 90 Then Return True
+                Next
+            Next
+            Return False
+        End Using
+    End Function
+
+    Private Shared Function Names(map As AxMap) As String()
+        Return Enumerable.Range(0, map.NumLayers).Select(Function(i) map.LayerName(map.LayerHandle(i))).ToArray()
+    End Function
+
+    ''' <summary>The files of the visible layers of a map, in order.</summary>
+    Private Shared Function Shown(map As AxMap) As String()
+        Return Enumerable.Range(0, map.NumLayers).Where(Function(i) map.LayerVisible(map.LayerHandle(i))).Select(Function(i) CType(map.GetObject(map.LayerHandle(i)), Shapefile).Filename).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub Vue_copies_the_visible_layers_of_its_map_and_zooms_pans_and_refreshes()
+        Load3(True)
+        Run(Sub()
+                Dim m = P().AxMap1
+                Press(P().ToolStripButton54)
+                Dim v = Application.OpenForms.OfType(Of MapMorphy.Vue)().Single()
+                Dim a = v.AxMapvue
+                Assert.True(v.Visible)
+                Assert.Equal("vue FO 1", v.Text)
+                Assert.True(m.NumLayers > 2)
+                Assert.Equal(Shown(m), Shown(a))
+                Assert.Equal(a.NumLayers, Shown(a).Length)
+                Dim bm = Box(m), ba = Box(a)
+                Assert.Equal(bm(0) + bm(2), ba(0) + ba(2), 6)
+                Assert.Equal(bm(1) + bm(3), ba(1) + ba(3), 6)
+                Assert.True(ba(0) <= bm(0) + 0.000001 AndAlso ba(1) <= bm(1) + 0.000001 AndAlso ba(2) >= bm(2) - 0.000001 AndAlso ba(3) >= bm(3) - 0.000001)
+                Dim w = Box(a)(2) - Box(a)(0)
+                Press(v.ToolStripButton2)
+                Assert.Equal(w / 2, Box(a)(2) - Box(a)(0), 6)
+                Press(v.ToolStripButton3)
+                Assert.Equal(w, Box(a)(2) - Box(a)(0), 6)
+                Press(v.ToolStripButton4)
+                Assert.Equal(tkCursorMode.cmPan, a.CursorMode)
+                Press(v.ToolStripButton2)
+                Press(v.ToolStripButton5)
+                Dim f = Box(a), r = m.get_Shapefile(m.get_LayerHandle(0)).Extents
+                Assert.True(f(0) <= r.xMin AndAlso f(1) <= r.yMin AndAlso f(2) >= r.xMax AndAlso f(3) >= r.yMax)
+                'Une couche cachée dans la légende disparaît de la vue à l'actualisation
+                Dim n = Shown(m).Length
+                MyProject.Forms.Contrôle.Legend1.Layers(0).Visible = False
+                Press(v.ToolStripButton6)
+                Assert.Equal(Shown(m), Shown(a))
+                Assert.Equal(n - 1, a.NumLayers)
+                Press(v.ToolStripButton1)
+                Assert.False(v.Visible)
+                Press(P().ToolStripButton57)
+                Dim g = Application.OpenForms.OfType(Of MapMorphy.Vue)().Single(Function(x) x.Visible)
+                Assert.Equal("vue EG 1", g.Text)
+                Assert.Equal(Shown(P().AxMap3), Shown(g.AxMapvue))
+                Assert.True(g.AxMapvue.NumLayers > 0)
+                g.Close()
+                v.Close()
+                MyProject.Forms.Contrôle.Legend1.Layers(0).Visible = True
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub XY_moves_zooms_and_locates_the_typed_point_with_a_cross()
+        Load3()
+        Run(Sub()
+                Dim m = P().AxMap1
+                Dim layers = Names(m)
+                Press(P().ToolStripButton48)
+                Dim xy = MyProject.Forms.XY
+                Assert.True(xy.Visible)
+                xy.TextBox1.Text = "12"
+                xy.TextBox2.Text = "7"
+                Dim w = Box(m)(2) - Box(m)(0)
+                xy.RadioButton1.Checked = True
+                Click(xy.Button1)
+                Dim b = Box(m)
+                Assert.Equal(12, (b(0) + b(2)) / 2, 6)
+                Assert.Equal(7, (b(1) + b(3)) / 2, 6)
+                Assert.Equal(w, b(2) - b(0), 6)
+                Dim c = Px(m, 12, 7)
+                Assert.True(Red(m, New Drawing.Point(c.X + 20, c.Y)) AndAlso Red(m, New Drawing.Point(c.X, c.Y - 20)), "cross 1")
+                Click(xy.Button2)
+                Assert.False(Red(m, New Drawing.Point(c.X + 20, c.Y)), "cleared")
+                xy.RadioButton2.Checked = True
+                Click(xy.Button1)
+                b = Box(m)
+                Assert.Equal(12, (b(0) + b(2)) / 2, 6)
+                Assert.Equal(7, (b(1) + b(3)) / 2, 6)
+                Assert.True(b(0) <= -88 AndAlso b(2) >= 112 AndAlso b(1) <= -93 AndAlso b(3) >= 107 AndAlso Math.Min(b(2) - b(0), b(3) - b(1)) < 250, String.Join(";", b))
+                Assert.Equal(layers, Names(m))
+                c = Px(m, 12, 7)
+                Assert.True(Red(m, Px(m, 37, 7)) AndAlso Red(m, Px(m, 12, 32)), "cross 2")
+                Click(xy.Button2)
+                xy.RadioButton3.Checked = True
+                Dim pt = Px(m, 12, 7)
+                Raise(xy.Button1, "MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+                Assert.True(Red(m, New Drawing.Point(5, pt.Y)) AndAlso Red(m, New Drawing.Point(pt.X, 5)), "situer")
+                Raise(xy.Button1, "MouseUp", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+                Assert.False(Red(m, New Drawing.Point(5, pt.Y)), "situer off")
+                xy.Close()
+            End Sub)
+        Assert.Empty(TakeMessages())
+    End Sub
+
+    <Fact>
+    Public Sub Panel_buttons_enlarge_the_views_and_make_one_the_main_view()
+        Load3()
+        Run(Sub()
+                Dim s1 = P().SplitContainer1, s2 = P().SplitContainer2
+                Press(P().ToolStripButton3)
+                Assert.True(s1.Panel2Collapsed)
+                Press(P().ToolStripButton3)
+                Assert.False(s1.Panel2Collapsed)
+                Dim img = P().ToolStripButton5.Image
+                Press(P().ToolStripButton5)
+                Assert.InRange(s2.Panel2.Height, 0, s2.Panel2MinSize + 1)
+                Assert.NotSame(img, P().ToolStripButton5.Image)
+                Press(P().ToolStripButton5)
+                Assert.InRange(s2.SplitterDistance, s2.Height \ 2 - 1, s2.Height \ 2 + 1)
+                Press(P().ToolStripButton8)
+                Assert.Equal(s2.Panel1MinSize, s2.SplitterDistance)
+                Press(P().ToolStripButton8)
+                Assert.InRange(s2.SplitterDistance, s2.Height \ 2 - 1, s2.Height \ 2 + 1)
+                'Vue du panneau 2 (ACP) puis du panneau 3 (géographie) en vue principale
+                Press(P().ToolStripButton6)
+                Assert.Equal("acp", MapMorphy.Module1.princ)
+                Assert.Same(s1.Panel1, P().TabControl2.Parent)
+                Assert.Same(s2.Panel1, P().TabControl1.Parent)
+                Press(P().ToolStripButton9)
+                Assert.Equal("geo", MapMorphy.Module1.princ)
+                Assert.Same(s1.Panel1, P().TabControl3.Parent)
+                Assert.Same(s2.Panel1, P().TabControl2.Parent)
+                Assert.Same(s2.Panel2, P().TabControl1.Parent)
+                Assert.True(P().ToolStripButton34.Visible AndAlso P().ToolStripButton57.Visible)
+                Press(P().ToolStripButton9)
+                Assert.Equal("form", MapMorphy.Module1.princ)
+                Assert.Same(s1.Panel1, P().TabControl1.Parent)
+            End Sub)
+        Assert.Empty(TakeMessages())
+    End Sub
+End Class
