@@ -449,7 +449,7 @@ Partial Public Class Principal
         End If
     End Sub
 
-    'Disposition des vues
+    'Disposition des vues (after a change the cross is redrawn as after a zoom, by majcroix: croixpremEMEG needs a selection)
     Private Sub TabControl1_DoubleClick(sender As Object, e As EventArgs) Handles TabControl1.DoubleClick
         vueforme()
     End Sub
@@ -490,7 +490,7 @@ Partial Public Class Principal
         dblclicksplit1 = True
         SplitContainer1.SplitterDistance = CInt(Me.Width / 2)
         SplitContainer1.Refresh()
-        croixpremEMEG()
+        majcroix()
     End Sub
 
     Private Sub SplitContainer1_MouseLeave(sender As Object, e As EventArgs) Handles SplitContainer1.MouseLeave
@@ -502,23 +502,23 @@ Partial Public Class Principal
         If Not dblclicksplit1 Then
             SplitContainer1.SplitterDistance = e.X
             SplitContainer1.Refresh()
-            croixpremEMEG()
+            majcroix()
         End If
     End Sub
 
     Private Sub SplitContainer1_SplitterMoved(sender As Object, e As SplitterEventArgs) Handles SplitContainer1.SplitterMoved
-        If Me.Visible Then croixpremEMEG()
+        If Me.Visible Then majcroix()
     End Sub
 
     Private Sub Principal_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
-        If Me.Visible Then croixpremEMEG()
+        If Me.Visible Then majcroix()
     End Sub
 
     ' ToolStripButton3: the main view takes the whole width, or gives it back.
     Private Sub ToolStripButton3_Click(sender As Object, e As EventArgs) Handles ToolStripButton3.Click
         SplitContainer1.Panel2Collapsed = Not SplitContainer1.Panel2Collapsed
         ToolStripButton3.Checked = SplitContainer1.Panel2Collapsed
-        croixpremEMEG()
+        majcroix()
     End Sub
 
     ' ToolStripButton5 / 8: the second / third view takes the whole height of its column, or gives it back.
@@ -537,7 +537,7 @@ Partial Public Class Principal
         Else
             CType(sender, ToolStripButton).Image = My.Resources.applicationvert
         End If
-        croixpremEMEG()
+        majcroix()
     End Sub
 
     ' ToolStripButton6 / 9: the view of the second / third panel becomes the main one.
@@ -551,7 +551,7 @@ Partial Public Class Principal
         ElseIf TabControl3.Parent Is panneau Then
             geoprinc()
         End If
-        croixpremEMEG()
+        majcroix()
     End Sub
 
 End Class

@@ -216,4 +216,85 @@ Public Class ViewTests
             End Sub)
         Assert.Empty(TakeMessages())
     End Sub
+    ''' <summary>Shows a form from its place in the program where that is one or two steps, else its default instance.</summary>
+    Private Shared Sub Open(name As String, table As MapMorphy.Table)
+        Select Case name
+            Case "Mesure" : Press(P().UnePolyligneToolStripMenuItem)
+            Case "Identifier"
+                'Une sélection d'abord : cadre sur la carte ACP avec l'outil de sélection
+                Press(P().ToolStripButton23)
+                Raise(P().TabControl2, "MouseEnter", EventArgs.Empty)
+                Dim m = P().AxMap2
+                Raise(m, "MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+                Raise(m, "MouseMove", New MouseEventArgs(MouseButtons.Left, 0, m.Width - 2, m.Height - 2, 0))
+                Raise(m, "MouseUp", New MouseEventArgs(MouseButtons.Left, 1, m.Width - 2, m.Height - 2, 0))
+                Raise(P().ToolStripButton22, "MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+                Press(P().ToolStripButton50)
+            Case "XY" : Press(P().ToolStripButton48)
+            Case "Vue" : Press(P().ToolStripButton54)
+            Case "TestEspaceTangent2" : Press(P().ToolStripButton55)
+            Case "Table" : Press(P().ToolStripButton53)
+            Case "Calculatrice" : Press(table.CalculerToolStripMenuItem)
+            Case "Fonctions" : Press(table.FonctionToolStripMenuItem)
+            Case "Géométrie" : Press(table.GéométrieToolStripMenuItem)
+            Case "SymbologiePOINT" : Layers.Menu("Points_de_référence", Function(c) c.SymbologieToolStripMenuItem)
+            Case Else
+                CType(GetType(MyProject.MyForms).GetProperty(name).GetValue(MyProject.Forms), Form).Show()
+        End Select
+    End Sub
+
+    <Fact>
+    Public Sub Every_form_opens_after_the_PCA_and_the_re_imaged_buttons_change()
+        Load3(True)
+        Dim names As String() = GetType(MyProject.MyForms).GetProperties().Where(Function(q) GetType(Form).IsAssignableFrom(q.PropertyType)).Select(Function(q) q.Name).ToArray()
+        Dim errors As New List(Of String)
+        Dim onError As Threading.ThreadExceptionEventHandler = Sub(o, e) errors.Add(e.Exception.ToString())
+        Dim table As MapMorphy.Table = Nothing
+        Dim essai = Sub(n As String)
+                        Run(Sub()
+                                Dim before = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible).ToList()
+                                Dim k = errors.Count
+                                Try
+                                    Open(n, table)
+                                    Application.DoEvents()
+                                    If Not Application.OpenForms.Cast(Of Form).Any(Function(f) f.GetType().Name = n AndAlso f.Visible) Then errors.Add(n & " not shown")
+                                    For Each f In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Visible AndAlso Not before.Contains(x)).ToList()
+                                        If TypeOf f Is MapMorphy.Démarrage Then f.Hide() Else f.Close()
+                                    Next
+                                    Application.DoEvents()
+                                Catch ex As Exception
+                                    errors.Add(ex.ToString())
+                                End Try
+                                If errors.Count > k Then errors.Insert(k, "--- " & n & " (messages: " & String.Join(" / ", TakeMessages()) & ")")
+                            End Sub)
+                    End Sub
+        Run(Sub() AddHandler System.Windows.Forms.Application.ThreadException, onError)
+        table = Run(Function()
+                        Open("Table", Nothing)
+                        Return Application.OpenForms.OfType(Of MapMorphy.Table)().Last()
+                    End Function)
+        'Images changées par le code : agrandir la vue 2 (vert), puis la vue 3 (la 2 en gris) ; édition de la table
+        Dim images = Run(Function()
+                             Dim r As New List(Of Drawing.Image) From {P().ToolStripButton5.Image, P().ToolStripButton8.Image}
+                             Press(P().ToolStripButton5)
+                             r.Add(P().ToolStripButton5.Image)
+                             Press(P().ToolStripButton8)
+                             r.AddRange({P().ToolStripButton5.Image, P().ToolStripButton8.Image, table.ToolStripButton5.Image, table.ToolStripButton7.Image})
+                             Press(table.ToolStripButton5)
+                             r.AddRange({table.ToolStripButton5.Image, table.ToolStripButton7.Image})
+                             Press(table.ToolStripButton7)
+                             r.Add(table.ToolStripButton5.Image)
+                             Return r
+                         End Function)
+        'Symboles n'a pas encore d'accès (grille de SymbologiePOINT, issue 13) ni d'état sensé : aucune couche de la carte des formes n'a de catégories
+        For Each n As String In names.Except({"Identifier", "Symboles"})
+            essai(n)
+        Next
+        Run(Sub() table.Close())
+        'Identifier une fois la table fermée : une table ouverte réserve la sélection à sa carte
+        essai("Identifier")
+        Run(Sub() RemoveHandler System.Windows.Forms.Application.ThreadException, onError)
+        Assert.True(errors.Count = 0, String.Join(vbLf, errors))
+        Assert.Equal(10, images.Distinct().Count())
+    End Sub
 End Class
