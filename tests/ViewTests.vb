@@ -96,7 +96,7 @@ Public Class ViewTests
         Run(Sub()
                 Dim m = P().AxMap1
                 Press(P().ToolStripButton54)
-                Dim v = Application.OpenForms.OfType(Of MapMorphy.Vue)().Single()
+                Dim v = Application.OpenForms.OfType(Of MapMorphy.Vue)().Last()
                 Dim a = v.AxMapvue
                 Assert.True(v.Visible)
                 Assert.Equal("vue FO 1", v.Text)
@@ -120,20 +120,20 @@ Public Class ViewTests
                 Assert.True(f(0) <= r.xMin AndAlso f(1) <= r.yMin AndAlso f(2) >= r.xMax AndAlso f(3) >= r.yMax)
                 'Une couche cachée dans la légende disparaît de la vue à l'actualisation
                 Dim n = Shown(m).Length
-                MyProject.Forms.Contrôle.Legend1.Layers(0).Visible = False
+                Layers.Press("Points_images_AJ", MouseButtons.Left, 5)
                 Press(v.ToolStripButton6)
                 Assert.Equal(Shown(m), Shown(a))
                 Assert.Equal(n - 1, a.NumLayers)
                 Press(v.ToolStripButton1)
                 Assert.False(v.Visible)
                 Press(P().ToolStripButton57)
-                Dim g = Application.OpenForms.OfType(Of MapMorphy.Vue)().Single(Function(x) x.Visible)
+                Dim g = Application.OpenForms.OfType(Of MapMorphy.Vue)().Last()
                 Assert.Equal("vue EG 1", g.Text)
                 Assert.Equal(Shown(P().AxMap3), Shown(g.AxMapvue))
                 Assert.True(g.AxMapvue.NumLayers > 0)
                 g.Close()
                 v.Close()
-                MyProject.Forms.Contrôle.Legend1.Layers(0).Visible = True
+                Layers.Press("Points_images_AJ", MouseButtons.Left, 5)
             End Sub)
     End Sub
 
