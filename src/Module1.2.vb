@@ -449,12 +449,11 @@ L0:
 
     ''' <summary>
     ''' Sets the selection-layer globals from the current tab's legend. It does not check that the
-    ''' map has layers, and it does nothing on tab 2.
+    ''' map has layers.
     ''' </summary>
     Public Sub layselect()
 
-        ' Tab 0 is read only when Interfacex is 1 or 2.
-        If Interfacex = 1 Or Interfacex = 2 Then
+        If Interfacex = 1 Or Interfacex = 2 Or Interfacex = 3 Then
 
             If Contrôle.TabControl1.SelectedIndex = 0 Then
 
@@ -474,7 +473,7 @@ L0:
 
         End If
 
-        If Interfacex = 2 And Contrôle.TabControl1.SelectedIndex = 1 Then
+        If (Interfacex = 2 Or Interfacex = 3) And Contrôle.TabControl1.SelectedIndex = 1 Then
 
             selposit = Principal.AxMap2.LayerPosition(Contrôle.Legend2.SelectedLayer)
             sellay = Principal.AxMap2.LayerHandle(selposit)
@@ -487,6 +486,21 @@ L0:
             intersel = False
             ' codeselect uses the same tab-plus-handle key format as the table windows.
             codeselect = "1" & sellay
+
+        End If
+
+        If Interfacex = 3 And Contrôle.TabControl1.SelectedIndex = 2 Then
+
+            selposit = Principal.AxMap3.LayerPosition(Contrôle.Legend3.SelectedLayer)
+            sellay = Principal.AxMap3.LayerHandle(selposit)
+
+            selshapefile = Principal.AxMap3.GetObject(sellay)
+            selnom = Principal.AxMap3.LayerName(sellay)
+            Dim J As Integer = selnom.LastIndexOf(" (")
+            selnom = Left(selnom, J)
+            selnom = RTrim(selnom)
+            intersel = False
+            codeselect = "2" & sellay
 
         End If
 

@@ -343,13 +343,16 @@ Partial Module Module1
     Public Sub tab()
 
         ' When no branch matches, tabselect keeps its previous value.
-        If (Interfacex = 1 Or Interfacex = 2) AndAlso Contrôle.TabControl1.SelectedIndex = 0 Then
+        If (Interfacex = 1 Or Interfacex = 2 Or Interfacex = 3) AndAlso Contrôle.TabControl1.SelectedIndex = 0 Then
             tabselect = 0
         End If
 
-        ' Page index 1 counts only at level 2.
-        If (Interfacex = 2 AndAlso Contrôle.TabControl1.SelectedIndex = 1) Then
+        If ((Interfacex = 2 Or Interfacex = 3) AndAlso Contrôle.TabControl1.SelectedIndex = 1) Then
             tabselect = 1
+        End If
+
+        If (Interfacex = 3 AndAlso Contrôle.TabControl1.SelectedIndex = 2) Then
+            tabselect = 2
         End If
     End Sub
 

@@ -84,6 +84,8 @@ Public Class GeoTests
         eg.Close()
         Assert.Equal("images_EG (0/6)", Run(Function() MyProject.Forms.Principal.AxMap3.get_LayerName(MapMorphy.Module1.sellayb)))
         Assert.Equal(6, Run(Function() MapMorphy.Module1.selshapefile2.NumShapes))
+        Dim ax = Run(Function() MyProject.Forms.Principal.AxMap1)
+        Assert.Contains("Points_de_référence (0/5)", Run(Function() Enumerable.Range(0, ax.NumLayers).Select(Function(i) ax.get_LayerName(ax.get_LayerHandle(i))).ToArray()))
     End Sub
 
     <Fact>
