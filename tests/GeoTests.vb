@@ -9,34 +9,13 @@ Imports MapWinGIS
 Public Class GeoTests
     ''' <summary>Images, external reference, locations (Code_img) and a geographic layer loaded, then Ajustement, Grilles and ACP.</summary>
     Private Shared Function Acp3() As String
-        Run(Sub()
-                MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
-                MapMorphy.Module1.model = False
-            End Sub)
-        Dim data As String = Project.Start(3)
-        TakeMessages()
-        Project.Choose(Function() MyProject.Forms.Chargement.ButtonPOINT, Path.Combine(data, "points.shp"))
-        Run(Sub() MyProject.Forms.Chargement.RadioButton1.Checked = True)
-        Project.Choose(Function() MyProject.Forms.Chargement.ButtonPOINTb, Path.Combine(data, "reference.shp"))
-        Run(Sub() Project.Commit(MyProject.Forms.Chargement.ComboBox1b, "Code_pt"))
-        Project.Choose(Function() MyProject.Forms.Chargement.Button5, Path.Combine(data, "locations.shp"))
-        Run(Sub() Project.Commit(MyProject.Forms.Chargement.ComboBox2, "Code_img"))
-        Project.Choose(Function() MyProject.Forms.Chargement.Button2, Path.Combine(data, "zones.shp"))
-        Replies.Enqueue(DialogResult.Yes)
-        Run(Sub()
-                Click(MyProject.Forms.Chargement.Button3)
-                MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
-            End Sub)
-        'Sans illustration, seule la grille sera déformée : Oui
+        Dim data As String = Project.Load(3)
+        Run(Sub() MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage)
         Assert.Single(TakeMessages())
         Run(Sub()
                 MyProject.Forms.Principal.AjustementToolStripMenuItem1.PerformClick()
                 Click(MyProject.Forms.Ajustement.Button1)
-                Click(MyProject.Forms.Grilles.Button1)
-                MyProject.Forms.Principal.ACPToolStripMenuItem.PerformClick()
-                MyProject.Forms.ACP.CheckBox3.Checked = True
-                MyProject.Forms.ACP.ComboBox6.SelectedIndex = 2
-                Click(MyProject.Forms.ACP.Button1)
+                Project.Pca()
             End Sub)
         Return Path.Combine(data, "essai")
     End Function
@@ -52,12 +31,6 @@ Public Class GeoTests
         Return proj
     End Function
 
-    Private Shared Function Ouvrir(chemin As String) As Shapefile
-        Dim sf As New Shapefile
-        Assert.True(sf.Open(chemin), chemin)
-        Return sf
-    End Function
-
     Private Shared Function Champ(sf As Shapefile, nom As String) As Integer
         Return Enumerable.Range(0, sf.NumFields).Single(Function(f) sf.Field(f).Name = nom)
     End Function
@@ -66,8 +39,8 @@ Public Class GeoTests
     Public Sub ACP_of_a_type_3_project_places_each_image_at_its_location_in_images_EG()
         Dim proj As String = Acp3()
         Assert.Empty(TakeMessages())
-        Dim em As Shapefile = Ouvrir(Path.Combine(proj, "ACP", "Images_EM.shp"))
-        Dim eg As Shapefile = Ouvrir(Path.Combine(proj, "Localisation", "images_EG.shp"))
+        Dim em As Shapefile = PipelineTests.Ouvrir(Path.Combine(proj, "ACP", "Images_EM.shp"))
+        Dim eg As Shapefile = PipelineTests.Ouvrir(Path.Combine(proj, "Localisation", "images_EG.shp"))
         Assert.Equal(6, eg.NumShapes)
         Assert.Equal(Enumerable.Range(0, em.NumFields).Select(Function(f) em.Field(f).Name), Enumerable.Range(0, eg.NumFields).Select(Function(f) eg.Field(f).Name))
         Assert.Contains("F5", Enumerable.Range(0, eg.NumFields).Select(Function(f) eg.Field(f).Name))
@@ -92,8 +65,8 @@ Public Class GeoTests
     Public Sub Grille_géo_averages_the_scores_of_the_images_in_each_cell()
         Dim proj As String = Grille("5")
         Assert.Empty(TakeMessages())
-        Dim eg As Shapefile = Ouvrir(Path.Combine(proj, "Localisation", "images_EG.shp"))
-        Dim g As Shapefile = Ouvrir(Path.Combine(proj, "Grilles", "Grillegeo_G.shp"))
+        Dim eg As Shapefile = PipelineTests.Ouvrir(Path.Combine(proj, "Localisation", "images_EG.shp"))
+        Dim g As Shapefile = PipelineTests.Ouvrir(Path.Combine(proj, "Grilles", "Grillegeo_G.shp"))
         Assert.Equal({"ID", "Fact1", "Fact2", "Fact3", "Fact4", "Fact5", "Fact6"}, Enumerable.Range(0, g.NumFields).Select(Function(f) g.Field(f).Name).ToArray())
         'Étendue des localisations (100–120, 200–220) élargie de 10 : mailles de 40 / 5 = 8, 40 / 8 + 0,5 arrondi à 6 par côté
         Assert.Equal(36, g.NumShapes)
@@ -112,7 +85,7 @@ Public Class GeoTests
         Next
         Assert.Equal(6, attendu.Count)
         'Grillegeo2 : les seules mailles renseignées, renumérotées
-        Dim g2 As Shapefile = Ouvrir(Path.Combine(proj, "Grilles", "Grillegeo2_G.shp"))
+        Dim g2 As Shapefile = PipelineTests.Ouvrir(Path.Combine(proj, "Grilles", "Grillegeo2_G.shp"))
         Assert.Equal(6, g2.NumShapes)
         For c As Integer = 0 To 5
             Assert.Equal(CDbl(c), CDbl(g2.CellValue(0, c)))

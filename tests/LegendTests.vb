@@ -28,29 +28,14 @@ Public Module Layers
     ''' <summary>LoadStyled, then Grilles and the ACP (Images_EM on AxMap2).</summary>
     Public Function LoadPca() As String
         Dim proj As String = LoadStyled()
-        Run(Sub()
-                Click(MyProject.Forms.Grilles.Button1)
-                MenuClick(MyProject.Forms.Principal.ACPToolStripMenuItem)
-                MyProject.Forms.ACP.CheckBox3.Checked = True
-                MyProject.Forms.ACP.ComboBox6.SelectedIndex = 2
-                Click(MyProject.Forms.ACP.Button1)
-            End Sub)
+        Run(Sub() Project.Pca())
         TakeMessages()
         Return proj
     End Function
 
     ''' <summary>A type-3 project: images, external reference, locations and zones.shp (geography map, Legend3).</summary>
     Public Function Load3() As String
-        Dim data As String = Project.Start(3)
-        Choose(Function() MyProject.Forms.Chargement.ButtonPOINT, Path.Combine(data, "points.shp"))
-        Run(Sub() MyProject.Forms.Chargement.RadioButton1.Checked = True)
-        Choose(Function() MyProject.Forms.Chargement.ButtonPOINTb, Path.Combine(data, "reference.shp"))
-        Run(Sub() Commit(MyProject.Forms.Chargement.ComboBox1b, "Code_pt"))
-        Choose(Function() MyProject.Forms.Chargement.Button5, Path.Combine(data, "locations.shp"))
-        Run(Sub() Commit(MyProject.Forms.Chargement.ComboBox2, "Code_img"))
-        Choose(Function() MyProject.Forms.Chargement.Button2, Path.Combine(data, "zones.shp"))
-        Replies.Enqueue(DialogResult.Yes)
-        Run(Sub() Click(MyProject.Forms.Chargement.Button3))
+        Dim data As String = Project.Load(3)
         TakeMessages()
         Return Path.Combine(data, "essai")
     End Function

@@ -12,10 +12,6 @@ Public Class ModelTests
     ''' <summary>A type-2 project with links (internal reference) or the illustration (external reference), taken to the PCA;
     ''' the model window open when asked. Returns the project folder.</summary>
     Private Shared Function Projet(liens As Boolean, Optional modele As Boolean = True, Optional points As String = "points.shp", Optional reference As String = "reference.shp") As String
-        Run(Sub()
-                MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
-                MapMorphy.Module1.model = False
-            End Sub)
         Dim data As String = Project.Start(2)
         If points <> "points.shp" Then MapMorphy.Tests.Data.WriteSixLandmarks(data)
         Project.Choose(Function() MyProject.Forms.Chargement.ButtonPOINT, Path.Combine(data, points))
@@ -41,12 +37,7 @@ Public Class ModelTests
         Run(Sub()
                 MyProject.Forms.Principal.AjustementToolStripMenuItem1.PerformClick()
                 Click(MyProject.Forms.Ajustement.Button1)
-                Click(MyProject.Forms.Grilles.Button1)
-                MyProject.Forms.Principal.ACPToolStripMenuItem.PerformClick()
-                Dim f = MyProject.Forms.ACP
-                f.CheckBox3.Checked = True
-                f.ComboBox6.SelectedIndex = 2
-                Click(f.Button1)
+                Project.Pca()
                 If modele Then MyProject.Forms.Principal.ToolStripButton55.PerformClick()
             End Sub)
         Return Path.Combine(data, "essai")

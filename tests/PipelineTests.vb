@@ -11,12 +11,6 @@ Imports MapWinGIS
 Public Class PipelineTests
     ''' <summary>Loads a project and runs Ajustement with the given options (Nothing keeps the form's choice).</summary>
     Private Function Ajuster(type As Integer, Optional total As Boolean? = Nothing, Optional taille As Boolean? = Nothing) As String
-        'Principal, main form of the previous project, must not end the program when Reset closes it;
-        'the model is off, as in a program relaunched for a new project
-        Run(Sub()
-                MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
-                MapMorphy.Module1.model = False
-            End Sub)
         Dim data As String = Project.Load(type)
         Run(Sub() MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage)
         TakeMessages()
@@ -35,14 +29,7 @@ Public Class PipelineTests
 
     Private Function Acp(type As Integer) As String
         Dim proj As String = Ajuster(type)
-        Run(Sub()
-                Click(MyProject.Forms.Grilles.Button1)
-                MyProject.Forms.Principal.ACPToolStripMenuItem.PerformClick()
-                Dim f = MyProject.Forms.ACP
-                f.CheckBox3.Checked = True
-                f.ComboBox6.SelectedIndex = 2
-                Click(f.Button1)
-            End Sub)
+        Run(Sub() Project.Pca())
         Return proj
     End Function
 
@@ -379,10 +366,6 @@ Public Class PipelineTests
     End Sub
     <Fact>
     Public Sub Type_1_fits_the_image_and_warps_grid_and_illustration()
-        Run(Sub()
-                MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
-                MapMorphy.Module1.model = False
-            End Sub)
         Dim data As String = Project.Start(1)
         Project.Choose(Function() MyProject.Forms.Chargement.ButtonPOINT, Path.Combine(data, "image1.shp"))
         Run(Sub() MyProject.Forms.Chargement.RadioButton1.Checked = True)

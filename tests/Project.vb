@@ -85,7 +85,16 @@ Public Module Project
             End Sub)
     End Sub
 
-    ''' <summary>A whole new project of the given type, loaded (Chargement → OK).</summary>
+    ''' <summary>Grilles, then the ACP with k-means (ComboBox6 index 2), as a user goes on after Ajustement; run on the program's thread.</summary>
+    Public Sub Pca()
+        Click(MyProject.Forms.Grilles.Button1)
+        MyProject.Forms.Principal.ACPToolStripMenuItem.PerformClick()
+        MyProject.Forms.ACP.CheckBox3.Checked = True
+        MyProject.Forms.ACP.ComboBox6.SelectedIndex = 2
+        Click(MyProject.Forms.ACP.Button1)
+    End Sub
+
+    ''' <summary>A whole new project of the given type, loaded (Chargement → OK); type 3 with locations (Code_img) and zones.shp.</summary>
     Public Function Load(type As Integer, Optional ln As String = "FR") As String
         Dim data As String = Start(type, ln)
         Choose(Function() MyProject.Forms.Chargement.ButtonPOINT, Path.Combine(data, "points.shp"))
@@ -93,6 +102,13 @@ Public Module Project
         Choose(Function() MyProject.Forms.Chargement.ButtonPOINTb, Path.Combine(data, "reference.shp"))
         Run(Sub() Commit(MyProject.Forms.Chargement.ComboBox1b, "Code_pt"))
         If type = 1 Then Choose(Function() MyProject.Forms.Chargement.ButtonC, Path.Combine(data, "contour.shp"))
+        If type = 3 Then
+            Choose(Function() MyProject.Forms.Chargement.Button5, Path.Combine(data, "locations.shp"))
+            Run(Sub() Commit(MyProject.Forms.Chargement.ComboBox2, "Code_img"))
+            Choose(Function() MyProject.Forms.Chargement.Button2, Path.Combine(data, "zones.shp"))
+            'Sans illustration, seule la grille sera déformée : Oui
+            Replies.Enqueue(DialogResult.Yes)
+        End If
         Run(Sub() Click(MyProject.Forms.Chargement.Button3))
         Return data
     End Function

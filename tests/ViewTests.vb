@@ -21,31 +21,15 @@ Public Class ViewTests
         Raise(item, "Click", EventArgs.Empty)
     End Sub
 
-    ''' <summary>Images, external reference and locations loaded in a new type-3 project; with the analysis (Ajustement, Grilles, ACP) if asked.</summary>
+    ''' <summary>Images, external reference, locations and zones loaded in a new type-3 project; with the analysis (Ajustement, Grilles, ACP) if asked.</summary>
     Private Shared Function Load3(Optional acp As Boolean = False) As String
+        Dim data As String = Project.Load(3)
         Run(Sub()
-                MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
-                MapMorphy.Module1.model = False
-            End Sub)
-        Dim data As String = Project.Start(3)
-        Project.Choose(Function() MyProject.Forms.Chargement.ButtonPOINT, Path.Combine(data, "points.shp"))
-        Run(Sub() MyProject.Forms.Chargement.RadioButton1.Checked = True)
-        Project.Choose(Function() MyProject.Forms.Chargement.ButtonPOINTb, Path.Combine(data, "reference.shp"))
-        Run(Sub() Commit(MyProject.Forms.Chargement.ComboBox1b, "Code_pt"))
-        Project.Choose(Function() MyProject.Forms.Chargement.Button5, Path.Combine(data, "locations.shp"))
-        Run(Sub() Commit(MyProject.Forms.Chargement.ComboBox2, "Code_img"))
-        Replies.Enqueue(DialogResult.Yes)
-        Run(Sub()
-                Click(MyProject.Forms.Chargement.Button3)
                 MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
                 If acp Then
                     P().AjustementToolStripMenuItem1.PerformClick()
                     Click(MyProject.Forms.Ajustement.Button1)
-                    Click(MyProject.Forms.Grilles.Button1)
-                    P().ACPToolStripMenuItem.PerformClick()
-                    MyProject.Forms.ACP.CheckBox3.Checked = True
-                    MyProject.Forms.ACP.ComboBox6.SelectedIndex = 2
-                    Click(MyProject.Forms.ACP.Button1)
+                    Project.Pca()
                 End If
                 Raise(P().TabControl1, "MouseEnter", EventArgs.Empty)
             End Sub)
