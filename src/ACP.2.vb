@@ -828,7 +828,7 @@ Partial Public Class ACP
         ' sfpb.NumShapes rows.
         For image As Double = 0 To Module2.sfp.NumShapes / Module2.sfpb.NumShapes - 1
             report = report & image & vbTab
-            imageCode = ModuleACP.tab10_acp(0, codeIndex)
+            imageCode = ModuleACP.tab1I2_acp(codeIndex)
             codeIndex += Module2.sfpb.NumShapes
             report = report & imageCode & vbTab
             For factorRow As Integer = 0 To nbFactors - 1

@@ -250,7 +250,7 @@ Public Class Exporter_une_moyenne
             ' Looks for the image id field under its French or English name. If neither exists,
             ' id_image stays 0 and field 0 is used.
             For kk = 0 To activshapefile.NumFields - 1
-                If activshapefile.Field(kk).Name = "ID_image" Or activshapefile.Field(kk).Name = "Image_ID" Then
+                If activshapefile.Field(kk).Name = "ID_Image" Or activshapefile.Field(kk).Name = "Image_ID" Then
                     id_image = kk
                 End If
             Next

@@ -2864,7 +2864,7 @@ Partial Public Class Grille_géo
                 For iii As Integer = 0 To Contrôle.Legend3.Layers.Count
                     Dim lay As Integer = Principal.AxMap3.get_LayerPosition(iii)
                     Dim o As Integer = Principal.AxMap3.get_LayerHandle(lay)
-                    If Principal.AxMap3.get_LayerFilename(o) = Module2.PathPROJET & "\Grilles\Grillegeo_G.shp" Then
+                    If Principal.AxMap3.get_LayerFilename(o) = Module2.PathPROJET & If(LN = "FR", "\Grilles\", "\Grids\") & "Grillegeo_G.shp" Then
                         Contrôle.Legend3.Layers(o).Visible = True
                     End If
                 Next
@@ -2872,7 +2872,7 @@ Partial Public Class Grille_géo
                 For iii As Integer = 0 To Contrôle.Legend3.Layers.Count
                     Dim lay As Integer = Principal.AxMap3.get_LayerPosition(iii)
                     Dim o As Integer = Principal.AxMap3.get_LayerHandle(lay)
-                    If Principal.AxMap3.get_LayerFilename(o) = Module2.PathPROJET & "\Grilles\Grillegeo_G.shp" Then
+                    If Principal.AxMap3.get_LayerFilename(o) = Module2.PathPROJET & If(LN = "FR", "\Grilles\", "\Grids\") & "Grillegeo_G.shp" Then
                         Contrôle.Legend3.Layers(o).Visible = False
                     End If
                 Next

@@ -130,7 +130,7 @@ Partial Public Class Grille_géo
         Next
 
         Me.Cursor = Cursors.WaitCursor
-        outputpath = PathPROJET + "\" + "Grilles" + "\" + "Grillegeo"
+        outputpath = PathPROJET + "\" + If(LN = "FR", "Grilles", "Grids") + "\" + "Grillegeo"
 
         Dim outputMessage As String = outputpath
         Dim outputNameSHP As String
@@ -155,7 +155,7 @@ Partial Public Class Grille_géo
             Dim numLayerPos As Integer = Principal.AxMap3.LayerPosition(i)
             Dim numLayerH As Integer = Principal.AxMap3.LayerHandle(numLayerPos)
             numLayerH = Principal.AxMap3.LayerHandle(numLayerPos)
-            If Principal.AxMap3.LayerFilename(numLayerH) = PathPROJET + "\" + "Grilles" + "\" + "Grillegeo_G.shp" Then
+            If Principal.AxMap3.LayerFilename(numLayerH) = PathPROJET + "\" + If(LN = "FR", "Grilles", "Grids") + "\" + "Grillegeo_G.shp" Then
                 Contrôle.Legend3.Layers.Remove(numLayerH)
             End If
         Next
@@ -379,7 +379,7 @@ Partial Public Class Grille_géo
             Dim numLayerPos As Integer = Principal.AxMap3.LayerPosition(i)
             Dim numLayerH As Integer = Principal.AxMap3.LayerHandle(numLayerPos)
             numLayerH = Principal.AxMap3.LayerHandle(numLayerPos)
-            If Principal.AxMap3.LayerFilename(numLayerH) = PathPROJET + "\" + "Grilles" + "\" + "Grillegeo_G.shp" Then
+            If Principal.AxMap3.LayerFilename(numLayerH) = PathPROJET + "\" + If(LN = "FR", "Grilles", "Grids") + "\" + "Grillegeo_G.shp" Then
                 Contrôle.Legend3.Layers(numLayerH).Visible = True
             End If
         Next
@@ -390,7 +390,7 @@ Partial Public Class Grille_géo
         Me.Cursor = Cursors.WaitCursor
 
 
-        outputpath = PathPROJET + "\" + "Grilles" + "\" + "Grillegeo2"
+        outputpath = PathPROJET + "\" + If(LN = "FR", "Grilles", "Grids") + "\" + "Grillegeo2"
 
         outputMessage = outputpath
 
@@ -408,7 +408,7 @@ Partial Public Class Grille_géo
             Dim numLayerPos As Integer = Principal.AxMap3.LayerPosition(i)
             Dim numLayerH As Integer = Principal.AxMap3.LayerHandle(numLayerPos)
             numLayerH = Principal.AxMap3.LayerHandle(numLayerPos)
-            If Principal.AxMap3.LayerFilename(numLayerH) = PathPROJET + "\" + "Grilles" + "\" + "Grillegeo2_G.shp" Then
+            If Principal.AxMap3.LayerFilename(numLayerH) = PathPROJET + "\" + If(LN = "FR", "Grilles", "Grids") + "\" + "Grillegeo2_G.shp" Then
                 Contrôle.Legend3.Layers.Remove(numLayerH)
             End If
         Next

@@ -32,7 +32,7 @@ Partial Class SymSURFACE
                 ' This applies only on the first map (tabactif 0) with Interfacex 2 or 3. A layer
                 ' that is not the grid, not the "_IL"/"_BG" layer and not image-derived skips
                 ' classification entirely. It only gets the fill and line settings at patteraster.
-                If ((Interfacex = 2) Or (Interfacex = 3)) AndAlso (Strings.Right(activshapefile.Filename, 13) <> "Grille_G.shp" And Strings.Right(activshapefile.Filename, 7) <> "_IL.shp" And Bool = False) Then
+                If ((Interfacex = 2) Or (Interfacex = 3)) AndAlso (Strings.Right(activshapefile.Filename, 12) <> "Grille_G.shp" And Strings.Right(activshapefile.Filename, 7) <> "_IL.shp" And Bool = False) Then
                     GoTo patteraster
                 End If
             Else

@@ -77,6 +77,7 @@ Partial Public Class TestEspaceTangent2
         dimtab1cs2 = dimtab1cs2 * 2 + 5
 
         Dim aaa As String
+        Dim dopt As ShapeDrawingOptions
         ' This searches the main map for the layer loaded from the background file. Its style is
         ' not read. The style comes from the matching interpolated layer found in the inner loop.
         For idlayer = 0 To Principal.AxMap1.NumLayers - 1
@@ -104,43 +105,45 @@ Partial Public Class TestEspaceTangent2
                         hdle2data = Principal.AxMap1.LayerHandle(lpos2data)
                         shp2 = Principal.AxMap1.Shapefile(hdle2data)
 
-                        If shp2.Filename = aaa AndAlso shp2.Categories.Count > 0 Then
+                        If shp2.Filename = aaa Then
+                            ' A layer without categories is drawn with its default drawing options.
+                            dopt = If(shp2.Categories.Count > 0, shp2.Categories.Item(0).DrawingOptions, shp2.DefaultDrawingOptions)
                             ' Only the first category's drawing options are read, so other
                             ' categories of the interpolated layer do not affect the copied style.
-                            fcolor = shp2.Categories.Item(0).DrawingOptions.FillColor
+                            fcolor = dopt.FillColor
 
-                            If shp2.Categories.Item(0).DrawingOptions.FillVisible = False Then
+                            If dopt.FillVisible = False Then
                                 ffill = False
                             Else
                                 ffill = True
                             End If
 
-                            fcolorbis = shp2.Categories.Item(0).DrawingOptions.LineColor
+                            fcolorbis = dopt.LineColor
 
-                            If shp2.Categories.Item(0).DrawingOptions.LineVisible = True Then
+                            If dopt.LineVisible = True Then
                                 fcont = True
                             Else
                                 fcont = False
                             End If
                             ' CInt rounds the width to the nearest integer, with halves going to
                             ' the even value.
-                            fepaiss = CInt(shp2.Categories.Item(0).DrawingOptions.LineWidth)
+                            fepaiss = CInt(dopt.LineWidth)
 
                             ' Line styles map to codes 0 to 4. Any other stipple leaves fimage
                             ' unchanged.
-                            If shp2.Categories.Item(0).DrawingOptions.LineStipple = tkDashStyle.dsSolid Then
+                            If dopt.LineStipple = tkDashStyle.dsSolid Then
                                 fimage = 0
                             End If
-                            If shp2.Categories.Item(0).DrawingOptions.LineStipple = tkDashStyle.dsDot Then
+                            If dopt.LineStipple = tkDashStyle.dsDot Then
                                 fimage = 1
                             End If
-                            If shp2.Categories.Item(0).DrawingOptions.LineStipple = tkDashStyle.dsDashDotDot Then
+                            If dopt.LineStipple = tkDashStyle.dsDashDotDot Then
                                 fimage = 2
                             End If
-                            If shp2.Categories.Item(0).DrawingOptions.LineStipple = tkDashStyle.dsDashDot Then
+                            If dopt.LineStipple = tkDashStyle.dsDashDot Then
                                 fimage = 3
                             End If
-                            If shp2.Categories.Item(0).DrawingOptions.LineStipple = tkDashStyle.dsDash Then
+                            If dopt.LineStipple = tkDashStyle.dsDash Then
                                 fimage = 4
                             End If
 
@@ -167,29 +170,31 @@ Partial Public Class TestEspaceTangent2
                         hdle2data = Principal.AxMap1.LayerHandle(lpos2data)
                         shp2 = Principal.AxMap1.Shapefile(hdle2data)
 
-                        If shp2.Filename = aaa AndAlso shp2.Categories.Count > 0 Then
-                            fcolorbis = shp2.Categories.Item(0).DrawingOptions.LineColor
+                        If shp2.Filename = aaa Then
+                            ' A layer without categories is drawn with its default drawing options.
+                            dopt = If(shp2.Categories.Count > 0, shp2.Categories.Item(0).DrawingOptions, shp2.DefaultDrawingOptions)
+                            fcolorbis = dopt.LineColor
 
-                            If shp2.Categories.Item(0).DrawingOptions.LineVisible = True Then
+                            If dopt.LineVisible = True Then
                                 fcont = True
                             Else
                                 fcont = False
                             End If
-                            fepaiss = CInt(shp2.Categories.Item(0).DrawingOptions.LineWidth)
+                            fepaiss = CInt(dopt.LineWidth)
 
-                            If shp2.Categories.Item(0).DrawingOptions.LineStipple = tkDashStyle.dsSolid Then
+                            If dopt.LineStipple = tkDashStyle.dsSolid Then
                                 fimage = 0
                             End If
-                            If shp2.Categories.Item(0).DrawingOptions.LineStipple = tkDashStyle.dsDot Then
+                            If dopt.LineStipple = tkDashStyle.dsDot Then
                                 fimage = 1
                             End If
-                            If shp2.Categories.Item(0).DrawingOptions.LineStipple = tkDashStyle.dsDashDotDot Then
+                            If dopt.LineStipple = tkDashStyle.dsDashDotDot Then
                                 fimage = 2
                             End If
-                            If shp2.Categories.Item(0).DrawingOptions.LineStipple = tkDashStyle.dsDashDot Then
+                            If dopt.LineStipple = tkDashStyle.dsDashDot Then
                                 fimage = 3
                             End If
-                            If shp2.Categories.Item(0).DrawingOptions.LineStipple = tkDashStyle.dsDash Then
+                            If dopt.LineStipple = tkDashStyle.dsDash Then
                                 fimage = 4
                             End If
 
@@ -215,66 +220,68 @@ Partial Public Class TestEspaceTangent2
                         hdle2data = Principal.AxMap1.LayerHandle(lpos2data)
                         shp2 = Principal.AxMap1.Shapefile(hdle2data)
 
-                        If shp2.Filename = aaa AndAlso shp2.Categories.Count > 0 Then
-                            fcolor = shp2.Categories.Item(0).DrawingOptions.FillColor
-                            fcolorbis = shp2.Categories.Item(0).DrawingOptions.LineColor
-                            If shp2.Categories.Item(0).DrawingOptions.LineVisible = True Then
+                        If shp2.Filename = aaa Then
+                            ' A layer without categories is drawn with its default drawing options.
+                            dopt = If(shp2.Categories.Count > 0, shp2.Categories.Item(0).DrawingOptions, shp2.DefaultDrawingOptions)
+                            fcolor = dopt.FillColor
+                            fcolorbis = dopt.LineColor
+                            If dopt.LineVisible = True Then
                                 fcont = True
                             Else
                                 fcont = False
                             End If
-                            fepaiss = CInt(shp2.Categories.Item(0).DrawingOptions.LineWidth)
+                            fepaiss = CInt(dopt.LineWidth)
 
-                            fpsize = CInt(shp2.Categories.Item(0).DrawingOptions.PointSize)
+                            fpsize = CInt(dopt.PointSize)
 
                             ' These tests run in sequence with no Else, so a later match
                             ' overwrites an earlier one. For example, a 4-pointed star at rotation
                             ' 45 with ratio below 0.2 matches both the 10 and the 11 tests and
                             ' ends as 11. If no test matches, fimage keeps whatever value it had
                             ' before.
-                            If (shp2.Categories.Item(0).DrawingOptions.PointShape = tkPointShapeType.ptShapeRegular And shp2.Categories.Item(0).DrawingOptions.PointSidesCount = 4 And shp2.Categories.Item(0).DrawingOptions.PointRotation = 45) Then
+                            If (dopt.PointShape = tkPointShapeType.ptShapeRegular And dopt.PointSidesCount = 4 And dopt.PointRotation = 45) Then
                                 fimage = 0
                             End If
-                            If (shp2.Categories.Item(0).DrawingOptions.PointShape = tkPointShapeType.ptShapeCross) Then
+                            If (dopt.PointShape = tkPointShapeType.ptShapeCross) Then
                                 fimage = 1
                             End If
-                            If (shp2.Categories.Item(0).DrawingOptions.PointShape = tkPointShapeType.ptShapeRegular And shp2.Categories.Item(0).DrawingOptions.PointSidesCount = 4 And shp2.Categories.Item(0).DrawingOptions.PointRotation = 0) Then
+                            If (dopt.PointShape = tkPointShapeType.ptShapeRegular And dopt.PointSidesCount = 4 And dopt.PointRotation = 0) Then
                                 fimage = 2
                             End If
-                            If (shp2.Categories.Item(0).DrawingOptions.PointShape = tkPointShapeType.ptShapeRegular And shp2.Categories.Item(0).DrawingOptions.PointSidesCount = 3 And shp2.Categories.Item(0).DrawingOptions.PointRotation = 90) Then
+                            If (dopt.PointShape = tkPointShapeType.ptShapeRegular And dopt.PointSidesCount = 3 And dopt.PointRotation = 90) Then
                                 fimage = 3
                             End If
-                            If (shp2.Categories.Item(0).DrawingOptions.PointShape = tkPointShapeType.ptShapeRegular And shp2.Categories.Item(0).DrawingOptions.PointSidesCount = 3 And shp2.Categories.Item(0).DrawingOptions.PointRotation = 30) Then
+                            If (dopt.PointShape = tkPointShapeType.ptShapeRegular And dopt.PointSidesCount = 3 And dopt.PointRotation = 30) Then
                                 fimage = 4
                             End If
-                            If (shp2.Categories.Item(0).DrawingOptions.PointShape = tkPointShapeType.ptShapeRegular And shp2.Categories.Item(0).DrawingOptions.PointSidesCount = 3 And shp2.Categories.Item(0).DrawingOptions.PointRotation = 60) Then
+                            If (dopt.PointShape = tkPointShapeType.ptShapeRegular And dopt.PointSidesCount = 3 And dopt.PointRotation = 60) Then
                                 fimage = 5
                             End If
-                            If (shp2.Categories.Item(0).DrawingOptions.PointShape = tkPointShapeType.ptShapeRegular And shp2.Categories.Item(0).DrawingOptions.PointSidesCount = 3 And shp2.Categories.Item(0).DrawingOptions.PointRotation = 0) Then
+                            If (dopt.PointShape = tkPointShapeType.ptShapeRegular And dopt.PointSidesCount = 3 And dopt.PointRotation = 0) Then
                                 fimage = 6
                             End If
-                            If (shp2.Categories.Item(0).DrawingOptions.PointShape = tkPointShapeType.ptShapeStar And shp2.Categories.Item(0).DrawingOptions.PointSidesCount = 4 And shp2.Categories.Item(0).DrawingOptions.PointRotation = 0 And shp2.Categories.Item(0).DrawingOptions.PointSidesRatio = 0.5) Then
+                            If (dopt.PointShape = tkPointShapeType.ptShapeStar And dopt.PointSidesCount = 4 And dopt.PointRotation = 0 And dopt.PointSidesRatio = 0.5) Then
                                 fimage = 7
                             End If
-                            If (shp2.Categories.Item(0).DrawingOptions.PointShape = tkPointShapeType.ptShapeStar And shp2.Categories.Item(0).DrawingOptions.PointSidesCount = 4 And shp2.Categories.Item(0).DrawingOptions.PointRotation = 45 And shp2.Categories.Item(0).DrawingOptions.PointSidesRatio = 0.5) Then
+                            If (dopt.PointShape = tkPointShapeType.ptShapeStar And dopt.PointSidesCount = 4 And dopt.PointRotation = 45 And dopt.PointSidesRatio = 0.5) Then
                                 fimage = 8
                             End If
-                            If (shp2.Categories.Item(0).DrawingOptions.PointShape = tkPointShapeType.ptShapeCircle And shp2.Categories.Item(0).DrawingOptions.PointSidesCount = 5 And shp2.Categories.Item(0).DrawingOptions.PointRotation = 18 And shp2.Categories.Item(0).DrawingOptions.PointSidesRatio = 0.5) Then
+                            If (dopt.PointShape = tkPointShapeType.ptShapeCircle And dopt.PointSidesCount = 5 And dopt.PointRotation = 18 And dopt.PointSidesRatio = 0.5) Then
                                 fimage = 9
                             End If
-                            If (shp2.Categories.Item(0).DrawingOptions.PointShape = tkPointShapeType.ptShapeStar And shp2.Categories.Item(0).DrawingOptions.PointSidesRatio < 0.2) Then
+                            If (dopt.PointShape = tkPointShapeType.ptShapeStar And dopt.PointSidesRatio < 0.2) Then
                                 fimage = 10
                             End If
-                            If (shp2.Categories.Item(0).DrawingOptions.PointShape = tkPointShapeType.ptShapeStar And shp2.Categories.Item(0).DrawingOptions.PointSidesCount = 4 And shp2.Categories.Item(0).DrawingOptions.PointRotation = 45 And shp2.Categories.Item(0).DrawingOptions.PointSidesRatio < 0.2) Then
+                            If (dopt.PointShape = tkPointShapeType.ptShapeStar And dopt.PointSidesCount = 4 And dopt.PointRotation = 45 And dopt.PointSidesRatio < 0.2) Then
                                 fimage = 11
                             End If
-                            If (shp2.Categories.Item(0).DrawingOptions.PointShape = tkPointShapeType.ptShapeStar And shp2.Categories.Item(0).DrawingOptions.PointSidesCount = 6 And shp2.Categories.Item(0).DrawingOptions.PointRotation = 0 And shp2.Categories.Item(0).DrawingOptions.PointSidesRatio = 0.5) Then
+                            If (dopt.PointShape = tkPointShapeType.ptShapeStar And dopt.PointSidesCount = 6 And dopt.PointRotation = 0 And dopt.PointSidesRatio = 0.5) Then
                                 fimage = 12
                             End If
                             ' The double negation reduces to the plain test: a 6-pointed star at
                             ' rotation 0 with ratio below 0.2 gets 13. Since it is checked last,
                             ' it overrides the 10 set above.
-                            If ((Not (shp2.Categories.Item(0).DrawingOptions.PointShape = tkPointShapeType.ptShapeStar And shp2.Categories.Item(0).DrawingOptions.PointSidesCount = 6 And shp2.Categories.Item(0).DrawingOptions.PointRotation = 0 And shp2.Categories.Item(0).DrawingOptions.PointSidesRatio < 0.2)) = False) Then
+                            If ((Not (dopt.PointShape = tkPointShapeType.ptShapeStar And dopt.PointSidesCount = 6 And dopt.PointRotation = 0 And dopt.PointSidesRatio < 0.2)) = False) Then
                                 fimage = 13
                             End If
 

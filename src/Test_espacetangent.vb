@@ -85,7 +85,7 @@ Public Class Test_espacetangent
         Next
 
         'Create Shapefile obtenu avec l'ACP
-        outputpath = PathPROJET & "\Test ACP\" & "test"
+        outputpath = PathPROJET & If(LN = "FR", "\Test ACP\", "\PCA test\") & "test"
         Dim filenamepoint As String = outputpath & "_pt.shp"
         Dim filenamepoint_dbf As String = outputpath & "_pt.dbf"
         Dim filenamepoint_shx As String = outputpath & "_pt.shx"
@@ -151,7 +151,7 @@ Public Class Test_espacetangent
         'Ajout Axes en Y et en X'
         Dim shpaxex As New Shape
         Dim shpaxey As New Shape
-        outputpath = PathPROJET & "\Test ACP\" & "test"
+        outputpath = PathPROJET & If(LN = "FR", "\Test ACP\", "\PCA test\") & "test"
         filenamepoint = outputpath & "_Axes.shp"
         filenamepoint_dbf = outputpath & "_Axes.dbf"
         filenamepoint_shx = outputpath & "_Axes.shx"
@@ -251,7 +251,7 @@ Public Class Test_espacetangent
         'Ajout Droites de Regression en Y et en X'
         Dim shpDroitx As New Shape
         Dim shpDroity As New Shape
-        outputpath = PathPROJET & "\Test ACP\" & "test"
+        outputpath = PathPROJET & If(LN = "FR", "\Test ACP\", "\PCA test\") & "test"
         filenamepoint = outputpath & "_Reg.shp"
         filenamepoint_dbf = outputpath & "_Reg.dbf"
         filenamepoint_shx = outputpath & "_Reg.shx"

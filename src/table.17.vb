@@ -18,10 +18,10 @@ Partial Public Class Table
         ' repeat the same steps, except that "Images_EM" here becomes "Images_MS" in the English
         ' half.
         If LN = "FR" Then
-            ' This covers the active layer shown in this window. It applies when Interfacex is 1
-            ' and the table is not an image table, or when Interfacex is 2 and the table is
+            ' This covers the active layer shown in this window. It applies when Interfacex is 1,
+            ' when the table is not an image table, or when Interfacex is 2 and the table is
             ' Images_EM.
-            If (Interfacex = 1 And Not nomtable = "images_EG" And Not nomtable = "Images_EM") Or
+            If Interfacex = 1 Or (Not nomtable = "images_EG" And Not nomtable = "Images_EM") Or
                 ((nomtable = "Images_EM") And Interfacex = 2) Then
                 Dim sf As New MapWinGIS.Shapefile
                 sf = activshapefile
@@ -321,7 +321,7 @@ Partial Public Class Table
         Else
             ' This is the English counterpart of the first French branch. It handles "Images_MS"
             ' where the French half handles "Images_EM".
-            If (Interfacex = 1 And Not nomtable = "images_EG" And Not nomtable = "Images_MS") Or
+            If Interfacex = 1 Or (Not nomtable = "images_EG" And Not nomtable = "Images_MS") Or
                 ((nomtable = "Images_MS") And Interfacex = 2) Then
                 Dim sf As New MapWinGIS.Shapefile
                 sf = activshapefile

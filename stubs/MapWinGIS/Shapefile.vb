@@ -51,6 +51,7 @@ Namespace MapWinGIS
         Private _catKey As String = ""
         Private _dataVersion As Integer
         Private _filename As String = ""
+        Private _new As Boolean
         Private _table As Table
         Friend Encoding As System.Text.Encoding = ShapefileIO.DefaultEncoding()
 
@@ -145,6 +146,7 @@ Namespace MapWinGIS
             Close()
             ShapefileType = shpType
             _filename = If(shpFileName, "")
+            _new = _filename <> ""
             Return True
         End Function
 
@@ -159,6 +161,7 @@ Namespace MapWinGIS
                 Return False
             End Try
             _filename = shpFileName
+            _new = False
             Return True
         End Function
 
@@ -168,6 +171,8 @@ Namespace MapWinGIS
         End Function
 
         Public Function Close() As Boolean
+            ' a new shapefile keeps its shapes in its file
+            If _new Then SaveAs(_filename)
             Shapes.Clear()
             Rows.Clear()
             Fields.Clear()
@@ -304,7 +309,11 @@ Namespace MapWinGIS
 
         Public Function PointInShape(shapeIndex As Integer, x As Double, y As Double) As Boolean
             Dim s = Shape(shapeIndex)
-            Return s IsNot Nothing AndAlso s.IsPolygon() AndAlso s.Contains(x, y)
+            ' a point on the border is in the shape, as for SelectShapes and SelectByShapefile
+            Dim pt As New Shape
+            pt.Create(ShpfileType.SHP_POINT)
+            pt.InsertPoint(New Point With {.x = x, .y = y}, 0)
+            Return s IsNot Nothing AndAlso s.IsPolygon() AndAlso s.Intersects(pt)
         End Function
 
         ' ---- selection
