@@ -69,7 +69,7 @@ Namespace MapWinGIS
                 Next
                 Return True
             End If
-            Dim nums = vals.Select(Function(v) CDbl(v)).OrderBy(Function(v) v).ToList()
+            Dim nums = vals.Select(Function(v) CDbl(v)).Where(Function(v) Not Double.IsNaN(v)).OrderBy(Function(v) v).ToList()
             If nums.Count = 0 OrElse numClasses < 1 Then Return False
             Dim breaks As New List(Of Double) From {nums(0)}
             Select Case classificationType
@@ -84,9 +84,9 @@ Namespace MapWinGIS
                 Case Else
                     breaks.AddRange(NaturalBreaks(nums, numClasses))
             End Select
-            breaks.Add(nums.Last())
+            ' the last class may hold the largest value alone: its lower limit can equal the last one
             breaks = breaks.Distinct().ToList()
-            If breaks.Count = 1 Then breaks.Add(breaks(0))
+            breaks.Add(nums.Last())
             For k = 0 To breaks.Count - 2
                 Dim last = k = breaks.Count - 2
                 Add(Num(breaks(k)) & " - " & Num(breaks(k + 1))).Expression = name & " >= " & Num(breaks(k)) & " AND " & name & If(last, " <= ", " < ") & Num(breaks(k + 1))
