@@ -101,11 +101,11 @@ Public Class GeoTests
         Return Run(Function() MyProject.Forms.Grille_géo.DataGridView2.Rows.Cast(Of DataGridViewRow).Select(Function(r) (r.Cells(0).Style.BackColor, CStr(r.Cells(1).Value), CStr(r.Cells(2).Value), CInt(r.Cells(3).Value))).ToArray())
     End Function
 
-    ''' <summary>Classifies Fact1 of Grillegeo2 in 3 classes with the method at index m of ComboBox3 (Générer).</summary>
-    Private Shared Sub Classer(m As Integer)
+    ''' <summary>Classifies a field (Fact1) of Grillegeo2 in 3 classes with the method at index m of ComboBox3 (Générer).</summary>
+    Private Shared Sub Classer(m As Integer, Optional champ As String = "Fact1")
         Run(Sub()
                 Dim g = MyProject.Forms.Grille_géo
-                g.ComboBox2.SelectedItem = "Fact1"
+                g.ComboBox2.SelectedItem = champ
                 g.ComboBox3.SelectedIndex = m
                 g.ComboBox4.SelectedItem = "3"
                 Click(g.Button5)
@@ -151,6 +151,20 @@ Public Class GeoTests
         Classer(8)
         Assert.Equal({" [Saisir les deux bornes séparées par un ';']", " [Saisir les deux bornes séparées par un ';']", " [Saisir les deux bornes séparées par un ';']"}, Classes().Select(Function(x) x.expr).ToArray())
         Assert.Equal(0, Classes().Sum(Function(c) c.n))
+        Assert.Empty(TakeMessages())
+    End Sub
+    <Fact>
+    Public Sub Grille_géo_with_locations_on_cell_borders_gives_each_touching_cell_their_scores_and_natural_breaks_its_3_classes()
+        Grille("20")
+        'Mailles de 2 : chaque localisation est au coin de quatre mailles, qui la contiennent toutes
+        Dim v As Double() = Run(Function() Enumerable.Range(0, MapMorphy.Module2.shpgrillegeo2.NumShapes).Select(Function(i) CDbl(MapMorphy.Module2.shpgrillegeo2.CellValue(3, i))).ToArray())
+        Assert.Equal(24, v.Length)
+        Assert.DoesNotContain(v, Function(x) Double.IsNaN(x))
+        'Jenks en 3 classes sur Fact3 (la plus haute valeur seule dans la dernière) : trois classes qui couvrent toutes les mailles
+        Classer(6, "Fact3")
+        Dim c = Classes()
+        Assert.Equal(3, c.Length)
+        Assert.Equal(v.Length, c.Sum(Function(x) x.n))
         Assert.Empty(TakeMessages())
     End Sub
     <Fact>

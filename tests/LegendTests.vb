@@ -154,6 +154,34 @@ Public Class LegendTests
             Assert.Equal(mean(k).Imaginary, sf.Shape(j).Point(0).y, 9)
         Next
         sf.Close()
+        'Points sélectionnés : ceux d'une image, choisis par expression dans la table ; la moyenne est celle de ses points ajustés
+        Dim aj As New MapWinGIS.Shapefile
+        aj.Open(Path.Combine(proj, "Images ajustées", "Points_images_AJ.shp"))
+        Dim image = aj.CellValue(1, 5)
+        Run(Sub()
+                Menu("Points_images_AJ", Function(f) f.menu_table)
+                Dim t = Application.OpenForms.OfType(Of MapMorphy.Table)().Last()
+                MenuClick(t.Expression_selToolStripMenuItem)
+                MyProject.Forms.RequêteSQL.requête.Text = "[ID_Image] = '" & CStr(image) & "'"
+                Click(MyProject.Forms.RequêteSQL.Button16)
+                t.Close()
+                Menu("Points_images_AJ", Function(f) f.ExporterUneMoyenneToolStripMenuItem)
+                Dim m = MyProject.Forms.Exporter_une_moyenne
+                Assert.True(m.RadioButton2.Checked)
+                Commit(m.ComboBox1, "Code_Point")
+                m.SaveFileDialog1.FileName = out & "_image"
+                Click(m.Button1)
+            End Sub)
+        Assert.True(sf.Open(out & "_image.shp"), String.Join(";", TakeMessages()))
+        Assert.Equal(5, sf.NumShapes)
+        For j As Integer = 0 To 4
+            Dim code = sf.CellValue(0, j)
+            Dim pts = Enumerable.Range(0, aj.NumShapes).Where(Function(i) aj.CellValue(1, i).Equals(image) AndAlso CInt(aj.CellValue(2, i)) = CInt(code)).Select(Function(i) aj.Shape(i).Point(0)).ToList()
+            Assert.Equal(pts.Average(Function(p) p.x), sf.Shape(j).Point(0).x, 9)
+            Assert.Equal(pts.Average(Function(p) p.y), sf.Shape(j).Point(0).y, 9)
+        Next
+        sf.Close()
+        aj.Close()
     End Sub
 
     <Fact>

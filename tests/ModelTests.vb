@@ -109,11 +109,33 @@ Public Class ModelTests
     End Sub
 
     <Fact>
+    Public Sub The_PCA_map_shows_the_grid_and_illustration_of_the_model()
+        Dim proj As String = Projet(False, False)
+        Assert.Empty(TakeMessages())
+        Dim g As Shapefile = PipelineTests.Ouvrir(Path.Combine(proj, "Grilles", "Grille_ACP_G.shp"))
+        Dim mailles As Integer = g.NumShapes
+        g.Close()
+        'Grille et illustration du modèle sur la carte ACP, avec leurs formes, et écrites dans leurs fichiers
+        Dim couches = Run(Function() Enumerable.Range(0, Layers.Ax(2).NumLayers).Select(Function(i) Layers.Ax(2).LayerHandle(i)).Select(Function(h) Layers.Ax(2).LayerName(h) & " " & Layers.Ax(2).Shapefile(h).NumShapes).ToArray())
+        'Chaque maille et l'illustration pour les quatre modèles extrêmes (ID_Modele 0 à 3)
+        Assert.Contains("Grilles_ACP_ITP (0/" & 4 * mailles & ") " & 4 * mailles, couches)
+        Assert.Contains("Illustrations_ACP (0/4) 4", couches)
+        For Each f In {Path.Combine(proj, "Grilles", "Grilles_ACP_ITP.shp"), Path.Combine(proj, "Illustrations ACP", "Illustrations_ACP.shp")}
+            Dim sf As Shapefile = PipelineTests.Ouvrir(f)
+            Assert.True(sf.NumShapes > 0, f)
+            sf.Close()
+        Next
+    End Sub
+
+    <Fact>
     Public Sub Model_exports_its_grid_and_illustrations_as_shapefiles()
         Dim proj As String = Projet(False)
         Selectionner()
         Run(Sub() MyProject.Forms.Principal.ToolStripButton32.PerformClick())
         Assert.EndsWith(": 2", Run(Function() MyProject.Forms.TestEspaceTangent2.Text))
+        'Illustration du modèle dessinée comme l'illustration interpolée de la carte
+        Dim styles As String() = Run(Function() {MapMorphy.Module2.shapillust2.DefaultDrawingOptions, Layers.Ax(1).Shapefile(Layers.Handle("contour_IL_ITP")).DefaultDrawingOptions}.Select(Function(d) d.FillVisible & " " & d.LineVisible & " " & d.LineColor).ToArray())
+        Assert.Equal(styles(1), styles(0))
         Dim ref As Complex() = Nothing
         Dim pred As Complex() = Predit(proj, 1, ref)
         'Grille exportée : celle du modèle affiché

@@ -258,6 +258,12 @@ Public Class PipelineTests
         'Scores : la variance des scores sur F1 est la première valeur propre ; grille des scores
         Dim em As Shapefile = Ouvrir(Path.Combine(proj, "ACP", "Images_EM.shp"))
         Assert.Equal(6, em.NumShapes)
+        'Rapport : chaque ligne de scores porte le numéro et le code de son image
+        Dim scores As Integer = Array.FindIndex(rapport, Function(l) l.StartsWith("ID_image" & vbTab)) + 1
+        For i As Integer = 0 To 5
+            Assert.Equal({CStr(i), CStr(em.CellValue(1, i))}, rapport(scores + i).Split(ControlChars.Tab).Take(2))
+        Next
+        Assert.Equal({"1", "2", "3", "4", "5", "6"}, Enumerable.Range(0, 6).Select(Function(i) CStr(em.CellValue(1, i))).OrderBy(Function(x) x))
         Dim f1 As Double() = Enumerable.Range(0, 6).Select(Function(i) em.Shape(i).Point(0).x).ToArray()
         Assert.Equal(vp(0), f1.Sum(Function(v) (v - f1.Average()) ^ 2) / 6, 1.0E-8)
         Dim grille As String = Run(Function() String.Join(vbTab, MyProject.Forms.Principal.DataGridView3.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells(2).Value))))
@@ -363,6 +369,26 @@ Public Class PipelineTests
         Dim r As Double = Enumerable.Range(0, 36).Sum(Function(i) (x(i) - mx) * (y(i) - my)) / Math.Sqrt(x.Sum(Function(v) (v - mx) ^ 2) * y.Sum(Function(v) (v - my) ^ 2))
         Assert.Equal(r, Double.Parse(Run(Function() MyProject.Forms.Test_espacetangent.Label4.Text)), 6)
         Assert.True(File.Exists(Path.Combine(proj, "Test ACP", "test_pt.shp")))
+    End Sub
+    <Fact>
+    Public Sub In_English_the_tangent_space_test_and_Grille_géo_write_into_the_project_s_English_folders()
+        Dim data As String = Project.Load(3, "EN")
+        Run(Sub()
+                MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
+                MyProject.Forms.Principal.AjustementToolStripMenuItem1.PerformClick()
+                Click(MyProject.Forms.Ajustement.Button1)
+                Project.Pca()
+                MyProject.Forms.Principal.ToolStripButton55.PerformClick()
+                Click(MyProject.Forms.TestEspaceTangent2.Button1)
+                MyProject.Forms.Principal.CartographieToolStripMenuItem.PerformClick()
+                MyProject.Forms.Grille_géo.TextBox2.Text = "5"
+                Click(MyProject.Forms.Grille_géo.Button2)
+            End Sub)
+        Assert.Equal({"No additional files. Only one grid will be distorted by the treatments. Continue ?"}, TakeMessages())
+        Dim proj As String = Path.Combine(data, "essai")
+        For Each f In {Path.Combine("PCA test", "test_pt.shp"), Path.Combine("PCA test", "test_Axes.shp"), Path.Combine("PCA test", "test_Reg.shp"), Path.Combine("Grids", "Grillegeo_G.shp"), Path.Combine("Grids", "Grillegeo2_G.shp")}
+            Assert.True(File.Exists(Path.Combine(proj, f)), f)
+        Next
     End Sub
     <Fact>
     Public Sub Type_1_fits_the_image_and_warps_grid_and_illustration()

@@ -110,6 +110,25 @@ Public Class SymbologyTests
     End Sub
 
     <Fact>
+    Public Sub SymSURFACE_classifies_the_grid_of_a_French_project()
+        LoadStyled()
+        Run(Sub()
+                Click(MyProject.Forms.Grilles.Button1)
+                Menu("Grille_G (", Function(c) c.SymbologieToolStripMenuItem)
+                Dim s = MyProject.Forms.SymSURFACE, sf = Layer("Grille_G (")
+                'Quantiles en 3 classes sur l'ID des mailles
+                s.ComboBox1.SelectedItem = "ID"
+                s.ComboBox2.SelectedIndex = 0
+                s.ComboBox3.SelectedItem = "3"
+                Click(s.Button3)
+                Assert.Equal(3, sf.Categories.Count)
+                Assert.Equal(sf.NumShapes, Enumerable.Range(0, 3).Sum(Function(k) CInt(s.DataGridView1.Rows(k).Cells(3).Value)))
+                Click(s.Button5)
+            End Sub)
+        Assert.Equal("", String.Join("|", TakeMessages()))
+    End Sub
+
+    <Fact>
     Public Sub SymSURFACE_restyles_a_line_layer()
         LoadStyled()
         Run(Sub()

@@ -366,16 +366,20 @@ Public Class TableTests
     End Sub
 
     <Fact>
-    Public Sub The_menu_sorts_the_reference_field_descending_then_ascending()
+    Public Sub The_menu_and_the_buttons_sort_the_reference_field_descending_then_ascending()
         Dim t = Open()
         Dim r = Run(Function()
                         t.ToolStripComboBox1.SelectedIndex = 1
                         Press(t.TriDescendantDuChampToolStripMenuItem)
                         Dim down = Cells(t, "Code_pt")
                         Press(t.TriAscendantDuChampToolStripMenuItem)
-                        Return down & "|" & Cells(t, "Code_pt")
+                        Dim up = Cells(t, "Code_pt")
+                        Press(t.ToolStripButton12)
+                        Dim down2 = Cells(t, "Code_pt")
+                        Press(t.ToolStripButton13)
+                        Return down & "|" & up & "|" & down2 & "|" & Cells(t, "Code_pt")
                     End Function)
-        Assert.Equal("5,4,3,2,1|1,2,3,4,5", r)
+        Assert.Equal("5,4,3,2,1|1,2,3,4,5|5,4,3,2,1|1,2,3,4,5", r)
     End Sub
 
     <Fact>
