@@ -56,6 +56,7 @@ Public Class Démarrage
         ElseIf RadioButton2.Checked Then
             interface2()
         Else
+            formprinc()
             Interfacex = 3
         End If
         Hide()

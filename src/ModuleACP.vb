@@ -68,6 +68,7 @@ Module ModuleACP
         nomproj = v("nomproj")
         If v("Interfacex") = "1" Then interface1()
         If v("Interfacex") = "2" Then interface2()
+        If v("Interfacex") = "3" Then formprinc()
         Interfacex = CInt(v("Interfacex"))
         Principal.Show()
         Dim cartes() As AxMapWinGIS.AxMap = {Principal.AxMap1, Principal.AxMap2, Principal.AxMap3}

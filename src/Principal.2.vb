@@ -253,6 +253,7 @@ Partial Public Class Principal
             AxMap2.ZoomToPrev()
         End If
         If princ = "geo" Then
+            ToolStripButton41.[Enabled] = True
             ' While histo2 is False, the map control's ZoomToPrev does the stepping. Each extent
             ' it lands on is copied into memotab2 at the index it returns. When histo2 is True,
             ' the Else branch replays those saved rows instead of asking the control.
@@ -310,6 +311,7 @@ Partial Public Class Principal
         ' here.
         If princ = "acp" Then
             AxMap1.CursorMode = tkCursorMode.cmNone
+            ToolStripButton41.[Enabled] = True
             If histo1 = False Then
                 Dim extentpred As Extents = New Extents
                 extentpred = AxMap1.Extents

@@ -240,6 +240,12 @@ Partial Public Class Principal
                 selshapefile.ShapeSelected(s) = True
             Next
             idcible = shapes(0)
+            ' Type 3: the images of the PCA map and of the geography map select each other, as the table does (Table.3.vb:100-120); the cross then targets idcible.
+            If Interfacex = 3 Then intersel = (tabnum = 1 And (selnom = "Images_EM" Or selnom = "Images_MS")) Or (tabnum = 2 And selnom = "images_EG")
+            If intersel Then
+                nouvellesel = False
+                If tabnum = 1 Then intersel_sel() Else intersel_selb()
+            End If
             map.set_LayerName(sellay, selnom & " (" & selshapefile.NumSelected.ToString & "/" & selshapefile.NumShapes.ToString & ")")
             selcol()
             map.Redraw()
@@ -302,9 +308,9 @@ Partial Public Class Principal
     End Sub
 
     ''' <summary>
-    ''' Hover outline and measuring rubber band of AxMap2_MouseMoveEvent (Principal.3.vb:14) for another map.
+    ''' Hover outline, measuring rubber band and cursor coordinates of AxMap2_MouseMoveEvent (Principal.3.vb:14) for another map.
     ''' </summary>
-    Private Sub survolcarte(map As AxMapWinGIS.AxMap, px As Double, py As Double)
+    Private Sub survolcarte(map As AxMapWinGIS.AxMap, px As Double, py As Double, ByRef projX As Double, ByRef projY As Double)
         If map.CtlBackColor = colorFonce And selectok And Not clicd Then
             map.ClearDrawing(8)
             map.CursorMode = tkCursorMode.cmSelection
@@ -342,14 +348,19 @@ Partial Public Class Principal
             Dim j As Integer = numdist - 1
             map.DrawLine(distec(j, 0), distec(j, 1), px, py, 1, 255)
         End If
+
+        map.PixelToProj(px, py, projX, projY)
+        projX = FormatNumber(projX, 2)
+        projY = FormatNumber(projY, 2)
+        If princ = "form" Then ToolStripTextBox7.Text = projX.ToString & " ; " & projY.ToString
     End Sub
 
     Private Sub AxMap1_MouseMoveEvent(sender As Object, e As AxMapWinGIS._DMapEvents_MouseMoveEvent) Handles AxMap1.MouseMoveEvent
-        survolcarte(AxMap1, e.x, e.y)
+        survolcarte(AxMap1, e.x, e.y, projX1a, projY1a)
     End Sub
 
     Private Sub AxMap3_MouseMoveEvent(sender As Object, e As AxMapWinGIS._DMapEvents_MouseMoveEvent) Handles AxMap3.MouseMoveEvent
-        survolcarte(AxMap3, e.x, e.y)
+        survolcarte(AxMap3, e.x, e.y, projX3, projY3)
     End Sub
 
     Private Sub AxMap2_DblClick(sender As Object, e As EventArgs) Handles AxMap2.DblClick

@@ -71,7 +71,7 @@ Public Class RequêteSQL
         ' The key joins the two values as text, e.g. tabselect 1 and sellay 3 give "13".
         cletabsel = tabselect.ToString & sellay.ToString
         If Interfacex = 1 Or Interfacex = 2 Or Interfacex = 3 Then
-            If Principal.TabControl1.SelectedIndex = 0 Then
+            If Contrôle.TabControl1.SelectedIndex = 0 Then
                 retour = "requête invalide"
                 str = requête.Text
                 ' Query returns the matching shape indices through temp. It leaves temp as Nothing
@@ -109,7 +109,7 @@ Public Class RequêteSQL
             End If
         End If
         If Interfacex = 2 Or Interfacex = 3 Then
-            If Principal.TabControl1.SelectedIndex = 1 Then
+            If Contrôle.TabControl1.SelectedIndex = 1 Then
                 retour = ""
                 str = requête.Text
                 selshapefile.Table.Query(str, temp, retour)
@@ -194,7 +194,7 @@ Public Class RequêteSQL
             End If
         End If
         If Interfacex = 3 Then
-            If Principal.TabControl1.SelectedIndex = 2 Then
+            If Contrôle.TabControl1.SelectedIndex = 2 Then
                 retour = ""
                 str = requête.Text
                 selshapefile.Table.Query(str, temp, retour)

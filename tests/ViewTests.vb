@@ -22,8 +22,8 @@ Public Class ViewTests
     End Sub
 
     ''' <summary>Images, external reference, locations and zones loaded in a new type-3 project; with the analysis (Ajustement, Grilles, ACP) if asked.</summary>
-    Private Shared Function Load3(Optional acp As Boolean = False) As String
-        Dim data As String = Project.Load(3)
+    Private Shared Function Load3(Optional acp As Boolean = False, Optional ln As String = "FR") As String
+        Dim data As String = Project.Load(3, ln)
         Run(Sub()
                 MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
                 If acp Then
@@ -280,5 +280,111 @@ Public Class ViewTests
         Run(Sub() RemoveHandler System.Windows.Forms.Application.ThreadException, onError)
         Assert.True(errors.Count = 0, String.Join(vbLf, errors))
         Assert.Equal(10, images.Distinct().Count())
+    End Sub
+
+    ''' <summary>A click of the mouse on a pixel of a map, as the selection and measuring tools take it.</summary>
+    Private Shared Sub ClickAt(map As AxMap, pt As Drawing.Point)
+        Raise(map, "MouseDown", New MouseEventArgs(MouseButtons.Left, 1, pt.X, pt.Y, 0))
+        Raise(map, "MouseUp", New MouseEventArgs(MouseButtons.Left, 1, pt.X, pt.Y, 0))
+    End Sub
+
+    Private Shared Function Selected(sf As Shapefile) As Integer()
+        Return Enumerable.Range(0, sf.NumShapes).Where(Function(i) sf.ShapeSelected(i)).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub The_tool_bars_work_from_the_start_and_the_second_view_steps_back_and_forth()
+        Load3()
+        Run(Sub()
+                Dim m = P().AxMap1
+                Dim w = Box(m)(2) - Box(m)(0)
+                Press(P().ToolStripButton4)
+                Assert.Equal(w / 2, Box(m)(2) - Box(m)(0), 6)
+                'Vue ACP principale : la carte des formes passe dans la seconde vue
+                Press(P().ToolStripButton6)
+                Dim e0 = Box(m)
+                Press(P().ToolStripButton12)
+                Dim e1 = Box(m)
+                Press(P().ToolStripButton15)
+                Assert.Equal(e0.Select(Function(v) Math.Round(v, 6)), Box(m).Select(Function(v) Math.Round(v, 6)))
+                Assert.True(P().ToolStripButton41.Enabled)
+                Press(P().ToolStripButton41)
+                Assert.Equal(e1.Select(Function(v) Math.Round(v, 6)), Box(m).Select(Function(v) Math.Round(v, 6)))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub The_cursor_coordinates_of_the_forms_and_geography_maps_are_shown()
+        Load3()
+        Run(Sub()
+                For Each m In {P().AxMap1, P().AxMap3}
+                    Dim x, y As Double
+                    m.PixelToProj(120, 90, x, y)
+                    Raise(m, "MouseMove", New MouseEventArgs(MouseButtons.None, 0, 120, 90, 0))
+                    Dim px = If(m Is P().AxMap1, MapMorphy.ModuleACP.projX1a, MapMorphy.ModuleACP.projX3), py = If(m Is P().AxMap1, MapMorphy.ModuleACP.projY1a, MapMorphy.ModuleACP.projY3)
+                    Assert.True(Math.Abs(px - x) <= 0.005 AndAlso Math.Abs(py - y) <= 0.005, px & " ; " & py)
+                    Assert.Equal(px & " ; " & py, P().ToolStripTextBox7.Text)
+                Next
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Selecting_images_on_the_PCA_map_selects_them_on_the_geography_map_and_back()
+        For Each ln In {"FR", "EN"}
+            Load3(True, ln)
+            Run(Sub()
+                    Dim em = MapMorphy.Module1.selshapefile3, eg = MapMorphy.Module1.selshapefile2
+                    Press(P().ToolStripButton23)
+                    Layers.Press(If(ln = "FR", "Images_EM", "Images_MS"), MouseButtons.Left, k:=2)
+                    ClickAt(P().AxMap2, Px(P().AxMap2, em.Shape(1).Point(0).x, em.Shape(1).Point(0).y))
+                    Assert.Equal({1}, Selected(em))
+                    Assert.Equal({1}, Selected(eg))
+                    Layers.Press("images_EG", MouseButtons.Left, k:=3)
+                    ClickAt(P().AxMap3, Px(P().AxMap3, eg.Shape(2).Point(0).x, eg.Shape(2).Point(0).y))
+                    Assert.Equal({2}, Selected(eg))
+                    Assert.Equal({2}, Selected(em))
+                    Assert.Equal(2, MapMorphy.Module1.idview)
+                    Press(P().ToolStripButton25)
+                End Sub)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub A_query_selects_and_counts_on_the_map_of_its_legend()
+        Load3(True)
+        Run(Sub()
+                Dim names1 = Names(P().AxMap1)
+                For Each q In {New With {.k = 2, .layer = "Images_EM", .expr = "[CodeImage] >= 5", .sel = {4, 5}}, New With {.k = 3, .layer = "images_EG", .expr = "[CodeImage] <= 2", .sel = {0, 1}}}
+                    Layers.Press(q.layer, MouseButtons.Left, k:=q.k)
+                    Press(P().ToolStripButton53)
+                    Dim t = Application.OpenForms.OfType(Of MapMorphy.Table)().Last()
+                    Press(t.Expression_selToolStripMenuItem)
+                    MyProject.Forms.RequêteSQL.requête.Text = q.expr
+                    Click(MyProject.Forms.RequêteSQL.Button16)
+                    Dim m = Layers.Ax(q.k)
+                    Assert.Equal(q.sel, Selected(m.get_Shapefile(Layers.Handle(q.layer, q.k))))
+                    Assert.Equal(q.layer & " (2/6)", m.LayerName(Layers.Handle(q.layer, q.k)))
+                    MyProject.Forms.RequêteSQL.Close()
+                    t.Close()
+                Next
+                Assert.Equal(names1, Names(P().AxMap1))
+            End Sub)
+        Assert.Empty(TakeMessages())
+    End Sub
+
+    <Fact>
+    Public Sub Measuring_with_snapping_gives_the_exact_side_of_a_polygon()
+        Load3()
+        Run(Sub()
+                Dim m = P().AxMap3
+                Layers.Press("zones", MouseButtons.Left, k:=3)
+                Press(P().UnePolyligneToolStripMenuItem)
+                MyProject.Forms.Mesure.CheckBox1.Checked = True
+                Dim a = Px(m, 95, 195), b = Px(m, 125, 195)
+                ClickAt(m, New Drawing.Point(a.X + 3, a.Y - 2))
+                ClickAt(m, New Drawing.Point(b.X - 2, b.Y + 3))
+                Assert.Contains("Segment 1 : 30" & vbCr, MyProject.Forms.Mesure.RichTextBox1.Text)
+                MyProject.Forms.Mesure.Close()
+            End Sub)
     End Sub
 End Class

@@ -149,7 +149,8 @@ Namespace MapWinGIS
         End Function
 
         Public Function CreateNewWithShapeID(shpFileName As String, shpType As ShpfileType) As Boolean
-            Return CreateNew(shpFileName, shpType)
+            ' field 0 holds the shape's ID, as in MapWinGIS
+            Return CreateNew(shpFileName, shpType) AndAlso EditInsertField(New Field With {.Name = "MWShapeID", .Type = FieldType.INTEGER_FIELD, .Width = 10}, 0)
         End Function
 
         Public Function SaveAs(shpFileName As String, Optional cBack As Object = Nothing) As Boolean
