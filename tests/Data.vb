@@ -21,7 +21,7 @@ Public Module Data
 
     Private Function Layer(type As ShpfileType, ParamArray fields As String()) As Shapefile
         Dim sf As New Shapefile
-        sf.CreateNewWithShapeID("", type)
+        sf.CreateNew("", type)
         For f As Integer = 0 To fields.Length - 1
             Dim fd As New Field
             fd.Name = fields(f).Split(":"c)(0)

@@ -155,7 +155,7 @@ Public Class SymbologyTests
                 Assert.False(sf.DefaultDrawingOptions.FillVisible)
                 'Classes graduées : égale amplitude en 3 classes sur ID (0 à 29)
                 Enter(p.TabPage3)
-                Assert.Equal({"ID"}, p.ComboBox2.Items.Cast(Of String)().ToArray())
+                Assert.Equal({"ID", "MWShapeID"}, p.ComboBox2.Items.Cast(Of String)().ToArray())
                 p.ComboBox2.SelectedItem = "ID"
                 p.ComboBox3.SelectedIndex = 6
                 p.ComboBox4.SelectedItem = "3"
