@@ -47,7 +47,7 @@ Public Class RequêteSQL
     End Sub
 
     ''' <summary>
-    ''' Runs the expression on the layer of the selected map tab. Tab 0 exists when Interfacex is 1
+    ''' Runs the expression on the layer of the selected legend tab (Contrôle). Tab 0 exists when Interfacex is 1
     ''' to 3, tab 1 when it is 2 or 3, and tab 2 only when it is 3.
     ''' </summary>
     Private Sub Button16_Click(sender As Object, e As EventArgs) Handles Button16.Click
