@@ -47,7 +47,7 @@ Public Class RequêteSQL
     End Sub
 
     ''' <summary>
-    ''' Runs the expression on the layer of the selected map tab. Tab 0 exists when Interfacex is 1
+    ''' Runs the expression on the layer of the selected legend tab (Contrôle). Tab 0 exists when Interfacex is 1
     ''' to 3, tab 1 when it is 2 or 3, and tab 2 only when it is 3.
     ''' </summary>
     Private Sub Button16_Click(sender As Object, e As EventArgs) Handles Button16.Click
@@ -71,7 +71,7 @@ Public Class RequêteSQL
         ' The key joins the two values as text, e.g. tabselect 1 and sellay 3 give "13".
         cletabsel = tabselect.ToString & sellay.ToString
         If Interfacex = 1 Or Interfacex = 2 Or Interfacex = 3 Then
-            If Principal.TabControl1.SelectedIndex = 0 Then
+            If Contrôle.TabControl1.SelectedIndex = 0 Then
                 retour = "requête invalide"
                 str = requête.Text
                 ' Query returns the matching shape indices through temp. It leaves temp as Nothing
@@ -109,7 +109,7 @@ Public Class RequêteSQL
             End If
         End If
         If Interfacex = 2 Or Interfacex = 3 Then
-            If Principal.TabControl1.SelectedIndex = 1 Then
+            If Contrôle.TabControl1.SelectedIndex = 1 Then
                 retour = ""
                 str = requête.Text
                 selshapefile.Table.Query(str, temp, retour)
@@ -194,7 +194,7 @@ Public Class RequêteSQL
             End If
         End If
         If Interfacex = 3 Then
-            If Principal.TabControl1.SelectedIndex = 2 Then
+            If Contrôle.TabControl1.SelectedIndex = 2 Then
                 retour = ""
                 str = requête.Text
                 selshapefile.Table.Query(str, temp, retour)
