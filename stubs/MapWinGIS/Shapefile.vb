@@ -151,7 +151,7 @@ Namespace MapWinGIS
         End Function
 
         Public Function CreateNewWithShapeID(shpFileName As String, shpType As ShpfileType) As Boolean
-            ' field 0 holds the shape's ID, as in MapWinGIS
+            ' field 0 holds the shape's ID: its callers read their own fields from 1 (Mesure's X and Y)
             Return CreateNew(shpFileName, shpType) AndAlso EditInsertField(New Field With {.Name = "MWShapeID", .Type = FieldType.INTEGER_FIELD, .Width = 10}, 0)
         End Function
 
