@@ -38,9 +38,10 @@ Public Module Project
             End If
         Next
         For Each kv As KeyValuePair(Of FieldInfo, Object) In initial
-            If If(kv.Value Is Nothing, kv.Key.FieldType Is GetType(String), kv.Value.GetType().IsValueType OrElse TypeOf kv.Value Is String) Then kv.Key.SetValue(Nothing, If(TypeOf kv.Value Is Array, CType(kv.Value, Array).Clone(), kv.Value))
+            If If(kv.Value Is Nothing, kv.Key.FieldType Is GetType(String) OrElse kv.Key.FieldType.IsArray, kv.Value.GetType().IsValueType OrElse TypeOf kv.Value Is String OrElse TypeOf kv.Value Is Array) Then kv.Key.SetValue(Nothing, If(TypeOf kv.Value Is Array, CType(kv.Value, Array).Clone(), kv.Value))
             If TypeOf kv.Value Is Type AndAlso GetType(MapWinGIS.Shapefile).IsAssignableFrom(CType(kv.Value, Type)) Then kv.Key.SetValue(Nothing, Activator.CreateInstance(CType(kv.Value, Type)))
         Next
+        MyProject.Forms.Démarrage.ComboBox1.SelectedItem = MapMorphy.ModuleACP.LN
     End Sub
 
     ''' <summary>Démarrage → Chargement; returns the data set's folder.</summary>
