@@ -89,6 +89,11 @@ Public Module Project
     ''' <summary>Grilles, then the ACP with k-means (ComboBox6 index 2), as a user goes on after Ajustement; run on the program's thread.</summary>
     Public Sub Pca()
         Click(MyProject.Forms.Grilles.Button1)
+        Acp()
+    End Sub
+
+    ''' <summary>The ACP with k-means (ComboBox6 index 2), after Grilles; run on the program's thread.</summary>
+    Public Sub Acp()
         MyProject.Forms.Principal.ACPToolStripMenuItem.PerformClick()
         MyProject.Forms.ACP.CheckBox3.Checked = True
         MyProject.Forms.ACP.ComboBox6.SelectedIndex = 2

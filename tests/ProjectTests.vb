@@ -66,6 +66,17 @@ Public Class ProjectTests
         Next
     End Sub
 
+    ''' <summary>A relaunch of the program, then Démarrage → "Ouvrir un projet" on the given file.</summary>
+    Private Shared Sub Ouvrir(f As String)
+        Project.Reset()
+        Dim d = MyProject.Forms.Démarrage
+        d.Show()
+        d.TabControl1.SelectedIndex = 1
+        d.OpenFileDialog1.FileName = f
+        Project.Click(d.Button3)
+        Project.Click(d.Button4)
+    End Sub
+
     <Fact>
     Public Sub A_saved_project_opens_again_from_Démarrage_with_its_layers_and_step()
         Dim proj As String = Path.Combine(Project.Load(2), "essai")
@@ -77,20 +88,71 @@ Public Class ProjectTests
         IO.File.WriteAllText(other, "notes")
         TakeMessages()
         For Each f As String In {other, file}
-            Run(Sub()
-                    Project.Reset()
-                    Dim d = MyProject.Forms.Démarrage
-                    d.Show()
-                    d.TabControl1.SelectedIndex = 1
-                    d.OpenFileDialog1.FileName = f
-                    Project.Click(d.Button3)
-                    Project.Click(d.Button4)
-                End Sub)
+            Run(Sub() Ouvrir(f))
         Next
         Assert.Equal({"Ce fichier n'est pas un projet."}, TakeMessages())
         Assert.Equal(saved, Views())
         Assert.Equal({True, False, False}, Run(Function() {MyProject.Forms.Principal.AjustementToolStripMenuItem1.Enabled, MyProject.Forms.Principal.InterpolationToolStripMenuItem1.Enabled, MyProject.Forms.Démarrage.Visible}))
         Assert.Equal(1, Run(Function() MyProject.Forms.Contrôle.Legend1.Layers.Count))
+    End Sub
+
+    ''' <summary>
+    ''' Loads a project, runs Ajustement and Grilles, the ACP, then the model of image 2, the tangent-space test and (type 3) a map grid;
+    ''' before step <paramref name="rouvert"/> (none when −1) the project is saved and opened again through Démarrage. Returns the reports and layers written.
+    ''' </summary>
+    Private Shared Function Suite(type As Integer, ln As String, rouvert As Integer) As String()
+        Dim proj As String = Path.Combine(Project.Load(type, ln), "essai")
+        Dim étapes As Action() = {
+            Sub()
+                MyProject.Forms.Principal.AjustementToolStripMenuItem1.PerformClick()
+                Project.Click(MyProject.Forms.Ajustement.Button1)
+                Project.Click(MyProject.Forms.Grilles.Button1)
+            End Sub,
+            AddressOf Project.Acp,
+            Sub()
+                Dim p = MyProject.Forms.Principal
+                p.ToolStripButton55.PerformClick()
+                p.ToolStripButton23.PerformClick()
+                PipelineTests.Encadrer(p.AxMap2)
+                GetType(ToolStripItem).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(p.ToolStripButton22, {New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)})
+                p.ToolStripButton30.PerformClick()
+                p.ToolStripButton32.PerformClick()
+                Project.Click(MyProject.Forms.TestEspaceTangent2.Button1)
+                If type <> 3 Then Return
+                p.CartographieToolStripMenuItem.PerformClick()
+                MyProject.Forms.Grille_géo.TextBox2.Text = "5"
+                Project.Click(MyProject.Forms.Grille_géo.Button2)
+            End Sub}
+        For e As Integer = 0 To 2
+            If e = rouvert Then
+                Run(Sub()
+                        MyProject.Forms.Principal.EnregistrerToolStripMenuItem.PerformClick()
+                        Ouvrir(Path.Combine(proj, "essai.mmp"))
+                    End Sub)
+            End If
+            Run(étapes(e))
+        Next
+        Dim r As New List(Of String)(Run(Function() {MapMorphy.Module2.sfgrillemodel.Shape(23).SerializeToString(), MyProject.Forms.TestEspaceTangent2.Text, MyProject.Forms.Test_espacetangent.Label4.Text}))
+        For Each f As String In Directory.GetFiles(proj, "*.*", SearchOption.AllDirectories).Where(Function(n) n.EndsWith(".txt") Or n.EndsWith(".shp")).OrderBy(Function(n) n)
+            r.Add(f.Substring(proj.Length))
+            If f.EndsWith(".txt") Then r.AddRange(File.ReadAllLines(f).Where(Function(l) Not l.StartsWith("Date") And Not l.Contains(proj)))
+            If f.EndsWith(".shp") Then
+                Dim sf As MapWinGIS.Shapefile = PipelineTests.Ouvrir(f)
+                r.AddRange(Enumerable.Range(0, sf.NumShapes).Select(Function(i) sf.Shape(i).SerializeToString()))
+                sf.Close()
+            End If
+        Next
+        Return r.ToArray()
+    End Function
+
+    <Fact>
+    Public Sub A_project_saved_after_loading_Grilles_or_the_PCA_and_opened_again_goes_on_with_the_same_results()
+        For Each t As (Integer, String) In {(2, "FR"), (3, "EN")}
+            Dim direct As String() = Suite(t.Item1, t.Item2, -1)
+            For rouvert As Integer = 0 To 2
+                Assert.Equal(direct, Suite(t.Item1, t.Item2, rouvert))
+            Next
+        Next
     End Sub
 
     <Fact>
