@@ -1,4 +1,4 @@
-Imports System.IO
+﻿Imports System.IO
 Imports MapWinGIS
 ''' <summary>
 ''' Langue, tableaux de l'ACP et enregistrement / ouverture du projet.
@@ -94,11 +94,12 @@ Module ModuleACP
             lignes.Add("Chargement." & nom & "=" & If(TypeOf c Is ListBox, String.Join(vbTab, CType(c, ListBox).Items.Cast(Of Object)), CStr(c.Checked)))
         Next
         Dim cartes() As AxMapWinGIS.AxMap = {Principal.AxMap1, Principal.AxMap2, Principal.AxMap3}
+        Dim legendes() = {Contrôle.Legend1, Contrôle.Legend2, Contrôle.Legend3}
         For c As Integer = 0 To 2
             For i As Integer = 0 To cartes(c).NumLayers - 1
                 Dim h As Integer = cartes(c).get_LayerHandle(i)
                 Dim f As String = cartes(c).get_LayerFilename(h)
-                If f <> "" Then lignes.Add("layer=" & c & "|" & cartes(c).LayerVisible(h) & "|" & cartes(c).get_LayerName(h) & "|" & f)
+                If f <> "" Then lignes.Add("layer=" & c & "|" & cartes(c).LayerVisible(h) & "|" & cartes(c).get_LayerName(h) & "|" & f & "|" & (h = legendes(c).SelectedLayer))
             Next
         Next
         File.WriteAllLines(cheminprojet, lignes)
@@ -143,7 +144,7 @@ Module ModuleACP
                 If sf.Open(c(3)) Then
                     Dim h As Integer = cartes(CInt(c(0))).AddLayer(sf, CBool(c(1)))
                     cartes(CInt(c(0))).set_LayerName(h, c(2))
-                    legendes(CInt(c(0))).SelectedLayer = h
+                    If CBool(c(4)) Then legendes(CInt(c(0))).SelectedLayer = h
                     For Each nom As String In couches
                         If v(nom) = c(3) Then champ(nom).SetValue(Nothing, sf)
                     Next
