@@ -122,7 +122,7 @@ Public Class Ajustement
         cd = cd + 1
 
         ' Only the first image is compared with the reference count here: cd - 1 points for
-        ' Interfacex 1, exactly cd for Interfacex 2 in reference mode. Later images are checked
+        ' Interfacex 1, exactly cd for Interfacex 2 and 3 in reference mode. Later images are checked
         ' during the fit, and only against the upper bound and the minimum of three.
         If Interfacex = 1 Then
             If LN = "FR" Then
@@ -137,7 +137,7 @@ Public Class Ajustement
                 End If
             End If
         End If
-        If Interfacex = 2 And Chargement.RadioButton1.Checked = True Then
+        If (Interfacex = 2 Or Interfacex = 3) And Chargement.RadioButton1.Checked = True Then
             If LN = "FR" Then
                 If sfpb.NumShapes <> cd Then
                     MsgBox("Le nombre de points images homologues est différent de celui des points de référence homologues. Le programme va s'arrêter.")
@@ -178,7 +178,7 @@ Public Class Ajustement
 
         'SUPERPOSITION PAR PROJECTION ORTHOGONALE
 
-        If Interfacex = 2 And Chargement.CheckBox2.Checked = True Then
+        If (Interfacex = 2 Or Interfacex = 3) And Chargement.CheckBox2.Checked = True Then
             chemimg.LastIndexOf("\")
             Dim Nom0 As String
             If LN = "FR" Then
@@ -1278,12 +1278,12 @@ Public Class Ajustement
                 tabparam(4, a11) = b
 
                 For i As Long = 0 To nba - 1
-                    ' Interfacex 1 always keeps the fitted scale. Interfacex 2 keeps it when size
+                    ' Interfacex 1 always keeps the fitted scale. Interfacex 2 and 3 keep it when size
                     ' adjustment is on and either Chargement.CheckBox2 is unchecked or full
                     ' superimposition is chosen. In every other case the result is divided by the
                     ' scale. Unlike the consensus mode, the translation is kept in all cases.
-                    If Interfacex = 1 Or (Interfacex = 2 And Chargement.CheckBox2.Checked = False And CheckBox1.Checked = True) Or
-                    (Interfacex = 2 And Chargement.CheckBox2.Checked = True And RadioButton2.Checked = True And CheckBox1.Checked = True) Then
+                    If Interfacex = 1 Or ((Interfacex = 2 Or Interfacex = 3) And Chargement.CheckBox2.Checked = False And CheckBox1.Checked = True) Or
+                    ((Interfacex = 2 Or Interfacex = 3) And Chargement.CheckBox2.Checked = True And RadioButton2.Checked = True And CheckBox1.Checked = True) Then
                         tabaj(0, nbaj) = Double.Parse(c + (a * Double.Parse(sdftp2(0, i))) - (b * Double.Parse(sdftp2(1, i)))) / 1
                         tabaj(1, nbaj) = Double.Parse(d + (b * Double.Parse(sdftp2(0, i))) + (a * Double.Parse(sdftp2(1, i)))) / 1
                     Else
@@ -1966,7 +1966,7 @@ L0:
 
         'Projection orthogonale sur l'espace tangent
 
-        If Interfacex = 2 Then
+        If Interfacex = 2 Or Interfacex = 3 Then
             If CheckBox2.Checked = True Then
                 ' Works on flattened shapes (x1, y1, x2, y2, …) of length 2 × reference count. The
                 ' matrices below take (2n)² entries.
@@ -2070,7 +2070,7 @@ L0:
 
             End If
 
-            ' This layer is written whenever Interfacex is 2. With projection off, it holds the
+            ' This layer is written whenever Interfacex is 2 or 3. With projection off, it holds the
             ' unprojected fitted points.
             ReDim bareplace(dimmax)
             For y6 As Long = 0 To nbaj - 1

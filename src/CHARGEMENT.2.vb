@@ -1042,7 +1042,7 @@ Partial Public Class Chargement
         ' Normalisation moves the reference points to their centroid and divides by the square
         ' root of the sum of squared distances to it. Example: (0,0) and (2,0) give centroid
         ' (1,0), sum 2, scale 1.414, and points (-0.707,0) and (0.707,0).
-        If Interfacex = 2 And RadioButton1.Checked = True And CheckBox2.Checked = True Then
+        If (Interfacex = 2 Or Interfacex = 3) And RadioButton1.Checked = True And CheckBox2.Checked = True Then
             If LN = "FR" Then
                 sfpb.SaveAs(PathPROJET & "\Références\Points_de_référence.shp")
                 sfpb.Close()
@@ -1164,7 +1164,7 @@ Partial Public Class Chargement
 
                 ' Background layers get the same centroid and scale as the reference points, so
                 ' both stay in one frame.
-                If Interfacex = 2 And RadioButton1.Checked = True And CheckBox2.Checked = True Then
+                If (Interfacex = 2 Or Interfacex = 3) And RadioButton1.Checked = True And CheckBox2.Checked = True Then
                     sfpplus.StartEditingShapes()
                     sfpplus.StartEditingTable()
                     Dim counterinterf1, counterinterf2 As Integer

@@ -316,7 +316,7 @@ Partial Public Class Chargement
     End Sub
 
     ''' <summary>
-    ''' Centre/reduce is offered and checked by default only for type 2 projects.
+    ''' Centre/reduce is offered and checked by default only for type 2 and 3 projects.
     ''' </summary>
     Private Sub RadioButton1_CheckedChanged(sender As Object, e As EventArgs) Handles RadioButton1.CheckedChanged
         If RadioButton1.Checked = True Then
@@ -333,7 +333,7 @@ Partial Public Class Chargement
             ListBox1.Enabled = True
             delc.Enabled = True
 
-            If Interfacex = 2 Then
+            If Interfacex = 2 Or Interfacex = 3 Then
                 CheckBox2.Enabled = True
                 CheckBox2.Checked = True
             Else
@@ -423,8 +423,8 @@ Partial Public Class Chargement
             ButtonC.Enabled = False
             ListBox1.Enabled = False
             delc.Enabled = False
-            ' For type 2 with internal consensus points, centre/reduce is forced on and locked.
-            If Interfacex = 2 Then
+            ' For types 2 and 3 with internal consensus points, centre/reduce is forced on and locked.
+            If Interfacex = 2 Or Interfacex = 3 Then
                 CheckBox2.Checked = True
                 CheckBox2.Enabled = False
             End If

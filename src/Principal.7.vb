@@ -176,7 +176,7 @@ Partial Public Class Principal
             End If
 
         End If
-        If Interfacex = 2 Then
+        If Interfacex = 2 Or Interfacex = 3 Then
             If LN = "FR" Then
                 ' AxMap2 is zoomed to full extent before its state is read, so the comparison uses
                 ' the full-extent view rather than the current zoom.
@@ -435,7 +435,7 @@ Partial Public Class Principal
                 End If
             End If
         End If
-        If Interfacex = 2 Then
+        If Interfacex = 2 Or Interfacex = 3 Then
             If LN = "FR" Then
                 AxMap2.ZoomToMaxExtents()
                 MSaxmap1_2 = AxMap1.MapState
@@ -529,14 +529,14 @@ Partial Public Class Principal
     End Sub
     ''' <summary>
     ''' Whenever AxMap1's state changes, record it as the baseline that New and Open compare
-    ''' against. In view 1 only AxMap1 is tracked; in view 2 both maps are tracked, so either map's
-    ''' event refreshes both baselines.
+    ''' against. In view 1 only AxMap1 is tracked; in views 2 and 3 both maps are tracked, so
+    ''' either map's event refreshes both baselines.
     ''' </summary>
     Private Sub AxMap1_MapStateEvent(sender As Object, e As AxMapWinGIS._DMapEvents_MapStateEvent) Handles AxMap1.MapStateEvent
         If Interfacex = 1 Then
             MSaxmap1_1 = AxMap1.MapState
         End If
-        If Interfacex = 2 Then
+        If Interfacex = 2 Or Interfacex = 3 Then
             MSaxmap1_1 = AxMap1.MapState
             MSaxmap2_1 = AxMap2.MapState
         End If
@@ -552,7 +552,7 @@ Partial Public Class Principal
         If Interfacex = 1 Then
             MSaxmap1_1 = AxMap1.MapState
         End If
-        If Interfacex = 2 Then
+        If Interfacex = 2 Or Interfacex = 3 Then
             MSaxmap1_1 = AxMap1.MapState
             MSaxmap2_1 = AxMap2.MapState
         End If
