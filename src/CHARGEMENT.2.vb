@@ -836,6 +836,7 @@ Partial Public Class Chargement
             Dim layimg As Integer
 
             sfp.Open(PathPROJET & "\Images" & chnomfich)
+            layimg = Contrôle.Legend1.Layers.Add(sfp, True, 1)
             Contrôle.Legend1.Map.LayerName(layimg) = System.IO.Path.GetFileNameWithoutExtension(sfp.Filename)
 
             Dim chlay As String

@@ -237,7 +237,7 @@ Partial Public Class Chargement
 
             For index As Integer = 0 To indexmax2 - 1
                 maxsel2 = maxsel(index)
-                Me.ListBox2.Items.Add(maxsel2)
+                Me.ListBox2.Items.Add(maxsel2.Replace("/", "\"))
             Next
 
         End If
@@ -252,14 +252,14 @@ Partial Public Class Chargement
 
             ListBox2.Text.Remove(0, indexmax)
 
-            ListBox2.Items.RemoveAt(indexajust)
+            ListBox2.Items.RemoveAt(indexajust2)
             ListBox2.Refresh()
 
             ' Moves the selection to the previous entry; after removing the first entry this
             ' becomes -1, which clears the selection.
-            indexajust = indexajust - 1
+            indexajust2 = indexajust2 - 1
 
-            ListBox2.SelectedIndex = indexajust
+            ListBox2.SelectedIndex = indexajust2
             ListBox2.Refresh()
             ListBox2.Update()
 
@@ -509,7 +509,7 @@ Partial Public Class Chargement
 
                 For index As Integer = 0 To indexmax3 - 1
                     maxsel2 = maxsel(index)
-                    Me.ListBox3.Items.Add(maxsel2)
+                    Me.ListBox3.Items.Add(maxsel2.Replace("/", "\"))
                 Next
 
             End If
@@ -720,6 +720,7 @@ Partial Public Class Chargement
             'Lecture des fichiers
             Dim fileNumEntries As String() = System.IO.Directory.GetFileSystemEntries(FolderBrowserDialog1.SelectedPath) 'Folder with images
             Dim num_directory As String
+            If Not System.IO.Directory.Exists(Dossier) Then System.IO.Directory.CreateDirectory(Dossier)
             If LN = "FR" Then
 
 

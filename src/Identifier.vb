@@ -655,7 +655,7 @@ Public Class Identifier
                     ' Scan files are matched by name. The folder and the last four characters are
                     ' stripped, so "125.tif" gives 125. Every file in PathNUM must be an integer
                     ' followed by a three-character extension, or Integer.Parse throws.
-                    L = InStrRev(chemin, "\")
+                    L = InStrRev(chemin.Replace("/", "\"), "\")
 
                     fic = Strings.Right(chemin, Len(chemin) - L)
 

@@ -586,7 +586,7 @@ Err1:
 
 				For Each fileName As String In fileArray
 
-					Dim ii As Integer = InStrRev(fileName, "\")
+					Dim ii As Integer = InStrRev(fileName.Replace("/", "\"), "\")
 
 					Dim numi As String = Microsoft.VisualBasic.Right(fileName, Len(fileName) - ii)
 

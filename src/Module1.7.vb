@@ -392,7 +392,7 @@ Partial Module Module1
                     Dim partab As String() = Directory.GetFiles(PathNUM)
                     Dim idxfin As Integer
                     For Each fichier As String In partab
-                        idxfin = InStrRev(fichier, "\")
+                        idxfin = InStrRev(fichier.Replace("/", "\"), "\")
                         fil = Right(fichier, Len(fichier) - idxfin)
                         ' The last four characters are dropped as the extension, so "123.tif"
                         ' gives "123", which must be numeric to compare with ined.
