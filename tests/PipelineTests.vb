@@ -208,6 +208,25 @@ Public Class PipelineTests
     End Sub
 
     <Fact>
+    Public Sub Type_3_fits_turned_and_scaled_images_to_the_consensus_or_the_external_reference()
+        For Each consensus As Boolean In {True, False}
+            Dim proj As String = Path.Combine(Project.Load(3, If(consensus, "FR", "EN"), consensus), "essai")
+            TakeMessages()
+            Run(Sub()
+                    MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
+                    MyProject.Forms.Principal.AjustementToolStripMenuItem1.PerformClick()
+                    Click(MyProject.Forms.Ajustement.Button1)
+                End Sub)
+            Assert.Empty(TakeMessages())
+            'r² de chaque image : l'unique ajustement, ou la dernière itération du consensus
+            Dim r2 As Double() = Run(Function() MyProject.Forms.Principal.DataGridView1.Rows.Cast(Of DataGridViewRow).Where(Function(r) IsNumeric(r.Cells(10).Value)).Select(Function(r) CDbl(r.Cells(10).Value)).Reverse().Take(Data.Images).ToArray())
+            Assert.Equal(Data.Images, r2.Length)
+            Assert.All(r2, Sub(v) Assert.InRange(v, 0.99, 1))
+            Assert.True(File.Exists(If(consensus, Path.Combine(proj, "Images ajustées", "Points_images_projetés_AJ.shp"), Path.Combine(proj, "Adjusted images", "Projected_image_points_AJ.shp"))))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub Grilles_warps_the_reference_grid_onto_each_adjusted_image()
         Dim proj As String = Ajuster(2)
         Run(Sub() Click(MyProject.Forms.Grilles.Button1))

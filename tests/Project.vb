@@ -7,7 +7,7 @@ Imports MapMorphy.My
 ''' (image points, external reference points and their code field, illustrations) and OK.
 ''' </summary>
 Public Module Project
-    Public Sub Commit(cb As ComboBox, item As String)
+    Public Sub Commit(cb As ComboBox, item As Object)
         cb.SelectedItem = item
         GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(cb, {EventArgs.Empty})
     End Sub
@@ -94,13 +94,15 @@ Public Module Project
         Click(MyProject.Forms.ACP.Button1)
     End Sub
 
-    ''' <summary>A whole new project of the given type, loaded (Chargement → OK); type 3 with locations (Code_img) and zones.shp.</summary>
-    Public Function Load(type As Integer, Optional ln As String = "FR") As String
+    ''' <summary>A whole new project of the given type, loaded (Chargement → OK) with the external reference, or the consensus if asked; type 3 with locations (Code_img) and zones.shp.</summary>
+    Public Function Load(type As Integer, Optional ln As String = "FR", Optional consensus As Boolean = False) As String
         Dim data As String = Start(type, ln)
         Choose(Function() MyProject.Forms.Chargement.ButtonPOINT, Path.Combine(data, "points.shp"))
-        Run(Sub() MyProject.Forms.Chargement.RadioButton1.Checked = True)
-        Choose(Function() MyProject.Forms.Chargement.ButtonPOINTb, Path.Combine(data, "reference.shp"))
-        Run(Sub() Commit(MyProject.Forms.Chargement.ComboBox1b, "Code_pt"))
+        If Not consensus Then
+            Run(Sub() MyProject.Forms.Chargement.RadioButton1.Checked = True)
+            Choose(Function() MyProject.Forms.Chargement.ButtonPOINTb, Path.Combine(data, "reference.shp"))
+            Run(Sub() Commit(MyProject.Forms.Chargement.ComboBox1b, "Code_pt"))
+        End If
         If type = 1 Then Choose(Function() MyProject.Forms.Chargement.ButtonC, Path.Combine(data, "contour.shp"))
         If type = 3 Then
             Choose(Function() MyProject.Forms.Chargement.Button5, Path.Combine(data, "locations.shp"))

@@ -35,11 +35,11 @@ Public Class ProjectTests
         Run(Sub() Project.Commit(MyProject.Forms.Chargement.ComboBox1b, "Code_pt"))
         Project.Choose(Function() MyProject.Forms.Chargement.ButtonC, Path.Combine(data, "contour.shp"))
         Run(Sub() Project.Click(MyProject.Forms.Chargement.Button3))
-        Assert.Equal("contour_IL (0/1),Points_de_référence (0/5)//", Views())
+        Assert.Equal("Points_images (0/5),contour_IL (0/1),Points_de_référence (0/5)//", Views())
         Assert.True(Run(Function() MyProject.Forms.Principal.Visible AndAlso MyProject.Forms.Principal.SplitContainer1.Panel2Collapsed AndAlso MyProject.Forms.Principal.ACPToolStripMenuItem.IsDisposed))
 
         data = Localized("EN", Sub() Assert.Equal({"Data loading", "Geographic data"}, Run(Function() {MyProject.Forms.Chargement.Text, MyProject.Forms.Chargement.TabControl1.TabPages(0).Text})))
-        Assert.Equal("//zones (0/1)", Views())
+        Assert.Equal("Image_points (0/30)//zones (0/1)", Views())
         Assert.True(File.Exists(Path.Combine(data, "essai", "Geographic data", "zones.shp")))
         Assert.Equal({"MapMorphy - essai", "File", "Save", "Exit", "Help", "About", "Mapping"}, Run(Function()
             Dim p = MyProject.Forms.Principal
@@ -90,7 +90,7 @@ Public Class ProjectTests
         Assert.Equal({"Ce fichier n'est pas un projet."}, TakeMessages())
         Assert.Equal(saved, Views())
         Assert.Equal({True, False, False}, Run(Function() {MyProject.Forms.Principal.AjustementToolStripMenuItem1.Enabled, MyProject.Forms.Principal.InterpolationToolStripMenuItem1.Enabled, MyProject.Forms.Démarrage.Visible}))
-        Assert.Equal(1, Run(Function() MyProject.Forms.Contrôle.Legend1.Layers.Count))
+        Assert.Equal(2, Run(Function() MyProject.Forms.Contrôle.Legend1.Layers.Count))
     End Sub
 
     <Fact>
@@ -124,12 +124,15 @@ Public Class ProjectTests
         Project.Load(2)
         Run(Sub() MyProject.Forms.Principal.AProposToolStripMenuItem.PerformClick())
         Assert.Equal("MapMorphy" & vbCrLf & "Version 1.0.0.0", Run(Function() MyProject.Forms.A_propos.Label1.Text))
-        TakeMessages()
-        For Each m As Func(Of ToolStripMenuItem) In {Function() MyProject.Forms.Principal.NouveauToolStripMenuItem, Function() MyProject.Forms.Principal.OuvrirToolStripMenuItem}
-            Replies.Enqueue(DialogResult.Cancel)
-            Run(Sub() m().PerformClick())
-            Assert.Equal({"Voulez-vous enregistrer ?"}, TakeMessages())
-            Assert.True(Run(Function() MyProject.Forms.Principal.Visible))
+        For Each type As Integer In {2, 3}
+            If type = 3 Then Project.Load(3)
+            TakeMessages()
+            For Each m As Func(Of ToolStripMenuItem) In {Function() MyProject.Forms.Principal.NouveauToolStripMenuItem, Function() MyProject.Forms.Principal.OuvrirToolStripMenuItem}
+                Replies.Enqueue(DialogResult.Cancel)
+                Run(Sub() m().PerformClick())
+                Assert.Equal({"Voulez-vous enregistrer ?"}, TakeMessages())
+                Assert.True(Run(Function() MyProject.Forms.Principal.Visible))
+            Next
         Next
     End Sub
 

@@ -15,7 +15,8 @@ Namespace MapWinGIS
                 If Path.GetExtension(imageFileName).ToLowerInvariant() = ".asc" Then
                     OpenAsc(imageFileName)
                 Else
-                    Using src As New System.Drawing.Bitmap(imageFileName)
+                    ' read through a stream, so a path in the program's '\' form opens as on Windows
+                    Using st As Stream = File.OpenRead(imageFileName), src As New System.Drawing.Bitmap(st)
                         Picture = New System.Drawing.Bitmap(src)
                     End Using
                     Dim w = WorldFile(imageFileName)
