@@ -209,8 +209,8 @@ Public Class PipelineTests
 
     <Fact>
     Public Sub Type_3_fits_turned_and_scaled_images_to_the_consensus_or_the_external_reference()
-        For Each consensus As Boolean In {True, False}
-            Dim proj As String = Path.Combine(Project.Load(3, If(consensus, "FR", "EN"), consensus), "essai")
+        For Each c As (consensus As Boolean, centre As Boolean, ln As String) In {(True, True, "FR"), (False, True, "EN"), (False, False, "FR")}
+            Dim proj As String = Path.Combine(Project.Load(3, c.ln, c.consensus, c.centre), "essai")
             TakeMessages()
             Run(Sub()
                     MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
@@ -218,11 +218,13 @@ Public Class PipelineTests
                     Click(MyProject.Forms.Ajustement.Button1)
                 End Sub)
             Assert.Empty(TakeMessages())
+            'Projection sur l'espace tangent proposée et faite avec le centrage, comme en type 2
+            Assert.Equal(c.centre, Run(Function() MyProject.Forms.Ajustement.CheckBox2.Checked))
             'r² de chaque image : l'unique ajustement, ou la dernière itération du consensus
             Dim r2 As Double() = Run(Function() MyProject.Forms.Principal.DataGridView1.Rows.Cast(Of DataGridViewRow).Where(Function(r) IsNumeric(r.Cells(10).Value)).Select(Function(r) CDbl(r.Cells(10).Value)).Reverse().Take(Data.Images).ToArray())
             Assert.Equal(Data.Images, r2.Length)
             Assert.All(r2, Sub(v) Assert.InRange(v, 0.99, 1))
-            Assert.True(File.Exists(If(consensus, Path.Combine(proj, "Images ajustées", "Points_images_projetés_AJ.shp"), Path.Combine(proj, "Adjusted images", "Projected_image_points_AJ.shp"))))
+            Assert.True(File.Exists(If(c.ln = "FR", Path.Combine(proj, "Images ajustées", "Points_images_projetés_AJ.shp"), Path.Combine(proj, "Adjusted images", "Projected_image_points_AJ.shp"))))
         Next
     End Sub
 

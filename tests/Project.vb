@@ -94,8 +94,8 @@ Public Module Project
         Click(MyProject.Forms.ACP.Button1)
     End Sub
 
-    ''' <summary>A whole new project of the given type, loaded (Chargement → OK) with the external reference, or the consensus if asked; type 3 with locations (Code_img) and zones.shp.</summary>
-    Public Function Load(type As Integer, Optional ln As String = "FR", Optional consensus As Boolean = False) As String
+    ''' <summary>A whole new project of the given type, loaded (Chargement → OK) with the external reference, or the consensus if asked, centred and reduced unless asked not to; type 3 with locations (Code_img) and zones.shp.</summary>
+    Public Function Load(type As Integer, Optional ln As String = "FR", Optional consensus As Boolean = False, Optional centre As Boolean = True) As String
         Dim data As String = Start(type, ln)
         Choose(Function() MyProject.Forms.Chargement.ButtonPOINT, Path.Combine(data, "points.shp"))
         If Not consensus Then
@@ -103,6 +103,7 @@ Public Module Project
             Choose(Function() MyProject.Forms.Chargement.ButtonPOINTb, Path.Combine(data, "reference.shp"))
             Run(Sub() Commit(MyProject.Forms.Chargement.ComboBox1b, "Code_pt"))
         End If
+        If Not centre Then Run(Sub() MyProject.Forms.Chargement.CheckBox2.Checked = False)
         If type = 1 Then Choose(Function() MyProject.Forms.Chargement.ButtonC, Path.Combine(data, "contour.shp"))
         If type = 3 Then
             Choose(Function() MyProject.Forms.Chargement.Button5, Path.Combine(data, "locations.shp"))
