@@ -72,7 +72,7 @@ Public Class MapTests
         Next
     End Sub
 
-    ''' <summary>The reference layer of the forms map and its points.</summary>
+    ''' <summary>The first layer of the forms map, active after loading (the image points), and its points.</summary>
     Private Shared Function Refs() As Shapefile
         Return P().AxMap1.get_Shapefile(P().AxMap1.get_LayerHandle(0))
     End Function
@@ -158,7 +158,7 @@ Public Class MapTests
                 ClickAt(m, c)
                 Assert.Equal(1, sf.NumSelected)
                 Assert.True(sf.ShapeSelected(2))
-                Assert.EndsWith("(1/5)", m.get_LayerName(m.get_LayerHandle(0)))
+                Assert.EndsWith("(1/30)", m.get_LayerName(m.get_LayerHandle(0)))
                 Assert.True(Shows(m, c, System.Drawing.Color.FromArgb(255, 255, 50)))
                 Press(P().ToolStripButton50)
                 Assert.True(MyProject.Forms.Identifier.Visible)
@@ -166,8 +166,8 @@ Public Class MapTests
                 Dim lo = Refs().Shape(0).Point(0), hi = Refs().Shape(1).Point(0)
                 Dim a = Px(m, Math.Min(lo.x, hi.x), Math.Max(lo.y, hi.y)), b = Px(m, Math.Max(lo.x, hi.x), Math.Min(lo.y, hi.y))
                 Drag(m, New System.Drawing.Point(a.X - 5, a.Y - 5), New System.Drawing.Point(b.X + 5, b.Y + 5))
-                Assert.Equal({0, 1}, Enumerable.Range(0, 5).Where(Function(i) sf.ShapeSelected(i)).ToArray())
-                Assert.EndsWith("(2/5)", m.get_LayerName(m.get_LayerHandle(0)))
+                Assert.Equal({0, 1}, Enumerable.Range(0, 30).Where(Function(i) sf.ShapeSelected(i)).ToArray())
+                Assert.EndsWith("(2/30)", m.get_LayerName(m.get_LayerHandle(0)))
                 Assert.Equal(2, MyProject.Forms.Identifier.ListBox1.Items.Count)
                 MyProject.Forms.Identifier.Close()
                 Press(P().ToolStripButton25)
