@@ -387,10 +387,12 @@ Public Class TableTests
                         Dim e As New MouseEventArgs(MouseButtons.Left, 1, c.X + c.Width \ 2, c.Y + c.Height \ 2, 0)
                         GetType(Control).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {e})
                         GetType(Control).GetMethod("OnMouseUp", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(g, {e})
-                        Dim fromGrid = Chosen() & " " & MyProject.Forms.Principal.AxMap1.get_LayerName(MyProject.Forms.Principal.AxMap1.get_LayerHandle(0))
+                        Dim fromGrid = Chosen() & " " & MyProject.Forms.Principal.AxMap1.get_LayerName(MapMorphy.Module1.lay)
                         Dim p = MyProject.Forms.Principal
                         Press(p.ToolStripButton10)
                         Press(p.ToolStripButton23)
+                        'Vue sur les points de référence (centrés réduits, petits à côté des points images)
+                        p.AxMap1.ZoomToLayer(MapMorphy.Module1.lay)
                         Dim s = MapMorphy.Module1.activshapefile.Shape(3).Point(0)
                         Dim a, b As Double
                         p.AxMap1.ProjToPixel(s.x, s.y, a, b)
@@ -467,10 +469,10 @@ Public Class TableTests
         If up Then Mouse(g, c.X + c.Width \ 2, c.Y + c.Height \ 2, "OnMouseUp")
     End Sub
 
-    ''' <summary>The pixel of shape k of the active layer on the map's picture (dx to its right; atTop: on the top edge above it).</summary>
-    Private Shared Function Pixel(k As Integer, Optional dx As Integer = 0, Optional atTop As Boolean = False) As Color
+    ''' <summary>The pixel of shape k of the active layer (or of the layer given) on the map's picture (dx to its right; atTop: on the top edge above it).</summary>
+    Private Shared Function Pixel(k As Integer, Optional dx As Integer = 0, Optional atTop As Boolean = False, Optional layer As MapWinGIS.Shapefile = Nothing) As Color
         Dim m = MyProject.Forms.Principal.AxMap1
-        Dim p = MapMorphy.Module1.activshapefile.Shape(k).Point(0)
+        Dim p = If(layer, MapMorphy.Module1.activshapefile).Shape(k).Point(0)
         Dim a, b As Double
         m.ProjToPixel(p.x, p.y, a, b)
         Using bmp As New Bitmap(m.Width, m.Height)
@@ -552,9 +554,11 @@ Public Class TableTests
         Dim r = Run(Function()
                         ClickCell(t.DataGridView1, 1, 3)
                         Press(t.ToolStripButton11)
-                        Return String.Join(",", Enumerable.Range(0, 5).Select(Function(k) Pixel(k).ToArgb() And &HFFFFFF))
+                        'Le bouton agit sur la première couche, les points images : seul leur Code_pt 3 reste, en rouge
+                        Dim images = MyProject.Forms.Principal.AxMap1.get_Shapefile(0)
+                        Return String.Join(",", Enumerable.Range(0, 10).Select(Function(k) Pixel(k, layer:=images).ToArgb() And &HFFFFFF))
                     End Function)
-        Assert.Equal("16711422,16711422,10223616,16711422,16711422", r)
+        Assert.Equal("16711422,16711422,10223616,16711422,16711422,16711422,16711422,10223616,16711422,16711422", r)
     End Sub
 
     Private Class Tolerance
