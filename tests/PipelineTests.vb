@@ -208,6 +208,27 @@ Public Class PipelineTests
     End Sub
 
     <Fact>
+    Public Sub Type_3_fits_turned_and_scaled_images_to_the_consensus_or_the_external_reference()
+        For Each c As (consensus As Boolean, centre As Boolean, ln As String) In {(True, True, "FR"), (False, True, "EN"), (False, False, "FR")}
+            Dim proj As String = Path.Combine(Project.Load(3, c.ln, c.consensus, c.centre), "essai")
+            TakeMessages()
+            Run(Sub()
+                    MyProject.Application.ApplicationContext.MainForm = MyProject.Forms.Démarrage
+                    MyProject.Forms.Principal.AjustementToolStripMenuItem1.PerformClick()
+                    Click(MyProject.Forms.Ajustement.Button1)
+                End Sub)
+            Assert.Empty(TakeMessages())
+            'Projection sur l'espace tangent proposée et faite avec le centrage, comme en type 2
+            Assert.Equal(c.centre, Run(Function() MyProject.Forms.Ajustement.CheckBox2.Checked))
+            'r² de chaque image : l'unique ajustement, ou la dernière itération du consensus
+            Dim r2 As Double() = Run(Function() MyProject.Forms.Principal.DataGridView1.Rows.Cast(Of DataGridViewRow).Where(Function(r) IsNumeric(r.Cells(10).Value)).Select(Function(r) CDbl(r.Cells(10).Value)).Reverse().Take(Data.Images).ToArray())
+            Assert.Equal(Data.Images, r2.Length)
+            Assert.All(r2, Sub(v) Assert.InRange(v, 0.99, 1))
+            Assert.True(File.Exists(If(c.ln = "FR", Path.Combine(proj, "Images ajustées", "Points_images_projetés_AJ.shp"), Path.Combine(proj, "Adjusted images", "Projected_image_points_AJ.shp"))))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub Grilles_warps_the_reference_grid_onto_each_adjusted_image()
         Dim proj As String = Ajuster(2)
         Run(Sub() Click(MyProject.Forms.Grilles.Button1))
