@@ -1,4 +1,4 @@
-Imports System.IO
+﻿Imports System.IO
 Imports System.Windows.Forms.DataVisualization.Charting
 Imports MapWinGIS
 
@@ -2758,7 +2758,7 @@ Partial Public Class ACP
         Next
         DirectCast(My.Forms.Contrôle.Legend2, Control).Refresh()
         DirectCast(My.Forms.Contrôle.Legend2, Control).Update()
-        If Module1.Interfacex = 2 Then
+        If Module1.Interfacex = 2 Or Module1.Interfacex = 3 Then
             My.Forms.Principal.FichierToolStripMenuItem.Enabled = True
             My.Forms.Principal.DataGridView3.Enabled = True
             Module1.quittb = True

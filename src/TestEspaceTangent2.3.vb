@@ -233,8 +233,8 @@ Partial Public Class TestEspaceTangent2
             Dim sfl As New Shapefile
 
             Dim shap As New Shapefile
-            ' Copies the line style of the matching layer in the main map, taken from its default
-            ' drawing options. If no layer has this exact file name, fcolorbis, fepaiss and fimage keep
+            ' Copies the line style of the matching layer in the main map, taken from its first
+            ' category. If no layer has this exact file name, fcolorbis, fepaiss and fimage keep
             ' their earlier values.
             For ii = 0 To My.Forms.Principal.AxMap1.NumLayers - 1
                 Dim cp As Integer = My.Forms.Principal.AxMap1.LayerPosition(ii)
@@ -242,27 +242,29 @@ Partial Public Class TestEspaceTangent2
                 Dim nomf As String = My.Forms.Principal.AxMap1.Shapefile(hcp).Filename
                 If nomf = nomliai Then
                     Dim sf As Shapefile = My.Forms.Principal.AxMap1.Shapefile(hcp)
-                    fcolorbis = sf.DefaultDrawingOptions.LineColor
-                    fepaiss = sf.DefaultDrawingOptions.LineWidth
+                    ' A layer without categories is drawn with its default drawing options.
+                    Dim dopt As ShapeDrawingOptions = If(sf.Categories.Count > 0, sf.Categories(0).DrawingOptions, sf.DefaultDrawingOptions)
+                    fcolorbis = dopt.LineColor
+                    fepaiss = dopt.LineWidth
 
                     ' Stipple codes: 0 solid, 1 dot, 2 dash-dot-dot, 3 dash-dot, 4 dash. Any other
                     ' style leaves fimage unchanged.
-                    If sf.DefaultDrawingOptions.LineStipple = MapWinGIS.tkDashStyle.dsSolid Then
+                    If dopt.LineStipple = MapWinGIS.tkDashStyle.dsSolid Then
                         fimage = 0
                     End If
 
-                    If sf.DefaultDrawingOptions.LineStipple = MapWinGIS.tkDashStyle.dsDot Then
+                    If dopt.LineStipple = MapWinGIS.tkDashStyle.dsDot Then
                         fimage = 1
                     End If
 
-                    If sf.DefaultDrawingOptions.LineStipple = MapWinGIS.tkDashStyle.dsDashDotDot Then
+                    If dopt.LineStipple = MapWinGIS.tkDashStyle.dsDashDotDot Then
                         fimage = 2
                     End If
 
-                    If sf.DefaultDrawingOptions.LineStipple = MapWinGIS.tkDashStyle.dsDashDot Then
+                    If dopt.LineStipple = MapWinGIS.tkDashStyle.dsDashDot Then
                         fimage = 3
                     End If
-                    If sf.DefaultDrawingOptions.LineStipple = MapWinGIS.tkDashStyle.dsDash Then
+                    If dopt.LineStipple = MapWinGIS.tkDashStyle.dsDash Then
                         fimage = 4
                     End If
                     Exit For
@@ -378,25 +380,27 @@ Partial Public Class TestEspaceTangent2
                 Dim nomf As String = My.Forms.Principal.AxMap1.Shapefile(hcp).Filename
                 If nomf = nomliai Then
                     Dim sf As Shapefile = My.Forms.Principal.AxMap1.Shapefile(hcp)
-                    fcolorbis = sf.DefaultDrawingOptions.LineColor
-                    fepaiss = sf.DefaultDrawingOptions.LineWidth
+                    ' A layer without categories is drawn with its default drawing options.
+                    Dim dopt As ShapeDrawingOptions = If(sf.Categories.Count > 0, sf.Categories(0).DrawingOptions, sf.DefaultDrawingOptions)
+                    fcolorbis = dopt.LineColor
+                    fepaiss = dopt.LineWidth
 
-                    If sf.DefaultDrawingOptions.LineStipple = MapWinGIS.tkDashStyle.dsSolid Then
+                    If dopt.LineStipple = MapWinGIS.tkDashStyle.dsSolid Then
                         fimage = 0
                     End If
 
-                    If sf.DefaultDrawingOptions.LineStipple = MapWinGIS.tkDashStyle.dsDot Then
+                    If dopt.LineStipple = MapWinGIS.tkDashStyle.dsDot Then
                         fimage = 1
                     End If
 
-                    If sf.DefaultDrawingOptions.LineStipple = MapWinGIS.tkDashStyle.dsDashDotDot Then
+                    If dopt.LineStipple = MapWinGIS.tkDashStyle.dsDashDotDot Then
                         fimage = 2
                     End If
 
-                    If sf.DefaultDrawingOptions.LineStipple = MapWinGIS.tkDashStyle.dsDashDot Then
+                    If dopt.LineStipple = MapWinGIS.tkDashStyle.dsDashDot Then
                         fimage = 3
                     End If
-                    If sf.DefaultDrawingOptions.LineStipple = MapWinGIS.tkDashStyle.dsDash Then
+                    If dopt.LineStipple = MapWinGIS.tkDashStyle.dsDash Then
                         fimage = 4
                     End If
                     Exit For

@@ -39,6 +39,7 @@ Public Class GeoTests
     Public Sub ACP_of_a_type_3_project_places_each_image_at_its_location_in_images_EG()
         Dim proj As String = Acp3()
         Assert.Empty(TakeMessages())
+        Assert.True(MapMorphy.Module1.quittb)
         Dim em As Shapefile = PipelineTests.Ouvrir(Path.Combine(proj, "ACP", "Images_EM.shp"))
         Dim eg As Shapefile = PipelineTests.Ouvrir(Path.Combine(proj, "Localisation", "images_EG.shp"))
         Assert.Equal(6, eg.NumShapes)
