@@ -242,7 +242,7 @@ Partial Public Class Principal
             idcible = shapes(0)
             ' Type 3: the images of the PCA map and of the geography map select each other, as the table does (Table.3.vb:100-120); the cross then targets idcible.
             If Interfacex = 3 Then intersel = (tabnum = 1 And (selnom = "Images_EM" Or selnom = "Images_MS")) Or (tabnum = 2 And selnom = "images_EG")
-            If intersel Then
+            If Interfacex = 3 And intersel Then
                 nouvellesel = False
                 If tabnum = 1 Then intersel_sel() Else intersel_selb()
             End If
