@@ -242,8 +242,7 @@ Partial Public Class TestEspaceTangent2
                 Dim nomf As String = My.Forms.Principal.AxMap1.Shapefile(hcp).Filename
                 If nomf = nomliai Then
                     Dim sf As Shapefile = My.Forms.Principal.AxMap1.Shapefile(hcp)
-                    ' A layer without categories is drawn with its default drawing options.
-                    Dim dopt As ShapeDrawingOptions = If(sf.Categories.Count > 0, sf.Categories(0).DrawingOptions, sf.DefaultDrawingOptions)
+                    Dim dopt As ShapeDrawingOptions = optionsdessin(sf)
                     fcolorbis = dopt.LineColor
                     fepaiss = dopt.LineWidth
 
@@ -380,8 +379,7 @@ Partial Public Class TestEspaceTangent2
                 Dim nomf As String = My.Forms.Principal.AxMap1.Shapefile(hcp).Filename
                 If nomf = nomliai Then
                     Dim sf As Shapefile = My.Forms.Principal.AxMap1.Shapefile(hcp)
-                    ' A layer without categories is drawn with its default drawing options.
-                    Dim dopt As ShapeDrawingOptions = If(sf.Categories.Count > 0, sf.Categories(0).DrawingOptions, sf.DefaultDrawingOptions)
+                    Dim dopt As ShapeDrawingOptions = optionsdessin(sf)
                     fcolorbis = dopt.LineColor
                     fepaiss = dopt.LineWidth
 

@@ -4,6 +4,14 @@ Imports System.Windows.Forms
 Partial Public Class TestEspaceTangent2
     Inherits System.Windows.Forms.Form
 
+    ''' <summary>
+    ''' Style of a main-map layer copied to the model: its first category's drawing options, or its
+    ''' default drawing options when it has no category.
+    ''' </summary>
+    Private Shared Function optionsdessin(sf As Shapefile) As ShapeDrawingOptions
+        Return If(sf.Categories.Count > 0, sf.Categories.Item(0).DrawingOptions, sf.DefaultDrawingOptions)
+    End Function
+
     'MODULE DE CONTROLE DE LA QUALITE DE L APPROXIMATION PAR ACP
 
     '********** 1) Changer de fond de carte *********
@@ -106,8 +114,7 @@ Partial Public Class TestEspaceTangent2
                         shp2 = Principal.AxMap1.Shapefile(hdle2data)
 
                         If shp2.Filename = aaa Then
-                            ' A layer without categories is drawn with its default drawing options.
-                            dopt = If(shp2.Categories.Count > 0, shp2.Categories.Item(0).DrawingOptions, shp2.DefaultDrawingOptions)
+                            dopt = optionsdessin(shp2)
                             ' Only the first category's drawing options are read, so other
                             ' categories of the interpolated layer do not affect the copied style.
                             fcolor = dopt.FillColor
@@ -171,8 +178,7 @@ Partial Public Class TestEspaceTangent2
                         shp2 = Principal.AxMap1.Shapefile(hdle2data)
 
                         If shp2.Filename = aaa Then
-                            ' A layer without categories is drawn with its default drawing options.
-                            dopt = If(shp2.Categories.Count > 0, shp2.Categories.Item(0).DrawingOptions, shp2.DefaultDrawingOptions)
+                            dopt = optionsdessin(shp2)
                             fcolorbis = dopt.LineColor
 
                             If dopt.LineVisible = True Then
@@ -221,8 +227,7 @@ Partial Public Class TestEspaceTangent2
                         shp2 = Principal.AxMap1.Shapefile(hdle2data)
 
                         If shp2.Filename = aaa Then
-                            ' A layer without categories is drawn with its default drawing options.
-                            dopt = If(shp2.Categories.Count > 0, shp2.Categories.Item(0).DrawingOptions, shp2.DefaultDrawingOptions)
+                            dopt = optionsdessin(shp2)
                             fcolor = dopt.FillColor
                             fcolorbis = dopt.LineColor
                             If dopt.LineVisible = True Then
