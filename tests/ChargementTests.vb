@@ -54,9 +54,7 @@ Public Class ChargementTests
             Dim vu As Double() = Run(Function()
                                          Project.Pca()
                                          Dim p = MyProject.Forms.Principal
-                                         p.ToolStripButton23.PerformClick()
-                                         PipelineTests.Encadrer(p.AxMap2)
-                                         GetType(ToolStripItem).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(p.ToolStripButton22, {New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)})
+                                         PipelineTests.SelectionnerImages()
                                          p.ToolStripButton50.PerformClick()
                                          Dim f = MyProject.Forms.Identifier
                                          f.TabControl1.SelectedIndex = 2

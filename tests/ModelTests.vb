@@ -47,9 +47,7 @@ Public Class ModelTests
     Private Shared Sub Selectionner()
         Run(Sub()
                 Dim p = MyProject.Forms.Principal
-                p.ToolStripButton23.PerformClick()
-                PipelineTests.Encadrer(p.AxMap2)
-                GetType(ToolStripItem).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(p.ToolStripButton22, {New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)})
+                PipelineTests.SelectionnerImages()
                 p.ToolStripButton30.PerformClick()
             End Sub)
     End Sub

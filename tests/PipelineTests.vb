@@ -163,6 +163,14 @@ Public Class PipelineTests
         Next
     End Sub
 
+    ''' <summary>Selects every image on the PCA map: selection tool (23), a box over the map, then 22; on the program's thread.</summary>
+    Friend Shared Sub SelectionnerImages()
+        Dim p = MyProject.Forms.Principal
+        p.ToolStripButton23.PerformClick()
+        Encadrer(p.AxMap2)
+        GetType(ToolStripItem).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(p.ToolStripButton22, {New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)})
+    End Sub
+
     <Fact>
     Public Sub Ajustement_fits_each_image_to_the_reference_by_least_squares()
         Dim refz As Complex() = Norme(Enumerable.Range(0, 5).Select(Function(k) New Complex(Data.RefX(k), Data.RefY(k))).ToArray())
@@ -324,9 +332,7 @@ Public Class PipelineTests
         Assert.True(Run(Function() MyProject.Forms.TestEspaceTangent2.Visible))
         Run(Sub()
                 Dim p = MyProject.Forms.Principal
-                p.ToolStripButton23.PerformClick()
-                Encadrer(p.AxMap2)
-                GetType(ToolStripItem).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(p.ToolStripButton22, {New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)})
+                SelectionnerImages()
                 p.ToolStripButton30.PerformClick()
                 p.ToolStripButton32.PerformClick()
             End Sub)

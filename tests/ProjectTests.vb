@@ -112,9 +112,7 @@ Public Class ProjectTests
             Sub()
                 Dim p = MyProject.Forms.Principal
                 p.ToolStripButton55.PerformClick()
-                p.ToolStripButton23.PerformClick()
-                PipelineTests.Encadrer(p.AxMap2)
-                GetType(ToolStripItem).GetMethod("OnMouseDown", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(p.ToolStripButton22, {New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)})
+                PipelineTests.SelectionnerImages()
                 p.ToolStripButton30.PerformClick()
                 p.ToolStripButton32.PerformClick()
                 Project.Click(MyProject.Forms.TestEspaceTangent2.Button1)
