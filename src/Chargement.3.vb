@@ -107,7 +107,7 @@ Partial Public Class Chargement
         End If
 
         If Interfacex = 3 Then
-            If LN = "FR" Then Label1.Text = "Projet Type 1 : comparer plusieurs images localisées à l'image consensus" Else Label1.Text = "Project Type 1: compare several localized images to the consensus image"
+            If LN = "FR" Then Label1.Text = "Projet Type 3 : comparer plusieurs images localisées à l'image consensus" Else Label1.Text = "Project Type 3: compare several localized images to the consensus image"
 
             GroupBox2.Enabled = False
             ListBox1.Enabled = False

@@ -204,4 +204,23 @@ Public Class GeoTests
         Assert.Equal(groupes.Sum(Function(g) g.Sum(Function(x) (x - g.Average()) ^ 2)) / 3, lu("Variance intragroupe"), 1.0E-6)
         Assert.Empty(TakeMessages())
     End Sub
+    <Fact>
+    Public Sub Grille_géo_puts_a_minimum_and_a_maximum_written_with_17_digits_in_the_first_and_last_classes()
+        Grille("5")
+        'Fact2 de deux mailles porté à des valeurs que System.Data lirait à 15 chiffres hors de leur classe
+        Dim g As Shapefile = Run(Function() MapMorphy.Module2.shpgrillegeo2)
+        Dim v As Double() = Run(Function() Enumerable.Range(0, 6).Select(Function(i) CDbl(g.CellValue(2, i))).ToArray())
+        Dim mn As Integer = Array.IndexOf(v, v.Min()), mx As Integer = Array.IndexOf(v, v.Max())
+        Run(Sub()
+                g.EditCellValue(2, mn, -0.043701198680402564)
+                g.EditCellValue(2, mx, 0.080821704948703624)
+            End Sub)
+        'Quantiles, égale amplitude, Jenks
+        For Each m In {0, 1, 6}
+            Classer(m, "Fact2")
+            Assert.Equal(6, Classes().Sum(Function(c) c.n))
+            Assert.Equal({0, 2}, Run(Function() {g.ShapeCategory(mn), g.ShapeCategory(mx)}))
+        Next
+        Assert.Empty(TakeMessages())
+    End Sub
 End Class

@@ -84,7 +84,8 @@ Namespace MapWinGIS
             Return res
         End Function
 
-        ' the program writes strings in double quotes and numbers in the current culture; System.Data wants single quotes and a dot
+        ' the program writes strings in double quotes and numbers in the current culture; System.Data wants single quotes and a dot.
+        ' System.Data reads a number with a point as a Decimal (15 digits against a double column), one with an exponent as a Double.
         Function ToDataExpression(expression As String) As String
             Dim sb As New System.Text.StringBuilder
             Dim comma = CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator = ","
@@ -94,10 +95,9 @@ Namespace MapWinGIS
                     sb.Append("'").Append(p.Substring(1, p.Length - 2).Replace("'", "''")).Append("'")
                 ElseIf p.StartsWith("'") OrElse p.StartsWith("[") Then
                     sb.Append(p)
-                ElseIf comma Then
-                    sb.Append(Regex.Replace(p, "(\d),(\d)", "$1.$2"))
                 Else
-                    sb.Append(p)
+                    If comma Then p = Regex.Replace(p, "(\d),(\d)", "$1.$2")
+                    sb.Append(Regex.Replace(p, "(?<![\w.])\d+\.\d+(?![\w.])", Function(m) Double.Parse(m.Value, CultureInfo.InvariantCulture).ToString("E16", CultureInfo.InvariantCulture)))
                 End If
             Next
             Return sb.ToString()
