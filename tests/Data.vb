@@ -11,11 +11,11 @@ Public Module Data
     Public ReadOnly RefY As Double() = {0, 0, 10, 10, 14}
     Public Const Images As Integer = 6
 
-    ''' <summary>Landmark k of image i: the reference turned by 0.1·i, scaled by 1 + 0.05·i, moved by (3i, −2i), bent a little.</summary>
-    Public Function ImagePoint(i As Integer, k As Integer) As Double()
+    ''' <summary>Landmark k of image i: the reference (RefX, RefY unless given) turned by 0.1·i, scaled by 1 + 0.05·i, moved by (3i, −2i), bent a little.</summary>
+    Public Function ImagePoint(i As Integer, k As Integer, Optional rx As Double() = Nothing, Optional ry As Double() = Nothing) As Double()
         Dim a As Double = 0.1 * i, s As Double = 1 + 0.05 * i
-        Dim bx As Double = RefX(k) + 0.3 * ((i * 7 + k * 3) Mod 5 - 2)
-        Dim by As Double = RefY(k) + 0.2 * ((i * 3 + k * 5) Mod 7 - 3)
+        Dim bx As Double = If(rx, RefX)(k) + 0.3 * ((i * 7 + k * 3) Mod 5 - 2)
+        Dim by As Double = If(ry, RefY)(k) + 0.2 * ((i * 3 + k * 5) Mod 7 - 3)
         Return {s * (Math.Cos(a) * bx - Math.Sin(a) * by) + 3 * i, s * (Math.Sin(a) * bx + Math.Cos(a) * by) - 2 * i}
     End Function
 
@@ -110,10 +110,7 @@ Public Module Data
         Dim pts As Shapefile = Layer(ShpfileType.SHP_POINT, "Code_pt", "Code_img")
         For i As Integer = 1 To Images
             For k As Integer = 0 To 5
-                Dim a As Double = 0.1 * i, s As Double = 1 + 0.05 * i
-                Dim bx As Double = rx(k) + 0.3 * ((i * 7 + k * 3) Mod 5 - 2)
-                Dim by As Double = ry(k) + 0.2 * ((i * 3 + k * 5) Mod 7 - 3)
-                Add(pts, ShpfileType.SHP_POINT, {s * (Math.Cos(a) * bx - Math.Sin(a) * by) + 3 * i, s * (Math.Sin(a) * bx + Math.Cos(a) * by) - 2 * i}, k + 1, i)
+                Add(pts, ShpfileType.SHP_POINT, ImagePoint(i, k, rx, ry), k + 1, i)
             Next
         Next
         pts.SaveAs(Path.Combine(dir, "points6.shp"))
