@@ -18,10 +18,6 @@ Public Class MapTests
         Return MyProject.Forms.Principal
     End Function
 
-    Private Shared Sub Raise(target As Object, what As String, e As EventArgs)
-        target.GetType().GetMethod("On" & what, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(target, {e})
-    End Sub
-
     ''' <summary>Presses a toolbar button or menu item as the mouse does (MouseDown, then Click).</summary>
     Private Shared Sub Press(item As ToolStripItem)
         Raise(item, "MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))

@@ -72,6 +72,11 @@ Public Module Project
         End While
     End Sub
 
+    ''' <summary>Raises a control's or item's event through its On method, as the control does.</summary>
+    Public Sub Raise(target As Object, what As String, e As EventArgs)
+        target.GetType().GetMethod("On" & what, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(target, {e})
+    End Sub
+
     ''' <summary>Clicks a button, on its tab page.</summary>
     Public Sub Click(b As Button)
         Reveal(b)

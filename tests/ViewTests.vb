@@ -13,10 +13,6 @@ Public Class ViewTests
         Return MyProject.Forms.Principal
     End Function
 
-    Private Shared Sub Raise(target As Object, what As String, e As EventArgs)
-        target.GetType().GetMethod("On" & what, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {e.GetType()}, Nothing).Invoke(target, {e})
-    End Sub
-
     Private Shared Sub Press(item As ToolStripItem)
         Raise(item, "Click", EventArgs.Empty)
     End Sub
