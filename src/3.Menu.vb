@@ -142,8 +142,8 @@ Partial Module Module1
             End If
             'Mise en couleur des polygones de grille d'ITP
             If ((nomcouc.Contains("Grille_G_ITP")) Or (nomcouc.Contains("Grid_G_ITP"))) And Not nomcouc.Contains("_Image_") Then
-                Dim itpcol As UInteger = Convert.ToUInt32(RGB(Bblanc, Bblanc, Bblanc))
-                Dim itpcol2 As UInteger = Convert.ToUInt32(RGB(Bblanc, Bblanc, Bblanc))
+                Dim itpcol As UInteger = Convert.ToUInt32(RGB(Rblanc, Gblanc, Bblanc))
+                Dim itpcol2 As UInteger = Convert.ToUInt32(RGB(Rblanc, Gblanc, Bblanc))
                 If Interfacex = 2 Then
                     For i3 As Integer = 0 To shpfil1.Categories.Count - 1
                         shpfil1.Categories(i3).DrawingOptions.FillColor = itpcol
