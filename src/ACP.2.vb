@@ -851,7 +851,7 @@ Partial Public Class ACP
                 ' Replace changes every occurrence of the old item text in the whole report,
                 ' including the axis line of the header.
                 report = report.Replace(oldFactor, newFactor)
-                ModuleACP.FX = nbFactors
+                ModuleACP.FX = nbFactors - 1
             Else
                 ModuleACP.FX = xFactor - 1
             End If
@@ -862,7 +862,7 @@ Partial Public Class ACP
                 Dim newFactor As String = "F" & nbFactors.ToString()
                 xItem = newFactor
                 report = report.Replace(oldFactor, newFactor)
-                ModuleACP.FX = nbFactors
+                ModuleACP.FX = nbFactors - 1
             Else
                 ModuleACP.FX = xFactor - 1
             End If
@@ -877,7 +877,7 @@ Partial Public Class ACP
                 Dim newFactor As String = "F" & nbFactors.ToString()
                 yItem = newFactor
                 report = report.Replace(oldFactor, newFactor)
-                ModuleACP.FY = nbFactors
+                ModuleACP.FY = nbFactors - 1
             Else
                 ModuleACP.FY = yFactor - 1
             End If
@@ -888,7 +888,7 @@ Partial Public Class ACP
                 Dim newFactor As String = "F" & nbFactors.ToString()
                 yItem = newFactor
                 report = report.Replace(oldFactor, newFactor)
-                ModuleACP.FY = nbFactors
+                ModuleACP.FY = nbFactors - 1
             Else
                 ModuleACP.FY = yFactor - 1
             End If
@@ -1679,6 +1679,7 @@ Partial Public Class ACP
             End If
             Module2.tab10cs = Nothing
             Module2.tab1ics = Nothing
+            gridFile.Close()
 
             ' Background illustrations deformed at this end of the axes
             If CheckBox2.Checked And CheckBox2.Enabled And My.Forms.Chargement.ListBox1.Items.Count > 0 Then
@@ -1742,9 +1743,10 @@ Partial Public Class ACP
             If CheckBox1.Checked And CheckBox1.Enabled Then
                 If My.Forms.Chargement.ListBox3.Items.Count > 0 Then
                     modelPos = 0
-                    ' Maps each point code of each link in modelgraph to a memocherch value,
-                    ' which serves below as a column of targetPoints. Column 0 of each link
-                    ' keeps its point count.
+                    ' Maps each point code of each link in modelgraph to a column of
+                    ' targetPoints: the memocherch value with the consensus, the landmark
+                    ' index with an external reference. Column 0 of each link keeps its point
+                    ' count.
                     For pos = 0 To Module2.li - 1
                         modelPos = 1
                         Module2.illustrgraph(pos, 0) = Module2.modelgraph(pos, 0)
@@ -1753,6 +1755,8 @@ Partial Public Class ACP
                             For landmark As Integer = 0 To Module2.sfpb.NumShapes - 1
                                 If ModuleACP.moyajust(ModuleACP.memocherch(landmark), 0) = modelPoint Then
                                     Module2.illustrgraph(pos, linkPointIndex) = ModuleACP.memocherch(landmark)
+                                ElseIf My.Forms.Chargement.RadioButton1.Checked AndAlso ModuleACP.tab1b_acp(0, ModuleACP.memocherch(landmark)) = modelPoint Then
+                                    Module2.illustrgraph(pos, linkPointIndex) = landmark
                                 End If
                             Next
                             modelPos += 1
@@ -1787,10 +1791,10 @@ Partial Public Class ACP
         illustrPos = 0
         centers = New String(1, gridCellCount) {}
         pointTotal = 0
-        ' The grids are scaled to 15% of the size of the score space. Operator precedence
-        ' halves only the y span here. An x span of 4 and a y span of 2 give 4 + 1 = 5; a grid
-        ' 10 by 10 gives 10, so the factor is 0.075.
-        spaceSize = xMax - xMin + (yMax - yMin) / 2
+        ' The grids are scaled to 15% of the size of the score space. Both sizes are the mean
+        ' of the x and y spans. An x span of 4 and a y span of 2 give 3; a grid 10 by 10 gives
+        ' 10, so the factor is 0.045.
+        spaceSize = (xMax - xMin + (yMax - yMin)) / 2
         gridSize = (ModuleACP.xmax_G_ACP - ModuleACP.xmin_G_ACP + (ModuleACP.ymax_G_ACP - ModuleACP.ymin_G_ACP)) / 2
         scaleFactor = 0.15 * spaceSize / gridSize
         cellPos = 0
@@ -2195,6 +2199,7 @@ Partial Public Class ACP
             gridShape = Nothing
             gridIndex += 1
         Next
+        Module2.grilleACP.StopEditingShapes(True, True, Nothing)
         Module2.grilleACP.Close()
         My.Forms.Contrôle.Legend2.Map = CType(My.Forms.Principal.AxMap2.GetOcx(), MapWinGIS.Map)
         Module2.grilleACP.Open(gridShp, Nothing)
@@ -2278,6 +2283,7 @@ Partial Public Class ACP
                 Module2.IllustrationsACP.EditCellValue(1, illustrIndex, Module2.interpol1cs2(0, cell))
                 illustrIndex += 1
             Next
+            Module2.IllustrationsACP.StopEditingShapes(True, True, Nothing)
             Module2.IllustrationsACP.Close()
             My.Forms.Contrôle.Legend2.Map = CType(My.Forms.Principal.AxMap2.GetOcx(), MapWinGIS.Map)
             Module2.IllustrationsACP.FastMode = True
@@ -2656,7 +2662,7 @@ Partial Public Class ACP
                     Module1.activshapefile.Categories.Item(3).DrawingOptions.FillColor = 16776960
                     Module1.activshapefile.Categories.Item(4).DrawingOptions.FillColor = 255
                     Module1.activshapefile.Categories.Item(5).DrawingOptions.FillColor = 33023
-                    Module1.activshapefile.Categories.Item(6).DrawingOptions.FillColor = 65280
+                    Module1.activshapefile.Categories.Item(6).DrawingOptions.FillColor = 65535
                 Case Is >= 8
                     Module1.activshapefile.Categories.Item(0).DrawingOptions.FillColor = 65280
                     Module1.activshapefile.Categories.Item(1).DrawingOptions.FillColor = 16711935
@@ -2724,7 +2730,7 @@ Partial Public Class ACP
                     Module2.pMyShapeFileCluster.Categories.Item(3).DrawingOptions.FillColor = 16776960
                     Module2.pMyShapeFileCluster.Categories.Item(4).DrawingOptions.FillColor = 255
                     Module2.pMyShapeFileCluster.Categories.Item(5).DrawingOptions.FillColor = 33023
-                    Module2.pMyShapeFileCluster.Categories.Item(6).DrawingOptions.FillColor = 65280
+                    Module2.pMyShapeFileCluster.Categories.Item(6).DrawingOptions.FillColor = 65535
                 Case 8
                     Module2.pMyShapeFileCluster.Categories.Item(0).DrawingOptions.FillColor = 65280
                     Module2.pMyShapeFileCluster.Categories.Item(1).DrawingOptions.FillColor = 16711935

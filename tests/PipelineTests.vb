@@ -326,6 +326,27 @@ Public Class PipelineTests
         Next
     End Sub
     <Fact>
+    Public Sub An_axis_factor_beyond_those_computed_takes_the_last_computed_factor()
+        Dim proj As String = Ajuster(2)
+        Run(Sub()
+                Click(MyProject.Forms.Grilles.Button1)
+                MyProject.Forms.Principal.ACPToolStripMenuItem.PerformClick()
+                MyProject.Forms.ACP.ComboBox1.SelectedIndex = 99
+                Click(MyProject.Forms.ACP.Button1)
+            End Sub)
+        Assert.Contains(TakeMessages(), Function(m) m.StartsWith("Le facteur de l'axe horizontal n'est pas calculé"))
+        'Abscisse de chaque image : son score sur le dernier facteur calculé, dernière colonne des scores du rapport
+        Dim rapport As String() = File.ReadAllLines(Path.Combine(proj, "ACP.txt"))
+        Dim scores As Integer = Array.FindIndex(rapport, Function(l) l.StartsWith("ID_image" & vbTab)) + 1
+        Dim em As Shapefile = Ouvrir(Path.Combine(proj, "ACP", "Images_EM.shp"))
+        For i As Integer = 0 To 5
+            Dim dernier As String = rapport(scores + i).Split(ControlChars.Tab).Last(Function(c) c <> "")
+            Assert.Equal(Double.Parse(dernier), em.Shape(i).Point(0).x, 8)
+        Next
+        Assert.NotEqual(0.0, Enumerable.Range(0, 6).Sum(Function(i) Math.Abs(em.Shape(i).Point(0).x)))
+        em.Close()
+    End Sub
+    <Fact>
     Public Sub Model_shows_the_PCA_model_of_each_image_stepped_to()
         Dim proj As String = Acp(2)
         Run(Sub() MyProject.Forms.Principal.ToolStripButton55.PerformClick())
