@@ -174,7 +174,8 @@ Partial Public Class ACP
             On Error Resume Next
             ' Setting the index raises ComboBox3_SelectedIndexChanged, which reads the link file.
             ComboBox3.SelectedIndex = 0
-            CheckBox1.Checked = True
+            If Err.Number <> 0 Then MsgBox(Err.Description)
+            CheckBox1.Checked = (Err.Number = 0)
 
         End If
 
@@ -294,6 +295,7 @@ Partial Public Class ACP
             har = New IO.StreamReader(PathPROJET & "\link" & acpliais.ToString & ".txt")
         End If
 
+        Try
         While chain IsNot Nothing
             Dim tailll As Long
 
@@ -315,7 +317,9 @@ Partial Public Class ACP
             End If
 
         End While
+        Finally
         har.Close()
+        End Try
 
     End Sub
 
@@ -347,6 +351,7 @@ Partial Public Class ACP
         ' Multipart shapes are split into single parts, and the exploded copy replaces sfsc2 from
         ' here on.
         sfexplo = CType(sfsc2.ExplodeShapes(False), Shapefile)
+        sfsc2.Close()
         sfsc2 = sfexplo
         ' With no shapes, dimtab1cs2 is left as it was.
         If sfsc2.NumShapes = 0 Then
