@@ -351,7 +351,7 @@ Public Class Ajustement
         If Chargement.RadioButton3.Checked = True Then
 
             Dim seuil As Double
-            seuil = Double.Parse(ComboBox1.SelectedItem)
+            seuil = Double.Parse(CStr(ComboBox1.SelectedItem), System.Globalization.CultureInfo.InvariantCulture)
 
             Dim ech As Double
             ' ech holds the previous consensus distance for the convergence test. These are its
@@ -769,8 +769,8 @@ Public Class Ajustement
                         barcx88 = barcx88 + memtest8(0, barcx8)
                         barcy88 = barcy88 + memtest8(1, barcx8)
                     Next
-                    barcx88 = barcx88 / T1
-                    barcy88 = barcy88 / T1
+                    barcx88 = barcx88 / lb
+                    barcy88 = barcy88 / lb
 
                     Dim sd77 = 0.0
                     For i As Long = 0 To lb - 1
@@ -1660,6 +1660,7 @@ Public Class Ajustement
                 sfsc.Open(tablist3(bz))
                 ' The exploded copy replaces sfsc; only its shape type is used below.
                 sfexplo = sfsc.ExplodeShapes(False)
+                sfsc.Close()
                 sfsc = sfexplo
                 Dim typesc As String = sfsc.ShapefileType
                 Dim nbsc As Long = sfsc.NumShapes
@@ -1700,10 +1701,10 @@ Public Class Ajustement
                 lecteur.Close()
                 ligne = ""
                 ' Each line reads "count;code1;…;codeN", and row bounds are inclusive. The column
-                ' bound nbcolmax − 2 fits the count plus N codes only when the line has one field
-                ' more, e.g. a trailing ";". For example, "3;A;B;C;" splits into 5 fields, giving
+                ' bound nbcolmax − 1 fits the count plus N codes, with or without a trailing ";".
+                ' For example, "3;A;B;C" splits into 4 fields, giving
                 ' bound 3 for slots 0 to 3.
-                ReDim modela(nblignes, nbcolmax - 2)
+                ReDim modela(nblignes, nbcolmax - 1)
                 Dim nligne As Long = 0
                 Dim ncol As Long = 0
                 If LN = "FR" Then
@@ -1848,9 +1849,8 @@ Public Class Ajustement
                 Dim outputmwd3 As String = outputpath & "_LIA.mwd"
                 Dim outputmwx3 As String = outputpath & "_LIA.mwx"
                 Dim outputprj3 As String = outputpath & "_LIA.prj"
-                ' Any error while deleting resumes at L0, and the layer is created anyway. The
-                ' handler stays in force for the rest of the procedure, so a later run-time error
-                ' below also resumes at L0.
+                ' Any error while deleting jumps to L0, where it is reported and the program stops.
+                ' The handler is switched off at L0, so later run-time errors are not redirected.
                 On Error GoTo L0
                 If File.Exists(outputshp3) Then
                     File.Delete(outputshp3)
@@ -1871,6 +1871,12 @@ Public Class Ajustement
                     File.Delete(outputprj3)
                 End If
 L0:
+                If Err.Number <> 0 Then
+                    MsgBox(Err.Description, MsgBoxStyle.Critical)
+                    Cursor = Cursors.Arrow
+                    End
+                End If
+                On Error GoTo 0
                 Dim sfliaison As New MapWinGIS.Shapefile
                 If sfsc.ShapefileType = ShpfileType.SHP_POLYGON Then
                     sfliaison.CreateNew(outputshp3, ShpfileType.SHP_POLYGON)
@@ -2147,6 +2153,7 @@ L0:
                 sfag_PP.EditCellValue(0, indexaj, ou)
                 sfag_PP.EditCellValue(0, indexaj, tab10_acp(1, ou))
                 sfag_PP.EditCellValue(1, indexaj, tab10_acp(0, ou))
+                indexaj = indexaj + 1
             Next
             sfag_PP.StopEditingTable()
             sfag_PP.StopEditingShapes(True)
@@ -2216,6 +2223,7 @@ L0:
                 Label5.Enabled = True
                 ComboBox1.Enabled = True
                 GroupBox1.Enabled = True
+                ComboBox1.Items.Clear()
                 ComboBox1.Items.Add("0.01")
                 ComboBox1.Items.Add("0.001")
                 ComboBox1.Items.Add("0.0001")
@@ -2254,6 +2262,7 @@ L0:
                 NumericUpDown1.Enabled = True
                 Label5.Enabled = True
                 ComboBox1.Enabled = True
+                ComboBox1.Items.Clear()
                 ComboBox1.Items.Add("0.01")
                 ComboBox1.Items.Add("0.001")
                 ComboBox1.Items.Add("0.0001")
