@@ -78,6 +78,7 @@ Public Class Calculatrice
     ''' </summary>
     Private Sub ListBox1_DoubleClick(sender As Object, e As EventArgs) Handles ListBox1.DoubleClick
         Dim k As Integer = ListBox1.SelectedIndex
+        If k < 0 Then Exit Sub
         Dim chaine As String
         Call layactif()
         If (Not nomtable = "Images_EM" And Not nomtable = "images_EG") Or (nomtable = "Images_EM" And Interfacex = 2) Then chaine = activshapefile.Field(k).Name
@@ -90,14 +91,15 @@ Public Class Calculatrice
         ' position, because clicking a button or the list moves focus away from the text box.
         If Calcul.SelectionLength > 0 Then
             Calcul.SelectedText = chaine
+            positionToSearch = Calcul.SelectionStart
         Else
             Calcul.SelectionStart = positionToSearch
             ' Assigning Text rewrites the whole box and moves the caret, so SelectionStart is set
             ' again afterwards.
             Calcul.Text = Calcul.Text.Insert(Calcul.SelectionStart, chaine)
-            Calcul.SelectionStart = positionToSearch + Len(chaine) + 1
-            ' The stored position moves past the bracketed name plus one more character.
-            positionToSearch = positionToSearch + Len(chaine) + 1
+            Calcul.SelectionStart = positionToSearch + Len(chaine)
+            ' The stored position moves past the bracketed name.
+            positionToSearch = positionToSearch + Len(chaine)
         End If
     End Sub
 
@@ -220,6 +222,8 @@ Public Class Calculatrice
                             selshapefile.Table.Calculate(chaine, i, resultat, valid)
                             If Not valid = Nothing Then
                                 MsgBox("Calcul invalide")
+                                selshapefile.StopEditingTable(False)
+                                selshapefile.StopEditingShapes(False)
                                 Exit Sub
                             End If
                             ' The +1 turns the destination index into a field index, skipping ID.
@@ -240,6 +244,8 @@ Public Class Calculatrice
                     activshapefile.Table.Calculate(chaine, i, resultat, valid)
                     If Not valid = Nothing Then
                         MsgBox("Calcul invalide")
+                        activshapefile.StopEditingTable(False)
+                        activshapefile.StopEditingShapes(False)
                         Exit Sub
                     End If
                     activshapefile.EditCellValue(calchamp + 1, i, resultat.tostring)
@@ -283,11 +289,11 @@ Public Class Calculatrice
 
             tablex.DataGridView1.DataSource = data
             tablex.DataGridView1.ClearSelection()
-            If tablex.DataGridView1.Columns(calchamp).Frozen = False Then
+            If tablex.DataGridView1.Columns(calchamp + 1).Frozen = False Then
                 ' On Error Resume Next stays in effect until the end of the procedure once this
                 ' line runs. Errors in the selection steps below are then skipped silently too.
                 On Error Resume Next 'permet de continuer la procédure en cas d'erreur
-                tablex.DataGridView1.FirstDisplayedScrollingColumnIndex = calchamp
+                tablex.DataGridView1.FirstDisplayedScrollingColumnIndex = calchamp + 1
             End If
             ' With no selection there is nothing to highlight or scroll to.
             If selshapefile.NumSelected = 0 Then
@@ -324,6 +330,8 @@ Public Class Calculatrice
                             selshapefile2.Table.Calculate(chaine, i, resultat2, valid2)
                             If Not valid2 = Nothing Then
                                 MsgBox("Calcul invalide")
+                                selshapefile2.StopEditingTable(False)
+                                selshapefile2.StopEditingShapes(False)
                                 Exit Sub
                             End If
                             selshapefile2.EditCellValue(calchamp + 1, i, resultat2.tostring)
@@ -340,6 +348,8 @@ Public Class Calculatrice
                     selshapefile2.Table.Calculate(chaine, i, resultat2, valid2)
                     If Not valid2 = Nothing Then
                         MsgBox("Calcul invalide")
+                        selshapefile2.StopEditingTable(False)
+                        selshapefile2.StopEditingShapes(False)
                         Exit Sub
                     End If
                     selshapefile2.EditCellValue(calchamp + 1, i, resultat2.tostring)
@@ -380,9 +390,9 @@ Public Class Calculatrice
             tablex.DataGridView1.DataSource = data2
 
             tablex.DataGridView1.ClearSelection()
-            If tablex.DataGridView1.Columns(calchamp).Frozen = False Then
+            If tablex.DataGridView1.Columns(calchamp + 1).Frozen = False Then
                 On Error Resume Next 'permet de continuer la procédure en cas d'erreur
-                tablex.DataGridView1.FirstDisplayedScrollingColumnIndex = calchamp
+                tablex.DataGridView1.FirstDisplayedScrollingColumnIndex = calchamp + 1
             End If
 
             If selshapefile2.NumSelected = 0 Then
@@ -417,6 +427,8 @@ Public Class Calculatrice
                             selshapefile3.Table.Calculate(chaine, i, resultat3, valid3)
                             If Not valid3 = Nothing Then
                                 MsgBox("Calcul invalide")
+                                selshapefile3.StopEditingTable(False)
+                                selshapefile3.StopEditingShapes(False)
                                 Exit Sub
                             End If
                             selshapefile3.EditCellValue(calchamp + 1, i, resultat3.tostring)
@@ -433,6 +445,8 @@ Public Class Calculatrice
                     selshapefile3.Table.Calculate(chaine, i, resultat3, valid3)
                     If Not valid3 = Nothing Then
                         MsgBox("Calcul invalide")
+                        selshapefile3.StopEditingTable(False)
+                        selshapefile3.StopEditingShapes(False)
                         Exit Sub
                     End If
                     selshapefile3.EditCellValue(calchamp + 1, i, resultat3.tostring)
@@ -473,9 +487,9 @@ Public Class Calculatrice
             tablex.DataGridView1.DataSource = data3
 
             tablex.DataGridView1.ClearSelection()
-            If tablex.DataGridView1.Columns(calchamp).Frozen = False Then
+            If tablex.DataGridView1.Columns(calchamp + 1).Frozen = False Then
                 On Error Resume Next 'permet de continuer la procédure en cas d'erreur
-                tablex.DataGridView1.FirstDisplayedScrollingColumnIndex = calchamp
+                tablex.DataGridView1.FirstDisplayedScrollingColumnIndex = calchamp + 1
             End If
 
             If selshapefile3.NumSelected = 0 Then
