@@ -247,6 +247,7 @@ Partial Public Class Chargement
         ' The file at the selected path is opened again on each selection change, and the grid is
         ' rebuilt from it.
         sf.Open(le_chemin)
+        Try
 
         'Enregistrer l'attribut
         For i = 0 To (sf.NumFields - 1)
@@ -260,6 +261,9 @@ Partial Public Class Chargement
             Next
             tabl.Rows.Add(l)
         Next
+        Finally
+            sf.Close()
+        End Try
         DataGridView1.DataSource = tabl
         'déselectionner les cellules
         DataGridView1.ClearSelection()
@@ -368,9 +372,9 @@ Partial Public Class Chargement
                         ComboBox2.Items.Add(fieldname)
                     Next
                     ' Setting the index in code does not raise SelectionChangeCommitted, so the
-                    ' preselected first field is not type-checked and fieldpoint_loc is set only
-                    ' when the user picks an entry.
+                    ' handler is called directly to store and type-check the preselected field.
                     ComboBox2.SelectedIndex = 0
+                    ComboBox2_SelectionChangeCommitted(ComboBox2, EventArgs.Empty)
                     ComboBox2.DroppedDown = True
                     ' chemloc changes only here, after the type, content and field-name checks
                     ' have all passed.
@@ -382,6 +386,8 @@ Partial Public Class Chargement
                         MsgBox("The point file must not contain Z/M values!")
                     End If
                     sfploc.Close()
+                    PathPOINTc.Text = ""
+                    chemloc = ""
                     Exit Sub
                 Else
                     If LN = "FR" Then
@@ -390,6 +396,8 @@ Partial Public Class Chargement
                         MsgBox("The file must be a non-multipoint point shapefile!")
                     End If
                     sfploc.Close()
+                    PathPOINTc.Text = ""
+                    chemloc = ""
                     Exit Sub
                 End If
             End If
