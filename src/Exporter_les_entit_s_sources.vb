@@ -100,7 +100,7 @@ Public Class Exporter_les_entités_sources
                                         shp = OriImagesSHP.Shape(z)
                                         OutputThing.EditAddShape(shp)
                                         Dim colindex As Integer = 1
-                                        For ii As Integer = 0 To OriImagesSHP.NumFields - 1 Step 1
+                                        For ii As Integer = 0 To OutputThing.NumFields - 1 Step 1
                                             ' Output column ii is filled from source column ii +
                                             ' 1. The columns line up only when the skipped ID
                                             ' field is column 0 of the original layer.
@@ -117,6 +117,7 @@ Public Class Exporter_les_entités_sources
                         OutputThing.StopEditingTable(True)
                         OutputThing.StopEditingShapes(True)
                         OutputThing.Close()
+                        OriImagesSHP.Close()
                     End If
                 Else
                     ' With an empty selection, the handler exits before Me.Close, so the dialog
@@ -207,7 +208,7 @@ Public Class Exporter_les_entités_sources
                                 shp = OriImagesSHP.Shape(z)
                                 OutputThing.EditAddShape(shp)
                                 Dim colindex As Integer = 1
-                                For ii As Integer = 0 To OriImagesSHP.NumFields - 1 Step 1
+                                For ii As Integer = 0 To OutputThing.NumFields - 1 Step 1
                                     OutputThing.EditCellValue(ii, count, OriImagesSHP.CellValue(colindex, z))
                                     colindex = colindex + 1
                                 Next
@@ -218,6 +219,7 @@ Public Class Exporter_les_entités_sources
                     OutputThing.StopEditingTable(True)
                     OutputThing.StopEditingShapes(True)
                     OutputThing.Close()
+                    OriImagesSHP.Close()
                 End If
             End If
         End If
