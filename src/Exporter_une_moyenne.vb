@@ -49,6 +49,7 @@ Public Class Exporter_une_moyenne
             Dim nom As String = pointshapefile.Field(i).Name
             Me.ComboBox1.Items.Add(nom)
         Next
+        pointshapefile.Close()
 
     End Sub
 
@@ -66,6 +67,7 @@ Public Class Exporter_une_moyenne
         Dim tableaumoy As Double(,), maxlength As Long, maxip As Long, maxig As Long, jj As Integer, ligneglob As Long, ipappoint As Integer
         Dim x, y As Double, nb, cpt As Long, i As Integer
 
+        Try
         If RadioButton1.Checked = True Then
             ReDim tablepointsglobal(2, pointshapefile.NumShapes - 1)
             parcours = 0
@@ -378,6 +380,9 @@ Public Class Exporter_une_moyenne
                 nouvpoints.Close()
             End If
         End If
+        Finally
+            pointshapefile.Close()
+        End Try
 
         ' The dialog closes even when the save dialog is cancelled, and the computed averages are
         ' discarded.
