@@ -19,11 +19,12 @@ Partial Public Class Grille_géo
             shpgrillegeo2.DefaultDrawingOptions.LineVisible = True
         Else : shpgrillegeo2.DefaultDrawingOptions.LineVisible = False
         End If
+        Principal.AxMap3.Redraw()
     End Sub
 
     Private Sub DataGridView2_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView2.CellClick
 
-        If e.ColumnIndex = 0 Then
+        If e.ColumnIndex = 0 AndAlso e.RowIndex >= 0 Then
 
             'Ouverture du dialogue couleur
             ColorDialog1.SolidColorOnly = False
@@ -169,9 +170,9 @@ Partial Public Class Grille_géo
             textval = Replace(textval, "<=", "")
             textval = Replace(textval, "AND", "")
             textval = Replace(textval, "=", "")
-            ' CDbl and IsNumeric read the current culture, so a point is turned into a comma to
-            ' parse as the decimal separator there.
-            textval = Replace(textval, ".", ",")
+            ' CDbl and IsNumeric read the current culture, so a point is turned into that culture's
+            ' decimal separator to parse as the decimal separator there.
+            textval = Replace(textval, ".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
             ' These separators become spaces so that "2/8" or "2;8" split into two values.
             textval = Replace(textval, "/", " ")
             textval = Replace(textval, "\", " ")
