@@ -36,6 +36,7 @@ Partial Public Class Grille_géo
         cmaxx = shploc.Extents.xMax + 10
         cminy = shploc.Extents.yMin - 10
         cmaxy = shploc.Extents.yMax + 10
+        shploc.Close()
 
         ' With RadioButton2, the current map view replaces the point layer's extent.
         If RadioButton2.Checked = True Then
@@ -57,9 +58,10 @@ Partial Public Class Grille_géo
         ' pasmaille is assigned only inside this branch.
         If RadioButton1.Checked = True Or RadioButton2.Checked = True Then
 
-            ' Long.Parse throws on text that is not an integer. Values outside 1 to 200 are
+            ' Text that is not an integer reads as 0. Values outside 1 to 200 are
             ' replaced by 20, and the text box and track bar are set to match.
-            Dim Nbmaille As Long = Long.Parse(TextBox2.Text)
+            Dim Nbmaille As Long
+            Long.TryParse(TextBox2.Text, Nbmaille)
             If Nbmaille <= 0 Or Nbmaille > 200 Then
                 Nbmaille = 20
                 TextBox2.Text = 20
@@ -149,10 +151,10 @@ Partial Public Class Grille_géo
 
         'Supression de la "Couche" du projet sans supprimer ses fichiers .SHP et .DBF associés !!!
 
-        For i As Integer = 0 To Contrôle.Legend3.Layers.Count
+        For i As Integer = Contrôle.Legend3.Layers.Count - 1 To 0 Step -1
             ' Only the legend entry of the previous Grillegeo_G.shp is removed, so its files can
             ' be closed and deleted below.
-            Dim numLayerPos As Integer = Principal.AxMap3.LayerPosition(i)
+            Dim numLayerPos As Integer = i
             Dim numLayerH As Integer = Principal.AxMap3.LayerHandle(numLayerPos)
             numLayerH = Principal.AxMap3.LayerHandle(numLayerPos)
             If Principal.AxMap3.LayerFilename(numLayerH) = PathPROJET + "\" + If(LN = "FR", "Grilles", "Grids") + "\" + "Grillegeo_G.shp" Then
@@ -281,6 +283,7 @@ Partial Public Class Grille_géo
         ' j receives the indexes of the grid cells that intersect selshapefile2. Only those cells
         ' get averages.
         shpgrillegeo.SelectByShapefile(selshapefile2, tkSpatialRelation.srIntersects, False, j)
+        If j Is Nothing Then j = New Integer() {}
         Dim Fact1 As Double = 0
         Dim Fact2 As Double = 0
         Dim Fact3 As Double = 0
@@ -357,13 +360,13 @@ Partial Public Class Grille_géo
                 End If
             Next
             ' For a cell that intersects selshapefile2 but contains no point, compt is 0 and each
-            ' average is 0/0 in Double, which gives NaN.
-            AVFact1 = Fact1 / compt
-            AVFact2 = Fact2 / compt
-            AVFact3 = Fact3 / compt
-            AVFact4 = Fact4 / compt
-            AVFact5 = Fact5 / compt
-            AVFact6 = Fact6 / compt
+            ' average is set to 0.
+            AVFact1 = If(compt > 0, Fact1 / compt, 0)
+            AVFact2 = If(compt > 0, Fact2 / compt, 0)
+            AVFact3 = If(compt > 0, Fact3 / compt, 0)
+            AVFact4 = If(compt > 0, Fact4 / compt, 0)
+            AVFact5 = If(compt > 0, Fact5 / compt, 0)
+            AVFact6 = If(compt > 0, Fact6 / compt, 0)
             ' Field indexes 1 to 6 are Fact1 to Fact6, following the insertion order above.
             shpgrillegeo.EditCellValue(1, numshape, AVFact1)
             shpgrillegeo.EditCellValue(2, numshape, AVFact2)
@@ -403,9 +406,9 @@ Partial Public Class Grille_géo
 
         'Supression de la "Couche" du projet sans supprimer ses fichiers .SHP et .DBF associés !!!
 
-        For i As Integer = 0 To Contrôle.Legend3.Layers.Count
+        For i As Integer = Contrôle.Legend3.Layers.Count - 1 To 0 Step -1
             ' Same removal, this time for the previous Grillegeo2_G.shp layer.
-            Dim numLayerPos As Integer = Principal.AxMap3.LayerPosition(i)
+            Dim numLayerPos As Integer = i
             Dim numLayerH As Integer = Principal.AxMap3.LayerHandle(numLayerPos)
             numLayerH = Principal.AxMap3.LayerHandle(numLayerPos)
             If Principal.AxMap3.LayerFilename(numLayerH) = PathPROJET + "\" + If(LN = "FR", "Grilles", "Grids") + "\" + "Grillegeo2_G.shp" Then
@@ -530,7 +533,7 @@ Partial Public Class Grille_géo
                 c += 1
             End If
         Next
-        ComboBox2.SelectedIndex = ic
+        If ComboBox2.Items.Count > 0 Then ComboBox2.SelectedIndex = ic
 
         ComboBox3.Items.Add("Quantiles")
         ComboBox3.Items.Add("Egale amplitude")
