@@ -282,9 +282,9 @@ Public Class Identifier
 
             Dim i As String = shapes(num)
 
-            ' Once this line has run, it stays in force for the rest of the procedure. Every later
-            ' failure here, including parse and index errors in the geometry code, is then skipped
-            ' and execution carries on at the next statement.
+            ' Once this line has run, it stays in force until the geometry branch sets its own
+            ' handler. Failures in the list and attribute code are skipped and execution carries
+            ' on at the next statement.
             On Error Resume Next
 
             Dim cellvalue As String = selshapefile.CellValue(idclic, i)
@@ -313,6 +313,8 @@ Public Class Identifier
 
         Else
 
+            ' Geometry that cannot be read is not shown.
+            On Error GoTo ErreurGeometrie
 
             If [myClass] = "Point" Then
 
@@ -322,7 +324,7 @@ Public Class Identifier
                 Dim xy As String
                 Dim i As String
 
-                On Error Resume Next
+                On Error GoTo ErreurGeometrie
 
                 i = shapes(0)
 
@@ -415,7 +417,14 @@ Public Class Identifier
 
         End If
 
+FinGeometrie:
+        On Error Resume Next
         selectident()
+        Exit Sub
+
+ErreurGeometrie:
+        ListBox3.Items.Clear()
+        Resume FinGeometrie
 
     End Sub
 
@@ -647,14 +656,15 @@ Public Class Identifier
                 Dim files() As String
                 Dim L As Integer
                 Dim fic As String
+                Dim numfic As Integer
 
                 files = Directory.GetFiles(PathNUM)
 
                 For Each chemin As String In files
 
                     ' Scan files are matched by name. The folder and the last four characters are
-                    ' stripped, so "125.tif" gives 125. Every file in PathNUM must be an integer
-                    ' followed by a three-character extension, or Integer.Parse throws.
+                    ' stripped, so "125.tif" gives 125. Files whose remaining name is not an
+                    ' integer are skipped.
                     L = InStrRev(chemin.Replace("/", "\"), "\")
 
                     fic = Strings.Right(chemin, Len(chemin) - L)
@@ -663,7 +673,7 @@ Public Class Identifier
 
                     ' Each match clears and reloads the scan map, so only the last matching file
                     ' stays shown.
-                    If Integer.Parse(fic) = idcode Then
+                    If Integer.TryParse(fic, numfic) AndAlso numfic = idcode Then
 
                         'Niveau de zoom idem pour les 2 Axmap
                         AxMap1.RemoveAllLayers()
