@@ -317,10 +317,12 @@ Partial Module Module1
         End If
 
         ' Collection.Add throws when the key is already present. The jump to L0 then skips
-        ' building a second window for the same tab and layer. This handler stays active for the
-        ' rest of the method, so any later error also lands at L0.
+        ' building a second window for the same tab and layer. Any later error lands at L1: a window
+        ' not shown yet is taken out of the collection, so it can be opened again; a shown window is
+        ' finished at L0.
         On Error GoTo L0
         tables.Add(form, cle)
+        On Error GoTo L1
 
         ' The status text follows the LN language setting, French when it is "FR" and English
         ' otherwise.
@@ -378,11 +380,18 @@ Partial Module Module1
 ' Normal flow also falls through to here. This label text therefore replaces the one set earlier,
 ' and it counts the active shapefile rather than the selection shapefile.
 L0:
+        On Error GoTo 0
         If LN = "FR" Then
             form.ToolStripStatusLabel1.Text = activshapefile.NumSelected.ToString & " sur " & activshapefile.NumShapes.ToString & " sélectionné(s)"
         Else
             form.ToolStripStatusLabel1.Text = activshapefile.NumSelected.ToString & " out of " & activshapefile.NumShapes.ToString & " selected"
         End If
+        Exit Sub
+
+L1:
+        If form.Visible Then Resume L0
+        tables.Remove(cle)
+        form.Dispose()
 
     End Sub
 
