@@ -119,8 +119,8 @@ Partial Module Module1
         Principal.ToolStripButton37.Visible = False
         Principal.ToolStripTextBox6.Visible = False
 
-        Principal.ToolStripDropDownButton8.Visible = False
-        Principal.ToolStripButton54.Visible = False
+        Principal.ToolStripDropDownButton8.Visible = True
+        Principal.ToolStripButton54.Visible = True
 
         Principal.ToolStripDropDownButton9.Visible = False
         Principal.ToolStripButton56.Visible = False
