@@ -595,7 +595,9 @@ Err1:
 					' three-letter extension and a numeric stem line up.
 					numi = Microsoft.VisualBasic.Left(numi, Len(numi) - 4)
 
-					If Integer.Parse(numi) = zz Then
+					Dim numv As Integer = 0
+
+					If Integer.TryParse(numi, numv) AndAlso numv = zz Then
 
 						Identifier.AxMap1.RemoveAllLayers()
 
