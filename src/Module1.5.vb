@@ -12,8 +12,8 @@ Partial Module Module1
         Dim indexchamp As Integer
         Dim namefld As String
         namefld = Grille_géo.ComboBox2.SelectedItem
-        ' The loop runs to NumFields inclusive. If no field name matches, indexchamp stays 0.
-        For f = 0 To shpgrillegeo2.NumFields
+        ' The loop runs to NumFields - 1. If no field name matches, indexchamp stays 0.
+        For f = 0 To shpgrillegeo2.NumFields - 1
             If shpgrillegeo2.Field(f).Name = namefld Then
                 indexchamp = f
                 GoTo champ
@@ -198,7 +198,7 @@ champ:
             namefld = SymSURFACE.ComboBox1.SelectedItem
         End If
 
-        For f = 0 To activshapefile.NumFields
+        For f = 0 To activshapefile.NumFields - 1
             If activshapefile.Field(f).Name = namefld Then
                 indexchamp = f
                 GoTo champ
@@ -408,8 +408,8 @@ champ:
         ' capturex2 is created here so that capturext can Close it on its first call.
         capturex2 = New Shapefile
         capturex2.CreateNewWithShapeID("", MapWinGIS.ShpfileType.SHP_POINT)
-        fldindexx = capturex2.EditAddField("X", MapWinGIS.FieldType.DOUBLE_FIELD, 12, 12)
-        fldindexy = capturex2.EditAddField("Y", MapWinGIS.FieldType.DOUBLE_FIELD, 12, 12)
+        fldindexx = capturex.EditAddField("X", MapWinGIS.FieldType.DOUBLE_FIELD, 12, 12)
+        fldindexy = capturex.EditAddField("Y", MapWinGIS.FieldType.DOUBLE_FIELD, 12, 12)
 
         For j = 0 To v
             Dim shplocal1 As Shape
@@ -477,7 +477,9 @@ champ:
             End If
             ' Fills shapescap with the indices of the vertex points inside the current view
             ' extents.
-            capturex.SelectShapes(area, 0, MapWinGIS.SelectMode.INTERSECTION, shapescap)
+            If Not capturex.SelectShapes(area, 0, MapWinGIS.SelectMode.INTERSECTION, shapescap) Then
+                Exit Sub
+            End If
             Dim anz As Long
             anz = 0
             Dim inc As Long
