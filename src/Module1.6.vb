@@ -64,6 +64,25 @@ Partial Module Module1
             selectab()
         End If
         If Contrôle.TabControl1.SelectedIndex = 2 Then
+            If Principal.AxMap3.LayerVisible(sellay) Then
+                Dim nshx As Long = selshapefile.NumShapes
+
+                ReDim Module1.shapes(nshx - 1)
+                Dim i As Long
+                Dim nv As String
+
+                For i = 0 To nshx - 1
+                    shapes(i) = i
+                Next
+
+                For i = 0 To selshapefile.NumShapes - 1
+                    selshapefile.set_ShapeSelected(i, True)
+                Next
+                nv = selnom & " (" & selshapefile.NumSelected.ToString & "/" & selshapefile.NumShapes.ToString & ")"
+                Principal.AxMap3.set_LayerName(sellay, nv)
+                Contrôle.Legend3.Refresh()
+                Principal.AxMap3.Redraw()
+            End If
             selectab()
         End If
         ' Identification results are refreshed last, after the selection and legends have changed.
@@ -254,7 +273,7 @@ Partial Module Module1
                 ReDim Preserve shapes(a - 1)
                 ' selshapefile3 is shown as layer sellayc on map 2, so inverting images_EG also
                 ' inverts it there.
-                If selnom = "images_EG" Then
+                If selnom = "images_EG" And intersel = True Then
                     selshapefile3.InvertSelection()
                     Principal.AxMap2.Redraw()
                     Contrôle.Legend2.Refresh()
