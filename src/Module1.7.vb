@@ -397,7 +397,8 @@ Partial Module Module1
                         ' The last four characters are dropped as the extension, so "123.tif"
                         ' gives "123", which must be numeric to compare with ined.
                         fil = Left(fil, Len(fil) - 4)
-                        If Integer.Parse(fil) = ined Then
+                        Dim numfil As Integer
+                        If Integer.TryParse(fil, numfil) AndAlso numfil = ined Then
                             ' Only one scan is shown at a time, so the viewer is emptied first.
                             ' ZoomToLayer(0) then targets the image just added.
                             Identifier.AxMap1.RemoveAllLayers()
