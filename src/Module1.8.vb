@@ -97,8 +97,7 @@ Partial Module Module1
             Dim str As String
             str = PathPROJET & "\Image_"
 
-            ' The first Image_ layer ends the whole sub, so the layers after it and the zoom below
-            ' are skipped.
+            ' Image_ layers are passed over and the loop moves on to the next layer.
             If InStr(shpview.Filename, str) = 0 Then
                 For C = 0 To shpview.Categories.Count - 1
 
@@ -121,7 +120,7 @@ Partial Module Module1
                     End If
                 Next
             Else
-                Exit Sub
+                Continue For
             End If
         Next
         ' tabemprise columns are 0 id, 1 xmin, 2 xmax, 3 ymin, 4 ymax, all stored as text.
