@@ -430,7 +430,7 @@ Partial Module Module1
             Contrôle.Legend1.Refresh()
             Contrôle.Legend1.Update()
             ' Collection items are indexed from 1.
-            For f As Integer = 1 To tables.Count
+            For f As Integer = tables.Count To 1 Step -1
                 Dim t As Table = New Table
                 t = CType(tables.Item(f), Table)
                 nomtable = t.Name
@@ -505,7 +505,7 @@ Partial Module Module1
                 Contrôle.Legend2.Refresh()
                 Contrôle.Legend2.Update()
 
-                For f As Integer = 1 To tables.Count
+                For f As Integer = tables.Count To 1 Step -1
                     Dim t2 As Table = New Table
                     t2 = CType(tables.Item(f), Table)
                     nomtable = t2.Name
@@ -515,6 +515,7 @@ Partial Module Module1
                         t2.Close()
                     End If
                 Next f
+                On Error GoTo 0
                 'changement des cletabsel2 lors de la supression d'une couche dans  AXMAP2
                 Contrôle.Legend2.Update()
                 Contrôle.Legend2.Refresh()
@@ -529,7 +530,7 @@ Partial Module Module1
                     ' The part from the last " (" onward is cut off, so "Images_EM (4)" is
                     ' compared as "Images_EM".
                     ind = nomcouche.LastIndexOf(" (")
-                    nomcouche = Microsoft.VisualBasic.Left(nomcouche, ind)
+                    If CInt(ind) >= 0 Then nomcouche = Microsoft.VisualBasic.Left(nomcouche, ind)
 
                     If nomcouche = "Images_EM" Or nomcouche = "Images_MS" Then
                         cletabsel2 = "1" & hndl
@@ -549,7 +550,7 @@ Partial Module Module1
                 Contrôle.Legend3.Refresh()
                 Contrôle.Legend3.Update()
 
-                For f As Integer = 1 To tables.Count
+                For f As Integer = tables.Count To 1 Step -1
                     Dim t3 As Table = New Table
                     t3 = CType(tables.Item(f), Table)
                     nomtable = t3.Name
@@ -559,6 +560,7 @@ Partial Module Module1
                         t3.Close()
                     End If
                 Next f
+                On Error GoTo 0
                 Contrôle.Legend3.Update()
                 Contrôle.Legend3.Refresh()
                 ' This repeats the rescan for the third view, with the table key prefix "2" stored
@@ -568,7 +570,7 @@ Partial Module Module1
                     nomcouche = Contrôle.Legend3.Map.LayerName(hndl)
                     Dim ind As String
                     ind = nomcouche.LastIndexOf(" (")
-                    nomcouche = Microsoft.VisualBasic.Left(nomcouche, ind)
+                    If CInt(ind) >= 0 Then nomcouche = Microsoft.VisualBasic.Left(nomcouche, ind)
 
                     ' The comparison is case-sensitive and matches the lowercase spelling
                     ' "images_EG" used in menucontext1.
