@@ -65,7 +65,7 @@ Partial Public Class Principal
         ' Without a preceding double-click the splitter follows the release point. croixpremEMEG
         ' is called again whenever the splitter is moved by either handler.
         If Not dblclicksplit2 Then
-            SplitContainer2.SplitterDistance = e.Y
+            SplitContainer2.SplitterDistance = Math.Max(SplitContainer2.Panel1MinSize, e.Y)
             SplitContainer2.Refresh()
             croixpremEMEG()
         End If
@@ -169,6 +169,9 @@ Partial Public Class Principal
             memoindex2 = 0
             ToolStripButton15.[Enabled] = True
             maxindex2 = False
+            If Interfacex = 3 Then
+                majcroix()
+            End If
         End If
         If princ = "geo" Then
             AxMap2.ZoomIn(0.5)
