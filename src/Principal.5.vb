@@ -90,6 +90,8 @@ Partial Public Class Principal
             End If
 
         Next
+
+        axmap1coul()
     End Sub
 
     ''' <summary>
