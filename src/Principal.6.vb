@@ -631,6 +631,7 @@ Partial Public Class Principal
                     Next i2
                     transfert = Nothing
                     Dim sers3(cpy) As Object
+                    If acpliaisbol = True Then shapillust2 = New Shapefile
                     shapillust2.Close()
                     For q As Long = 0 To cpy - 1
                         ' The prefix follows the source layer's shape type: 1 for point, 3 for
