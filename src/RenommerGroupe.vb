@@ -19,7 +19,7 @@ Public Class RenommerGroupe
 
     Private Sub RenommerGroupe_Load(sender As Object, e As EventArgs) Handles Me.Load
         Me.Owner = Principal
-        Dim text_ As String = Contrôle.Legend3.Groups(m_GroupHandle).Text.ToString
+        Dim text_ As String = Contrôle.Legend3.Groups.ItemByHandle(m_GroupHandle).Text.ToString
         TextBox1.Text = text_
     End Sub
 End Class
