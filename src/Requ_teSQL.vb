@@ -2,10 +2,10 @@ Imports MapWinGIS
 Public Class RequêteSQL
 
     ''' <summary>
-    ''' Nothing runs when the dialog closes; the selection made on the map stays in place.
+    ''' Re-enables Contrôle.TabControl1 when the dialog closes, unless identification is active; the selection made on the map stays in place.
     ''' </summary>
     Private Sub RequêteSQL_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-
+        If ident = False Then Contrôle.TabControl1.Enabled = True
     End Sub
 
     ''' <summary>
@@ -211,7 +211,7 @@ Public Class RequêteSQL
 
                 ' This mirrors the block on tab 1 in the other direction. The same index rule
                 ' applies to selshapefile3.
-                If selnom = "images_EG" Then
+                If selnom = "images_EG" And intersel = True Then
                     For i = 0 To shapes.Length - 1
                         selshapefile3.ShapeSelected(shapes(i)) = True
                     Next
@@ -525,8 +525,8 @@ Public Class RequêteSQL
         Else
             requête.SelectionStart = positionToSearch
             requête.Text = requête.Text.Insert(requête.SelectionStart, text)
-            requête.SelectionStart = positionToSearch + Len(text) + 1
-            positionToSearch = positionToSearch + Len(text) + 1
+            requête.SelectionStart = positionToSearch + Len(text)
+            positionToSearch = positionToSearch + Len(text)
         End If
 
     End Sub
