@@ -59,6 +59,7 @@ Public Class Symboles
     ''' </summary>
     Private Sub ListView1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ListView1.SelectedIndexChanged
         On Error Resume Next
+        If ListView1.FocusedItem Is Nothing Then Exit Sub
         Dim symbole As tkDefaultPointSymbol
         Dim indice As Integer = ListView1.FocusedItem.Index
         If indice = 0 Then
@@ -204,63 +205,67 @@ Public Class Symboles
         ' together with item 11 or 13.
         ListView1.Items(0).Selected = True
 
-        ' Setting Selected raises SelectedIndexChanged, which writes a symbol for the focused item
-        ' into the category while the form is still loading.
-        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeRegular And activshapefile.DefaultDrawingOptions.PointSidesCount = 4 And activshapefile.DefaultDrawingOptions.PointRotation = 45 Then
+        ' Setting Selected raises SelectedIndexChanged, which writes nothing while no item has
+        ' focus, as while the form is still loading.
+        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeRegular And activshapefile.Categories.Item(rowindex).DrawingOptions.PointSidesCount = 4 And activshapefile.Categories.Item(rowindex).DrawingOptions.PointRotation = 45 Then
             ListView1.Items(0).Selected = True
         End If
 
-        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeArrow Then
+        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeCircle Then
             ListView1.Items(1).Selected = True
         End If
 
-        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeRegular And activshapefile.DefaultDrawingOptions.PointSidesCount = 4 And activshapefile.DefaultDrawingOptions.PointRotation = 0 Then
+        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeRegular And activshapefile.Categories.Item(rowindex).DrawingOptions.PointSidesCount = 4 And activshapefile.Categories.Item(rowindex).DrawingOptions.PointRotation = 0 Then
             ListView1.Items(2).Selected = True
         End If
-        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeRegular And activshapefile.DefaultDrawingOptions.PointSidesCount = 3 And activshapefile.DefaultDrawingOptions.PointRotation = 90 Then
+        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeRegular And activshapefile.Categories.Item(rowindex).DrawingOptions.PointSidesCount = 3 And activshapefile.Categories.Item(rowindex).DrawingOptions.PointRotation = 90 Then
             ListView1.Items(3).Selected = True
         End If
 
-        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeRegular And activshapefile.DefaultDrawingOptions.PointSidesCount = 3 And activshapefile.DefaultDrawingOptions.PointRotation = 30 Then
+        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeRegular And activshapefile.Categories.Item(rowindex).DrawingOptions.PointSidesCount = 3 And activshapefile.Categories.Item(rowindex).DrawingOptions.PointRotation = 30 Then
             ListView1.Items(4).Selected = True
         End If
 
-        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeRegular And activshapefile.DefaultDrawingOptions.PointSidesCount = 3 And activshapefile.DefaultDrawingOptions.PointRotation = 60 Then
+        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeRegular And activshapefile.Categories.Item(rowindex).DrawingOptions.PointSidesCount = 3 And activshapefile.Categories.Item(rowindex).DrawingOptions.PointRotation = 60 Then
             ListView1.Items(5).Selected = True
         End If
 
-        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeRegular And activshapefile.DefaultDrawingOptions.PointSidesCount = 3 And activshapefile.DefaultDrawingOptions.PointRotation = 0 Then
+        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeRegular And activshapefile.Categories.Item(rowindex).DrawingOptions.PointSidesCount = 3 And activshapefile.Categories.Item(rowindex).DrawingOptions.PointRotation = 0 Then
             ListView1.Items(6).Selected = True
         End If
 
-        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeStar And activshapefile.DefaultDrawingOptions.PointSidesCount = 4 And activshapefile.DefaultDrawingOptions.PointRotation = 0 And activshapefile.DefaultDrawingOptions.PointSidesRatio = 0.5 Then
+        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeStar And activshapefile.Categories.Item(rowindex).DrawingOptions.PointSidesCount = 4 And activshapefile.Categories.Item(rowindex).DrawingOptions.PointRotation = 0 And activshapefile.Categories.Item(rowindex).DrawingOptions.PointSidesRatio = 0.5 Then
             ListView1.Items(7).Selected = True
         End If
 
-        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeStar And activshapefile.DefaultDrawingOptions.PointSidesCount = 4 And activshapefile.DefaultDrawingOptions.PointRotation = 45 And activshapefile.DefaultDrawingOptions.PointSidesRatio = 0.5 Then
+        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeStar And activshapefile.Categories.Item(rowindex).DrawingOptions.PointSidesCount = 4 And activshapefile.Categories.Item(rowindex).DrawingOptions.PointRotation = 45 And activshapefile.Categories.Item(rowindex).DrawingOptions.PointSidesRatio = 0.5 Then
             ListView1.Items(8).Selected = True
         End If
 
-        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeEllipse And activshapefile.DefaultDrawingOptions.PointSidesCount = 5 And activshapefile.DefaultDrawingOptions.PointRotation = 18 And activshapefile.DefaultDrawingOptions.PointSidesRatio = 0.5 Then
+        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeStar And activshapefile.Categories.Item(rowindex).DrawingOptions.PointSidesCount = 5 And activshapefile.Categories.Item(rowindex).DrawingOptions.PointRotation = 18 And activshapefile.Categories.Item(rowindex).DrawingOptions.PointSidesRatio = 0.5 Then
             ListView1.Items(9).Selected = True
         End If
 
         ' PointSidesRatio is a Single, so 0.1 is not stored exactly and is matched as "< 0.2". 0.5
         ' is exact in binary, so the other tests can use "=".
-        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeStar And activshapefile.DefaultDrawingOptions.PointSidesRatio < 0.2 Then
+        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeStar And activshapefile.Categories.Item(rowindex).DrawingOptions.PointSidesRatio < 0.2 Then
             ListView1.Items(10).Selected = True
         End If
 
-        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeStar And activshapefile.DefaultDrawingOptions.PointSidesCount = 4 And activshapefile.DefaultDrawingOptions.PointRotation = 45 And activshapefile.DefaultDrawingOptions.PointSidesRatio < 0.2 Then
+        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeStar And activshapefile.Categories.Item(rowindex).DrawingOptions.PointSidesCount = 4 And activshapefile.Categories.Item(rowindex).DrawingOptions.PointRotation = 45 And activshapefile.Categories.Item(rowindex).DrawingOptions.PointSidesRatio < 0.2 Then
             ListView1.Items(11).Selected = True
         End If
 
-        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeStar And activshapefile.DefaultDrawingOptions.PointSidesCount = 6 And activshapefile.DefaultDrawingOptions.PointRotation = 0 And activshapefile.DefaultDrawingOptions.PointSidesRatio = 0.5 Then
+        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeStar And activshapefile.Categories.Item(rowindex).DrawingOptions.PointSidesCount = 6 And activshapefile.Categories.Item(rowindex).DrawingOptions.PointRotation = 0 And activshapefile.Categories.Item(rowindex).DrawingOptions.PointSidesRatio = 0.5 Then
             ListView1.Items(12).Selected = True
         End If
 
-        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeStar And activshapefile.DefaultDrawingOptions.PointSidesCount = 6 And activshapefile.DefaultDrawingOptions.PointRotation = 0 And activshapefile.DefaultDrawingOptions.PointSidesRatio < 0.2 Then
+        If activshapefile.Categories.Item(rowindex).DrawingOptions.PointShape = tkPointShapeType.ptShapeStar And activshapefile.Categories.Item(rowindex).DrawingOptions.PointSidesCount = 6 And activshapefile.Categories.Item(rowindex).DrawingOptions.PointRotation = 0 And activshapefile.Categories.Item(rowindex).DrawingOptions.PointSidesRatio < 0.2 Then
             ListView1.Items(13).Selected = True
+        End If
+
+        If ListView1.SelectedItems.Count > 1 Then
+            ListView1.Items(0).Selected = False
         End If
 
     End Sub
@@ -306,7 +311,7 @@ Public Class Symboles
         Dim colpselect As System.Drawing.Color
         colpselect = New Color()
 
-        Principal.ColorDialog1.Color = Principal.AxMap1.ShapeLayerLineColor(lay)
+        Principal.ColorDialog1.Color = System.Drawing.ColorTranslator.FromWin32(CInt(activshapefile.Categories.Item(rowindex).DrawingOptions.LineColor))
 
         If Principal.ColorDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             colpselect = Principal.ColorDialog1.Color

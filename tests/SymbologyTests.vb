@@ -232,6 +232,12 @@ Public Class SymbologyTests
                 Assert.Equal({3, 90}, {d.PointSidesCount, CInt(d.PointRotation)})
                 Assert.Equal(Win32(dlg.Color), d.FillColor)
                 Assert.Equal(dlg.Color.ToArgb(), p.DataGridView1.Rows(2).Cells(2).Style.BackColor.ToArgb())
+                'Rouvert sur la catégorie 2 : le triangle est choisi dans la liste et reste celui de la catégorie
+                Cell(p.DataGridView1, "OnCellClick", 1, 2)
+                s = MyProject.Forms.Symboles
+                Assert.Equal({3}, s.ListView1.SelectedIndices.Cast(Of Integer))
+                Assert.Equal({3, 90}, {d.PointSidesCount, CInt(d.PointRotation)})
+                Click(s.Button1)
                 'Contours : épaisseur 4 pour la couche et ses catégories
                 Click(p.Button8)
                 MyProject.Forms.Contours.NumericUpDown1.Value = 4
