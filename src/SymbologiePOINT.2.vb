@@ -147,15 +147,20 @@ Partial Public Class SymbologiePOINT
                 ' Unique-value generation can return more categories than requested, and at most
                 ' one merge is done here. The last two categories become one whose text before "
                 ' AND " comes from the second-to-last and whose text after it comes from the last,
-                ' and then the last is removed. Split is case-sensitive, so both expressions must
-                ' contain the exact text " AND " for prem22(1) to exist.
+                ' and then the last is removed. Split is case-sensitive, so the last expression must
+                ' contain the exact text " AND " to be joined this way; otherwise the two whole
+                ' expressions are joined with " OR ".
                 If activshapefile.Categories.Count > nbclasse Then
                     Dim prem1 As String = activshapefile.Categories.Item(activshapefile.Categories.Count - 2).Expression
                     Dim prem2 As String = activshapefile.Categories.Item(activshapefile.Categories.Count - 1).Expression
                     Dim prem11() As String = Split(prem1, " AND ")
                     Dim prem22() As String = Split(prem2, " AND ")
                     Dim comb As String
-                    comb = prem11(0) + " AND " + prem22(1)
+                    If prem22.Length > 1 Then
+                        comb = prem11(0) + " AND " + prem22(1)
+                    Else
+                        comb = prem1 + " OR " + prem2
+                    End If
                     activshapefile.Categories.Item(activshapefile.Categories.Count - 2).Expression = comb
                     activshapefile.Categories.Item(activshapefile.Categories.Count - 2).Name = comb
                     activshapefile.Categories.Remove(activshapefile.Categories.Count - 1)
@@ -191,9 +196,9 @@ Partial Public Class SymbologiePOINT
                     ' Name holds the stripped text only long enough to be split here, and it is
                     ' overwritten with the final label below.
                     Dim ens() As String = Split(CStr(activshapefile.Categories.Item(i1).Name), " ")
-                    ' tab1 is shared by all categories and is not cleared between them. If an
-                    ' expression yields fewer than two numeric tokens, the label takes the missing
-                    ' bound from the previous category.
+                    ' tab1 is shared by all categories and is not cleared between them. An
+                    ' expression with a single numeric token is labelled with that value alone;
+                    ' with none, the label takes its bounds from the previous category.
                     cpt1 = 0
                     For j1 = 0 To ens.Length - 1
                         Dim ch = ens(j1)
@@ -202,7 +207,7 @@ Partial Public Class SymbologiePOINT
                         If IsNumeric(ens(j1)) = True Then
                             ' Unlike the other methods, unique-value bounds are not rounded for
                             ' the label.
-                            tab1(cpt1) = Double.Parse(ens(j1).Replace(",", "."))
+                            tab1(cpt1) = Double.Parse(ens(j1).Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture)
                             cpt1 = cpt1 + 1
                         End If
                     Next
@@ -210,7 +215,9 @@ Partial Public Class SymbologiePOINT
                     ' test. The last ends in "]" because its expression closes with "<=". Example:
                     ' bounds 0 and 12.5 give "[0 ; 12.5[", with the numbers written in the current
                     ' culture's format.
-                    If i1 < activshapefile.Categories.Count - 1 Then
+                    If cpt1 = 1 Then
+                        activshapefile.Categories.Item(i1).Name = tab1(0).ToString
+                    ElseIf i1 < activshapefile.Categories.Count - 1 Then
                         activshapefile.Categories.Item(i1).Name = "[" & tab1(0).ToString & " ; " & tab1(1) & "["
                     Else
                         activshapefile.Categories.Item(i1).Name = "[" & tab1(0).ToString & " ; " & tab1(1) & "]"
@@ -249,7 +256,7 @@ Partial Public Class SymbologiePOINT
                             ' Natural-break bounds are rounded to two decimals for the label only.
                             ' The expression keeps the full value, so the way shapes are assigned
                             ' does not change.
-                            tab1(cpt1) = Math.Round(Double.Parse(ens(j1).Replace(",", ".")), 2)
+                            tab1(cpt1) = Math.Round(Double.Parse(ens(j1).Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), 2)
                             cpt1 = cpt1 + 1
                         End If
                     Next
@@ -1004,7 +1011,7 @@ Partial Public Class SymbologiePOINT
                     For j1 = 0 To ens.Length - 1
                         Dim ch = ens(j1)
                         If IsNumeric(ens(j1)) = True Then
-                            tab1(cpt1) = Math.Round(Double.Parse(ens(j1).Replace(",", ".")), 2)
+                            tab1(cpt1) = Math.Round(Double.Parse(ens(j1).Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), 2)
                             cpt1 = cpt1 + 1
                         End If
                     Next
@@ -1726,7 +1733,7 @@ Partial Public Class SymbologiePOINT
                     For j1 = 0 To ens.Length - 1
                         Dim ch = ens(j1)
                         If IsNumeric(ens(j1)) = True Then
-                            tab1(cpt1) = Math.Round(Double.Parse(ens(j1).Replace(",", ".")), 2)
+                            tab1(cpt1) = Math.Round(Double.Parse(ens(j1).Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), 2)
                             cpt1 = cpt1 + 1
                         End If
                     Next
@@ -2448,7 +2455,7 @@ Partial Public Class SymbologiePOINT
                     For j1 = 0 To ens.Length - 1
                         Dim ch = ens(j1)
                         If IsNumeric(ens(j1)) = True Then
-                            tab1(cpt1) = Math.Round(Double.Parse(ens(j1).Replace(",", ".")), 2)
+                            tab1(cpt1) = Math.Round(Double.Parse(ens(j1).Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), 2)
                             cpt1 = cpt1 + 1
                         End If
                     Next
@@ -3163,7 +3170,7 @@ Partial Public Class SymbologiePOINT
                     For j1 = 0 To ens.Length - 1
                         Dim ch = ens(j1)
                         If IsNumeric(ens(j1)) = True Then
-                            tab1(cpt1) = Math.Round(Double.Parse(ens(j1).Replace(",", ".")), 2)
+                            tab1(cpt1) = Math.Round(Double.Parse(ens(j1).Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), 2)
                             cpt1 = cpt1 + 1
                         End If
                     Next
@@ -3205,7 +3212,7 @@ Partial Public Class SymbologiePOINT
                     For j1 = 0 To ens.Length - 1
                         Dim ch = ens(j1)
                         If IsNumeric(ens(j1)) = True Then
-                            tab1(cpt1) = Math.Round(Double.Parse(ens(j1).Replace(",", ".")), 2)
+                            tab1(cpt1) = Math.Round(Double.Parse(ens(j1).Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), 2)
                             cpt1 = cpt1 + 1
                         End If
                     Next
@@ -3297,7 +3304,7 @@ Partial Public Class SymbologiePOINT
                     For j1 = 0 To ens.Length - 1
                         Dim ch = ens(j1)
                         If IsNumeric(ens(j1)) = True Then
-                            tab1(cpt1) = Math.Round(Double.Parse(ens(j1).Replace(",", ".")), 2)
+                            tab1(cpt1) = Math.Round(Double.Parse(ens(j1).Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), 2)
                             cpt1 = cpt1 + 1
                         End If
                     Next
