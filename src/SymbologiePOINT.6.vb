@@ -44,9 +44,9 @@ Partial Public Class SymbologiePOINT
     End Sub
 
     Private Sub TextBox5_TextChanged(sender As Object, e As EventArgs) Handles TextBox5.TextChanged
-        ' Dots become commas so IsNumeric and CSng read the decimal part. Moving the caret to the
+        ' Dots become the culture's decimal separator so IsNumeric and CSng read the decimal part. Moving the caret to the
         ' end keeps typing going, since setting Text sends the caret back to the start.
-        TextBox5.Text = Replace(TextBox5.Text, ".", ",")
+        TextBox5.Text = Replace(TextBox5.Text, ".", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
         TextBox5.SelectionStart = Len(TextBox5.Text)
         If Not IsNumeric(TextBox5.Text) Or TextBox5.Text = "" Then
             If LN = "FR" Then
@@ -77,7 +77,7 @@ Partial Public Class SymbologiePOINT
         Dim valeur As Double
         Dim champ As Integer
         Dim champs As String = ComboBox5.SelectedItem
-        For p = 0 To activshapefile.NumFields
+        For p = 0 To activshapefile.NumFields - 1
             If activshapefile.Field(p).Name = champs Then
                 champ = p
                 Exit For
@@ -101,7 +101,7 @@ Partial Public Class SymbologiePOINT
     End Sub
 
     Private Sub TextBox7_Validated(sender As Object, e As EventArgs) Handles TextBox7.Validated
-        TextBox7.Text = Replace(TextBox7.Text, ",", ".")
+        TextBox7.Text = Replace(TextBox7.Text, ",", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
         If Not IsNumeric(TextBox7.Text) Or TextBox7.Text = "" Then
             If LN = "FR" Then
                 MsgBox("La valeur doit être numérique !")
@@ -110,10 +110,11 @@ Partial Public Class SymbologiePOINT
             End If
             Exit Sub
         End If
-        ' Setting Checked in code does not raise CheckBox10.Click, so the fill and TextBox7
-        ' updates in that handler do not run here.
+        ' Setting Checked in code does not raise CheckBox10.Click, so the fill is set here and
+        ' the TextBox7 update in that handler does not run here.
         If Double.Parse(TextBox7.Text) > 0 Then
             CheckBox10.Checked = True
+            activshapefile.DefaultDrawingOptions.FillVisible = True
         End If
     End Sub
 
