@@ -290,7 +290,8 @@ Partial Class SymbologiePOINT
             TextBox7.Text = TextBox7.Text.Replace(",", ".")
             Dim widthpoint As Double = Convert.ToDouble(NumericUpDown3.Value)
             activshapefile.DefaultDrawingOptions.LineWidth = CSng(widthpoint)
-            Dim valfilt As Double = Math.Abs(Double.Parse(Me.TextBox7.Text))
+            Dim valfilt As Double = Double.MaxValue
+            If Me.TextBox7.Text.Trim() <> "" Then valfilt = Math.Abs(Double.Parse(Me.TextBox7.Text))
             Dim val1 As Double
 
             ' Categories whose absolute value is above the TextBox7 threshold lose their fill and
@@ -355,11 +356,11 @@ Partial Class SymbologiePOINT
     Private Sub Button12_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button12.Click
         ' Clearing the categories lets the single default fill colour apply to every point. This
         ' also removes the proportional sizes, which Button10 or the track bar must rebuild.
-        activshapefile.Categories().Clear()
         Dim clor As UInteger
         Dim col As Color = New Color
         Principal.ColorDialog1.Color = Principal.AxMap1.ShapeLayerPointColor(lay)
         If Principal.ColorDialog1.ShowDialog() = DialogResult.OK Then
+            activshapefile.Categories().Clear()
             col = Principal.ColorDialog1.Color
             Dim R As Byte = CByte(col.R)
             Dim G As Integer = CInt(col.G)
@@ -401,12 +402,12 @@ Partial Class SymbologiePOINT
     Private Sub Button13_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button13.Click
         ' Clearing the categories lets the default outline colour apply to every point. The
         ' proportional sizes are removed with them.
-        activshapefile.Categories().Clear()
         Dim clor As UInteger
         Dim col As Color = New Color
         Principal.ColorDialog1.Color = Principal.AxMap1.ShapeLayerLineColor(lay)
         Principal.ColorDialog1.ShowHelp = False
         If Principal.ColorDialog1.ShowDialog() = DialogResult.OK Then
+            activshapefile.Categories().Clear()
             col = Principal.ColorDialog1.Color
             Dim R As Byte = CByte(col.R)
             Dim G As Integer = CInt(col.G)
