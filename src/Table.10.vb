@@ -157,12 +157,12 @@ Partial Public Class Table
                     Next
 
 
-                    ' Example: 3 selected of 120 shapes reads "3 sur 120 sélectionné(s)". In this
-                    ' branch the label is only written when a selection is shown; otherwise it
-                    ' keeps its earlier text.
+                    ' Example: 3 selected of 120 shapes reads "3 sur 120 sélectionné(s)". With no
+                    ' selection shown, the label reads 0 over the sorted layer's shape count.
                     ToolStripStatusLabel1.Text = selshapefile.NumSelected.ToString & " sur " & selshapefile.NumShapes.ToString & " sélectionné(s)"
                 Else
                     DataGridView1.ClearSelection()
+                    ToolStripStatusLabel1.Text = "0 sur " & selshp.NumShapes.ToString & " sélectionné(s)"
                 End If
 
             ElseIf nomtable = "Images_EM" Then
@@ -499,10 +499,11 @@ Partial Public Class Table
 
 
                     ' Example: 3 selected of 120 shapes reads "3 out of 120 selected". With no
-                    ' qualifying selection, the label is not touched.
+                    ' qualifying selection, the label reads 0 over the sorted layer's shape count.
                     ToolStripStatusLabel1.Text = selshapefile.NumSelected.ToString & " out of " & selshapefile.NumShapes.ToString & " selected"
                 Else
                     DataGridView1.ClearSelection()
+                    ToolStripStatusLabel1.Text = "0 out of " & selshp.NumShapes.ToString & " selected"
                 End If
 
             ElseIf nomtable = "Images_MS" Then
