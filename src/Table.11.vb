@@ -228,6 +228,8 @@ Partial Public Class Table
         Dim ToDelete2 As String
         Dim ToDelete3 As String
 
+        Call layactif()
+
         ' With no selected feature, the whole layer is written with SaveAs. Otherwise only the
         ' shapes listed in shapes are copied into a new file.
         If activshapefile.NumSelected = 0 Then
@@ -264,12 +266,13 @@ Partial Public Class Table
                         DDelete = sTemp & ".dbf"
                         ToDelete2 = sTemp & ".shx"
                         ToDelete3 = sTemp & ".prj"
-                        ' If any of the four files is missing, DeleteFile throws, the error is
-                        ' shown and the export stops before anything is written.
+                        ' If the .shp, .dbf or .shx file is missing, DeleteFile throws, the error
+                        ' is shown and the export stops before anything is written. A missing
+                        ' .prj file is skipped.
                         My.Computer.FileSystem.DeleteFile(sFileName)
                         My.Computer.FileSystem.DeleteFile(DDelete)
                         My.Computer.FileSystem.DeleteFile(ToDelete2)
-                        My.Computer.FileSystem.DeleteFile(ToDelete3)
+                        If System.IO.File.Exists(ToDelete3) Then My.Computer.FileSystem.DeleteFile(ToDelete3)
 
                     Catch ex As Exception
                         MsgBox(ex.ToString)
@@ -328,7 +331,7 @@ Partial Public Class Table
                         My.Computer.FileSystem.DeleteFile(sFileName)
                         My.Computer.FileSystem.DeleteFile(DDeleteFile)
                         My.Computer.FileSystem.DeleteFile(ToDeleteFile2)
-                        My.Computer.FileSystem.DeleteFile(ToDeleteFile3)
+                        If System.IO.File.Exists(ToDeleteFile3) Then My.Computer.FileSystem.DeleteFile(ToDeleteFile3)
 
                     Catch ex As Exception
                         MsgBox(ex.ToString)
