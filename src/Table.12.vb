@@ -205,11 +205,12 @@ Partial Public Class Table
                 Next
             End If
 
-            ' From here to the end of the handler every runtime error is skipped, including a bad
-            ' rowsel, a missing tables key and Calculatrice.Show. This applies only on the
-            ' single-layer path; the paired path above and the Fonctions handler still throw.
+            ' Only a bad rowsel in the scroll below is skipped; the trap is cleared right after it.
+            ' This applies only on the single-layer path; the paired path above and the Fonctions
+            ' handler still throw.
             On Error Resume Next
             DataGridView1.FirstDisplayedScrollingRowIndex = rowsel
+            On Error GoTo 0
 
         End If
         nomtable = Me.Text
