@@ -42,7 +42,7 @@ Partial Public Class Table
             nouvellesel = False
 
 
-            If nom = "images_EG" Or nom = "Images_EM" And Interfacex = 3 Then
+            If (nom = "images_EG" Or nom = "Images_EM") And Interfacex = 3 Then
                 Dim cellvalue As Integer = e.RowIndex
                 Dim rowlistindex As Integer
                 ' Column 0 of the grid holds the key compared with field 0 of the shapefile. An
@@ -116,16 +116,18 @@ Partial Public Class Table
                 Dim cellvalue2 As Integer = e.RowIndex
                 Dim rowlistindex2 As Integer
                 rowlistindex2 = CInt(DataGridView1.Rows(cellvalue2).Cells(0).Value.ToString)
-                ' This search does not require the shape to be selected. With no match, id keeps
-                ' the index found in selshapefile2.
+                ' This search does not require the shape to be selected. With no match, AxMap2 is
+                ' left as it is.
+                trouve = False
                 For i = 0 To selshapefile3.NumShapes - 1
                     If selshapefile3.CellValue(0, i) = rowlistindex2 Then
                         id = i
+                        trouve = True
                         Exit For
                     End If
                 Next
 
-                If selshapefile3.ShapeSelected(id) Then
+                If trouve AndAlso selshapefile3.ShapeSelected(id) Then
 
                     If modetable = 1 Then
 
