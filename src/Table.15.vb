@@ -203,8 +203,11 @@ Partial Public Class Table
 
             End If
 
-            ' Unlike the first table, this scroll runs even when nothing is selected.
-            tablex.DataGridView1.FirstDisplayedScrollingRowIndex = rowsel
+            ' Unlike the first table, this scroll runs even when nothing is selected, as long as
+            ' rowsel is a row of this grid.
+            If rowsel >= 0 AndAlso rowsel < tablex.DataGridView1.RowCount Then
+                tablex.DataGridView1.FirstDisplayedScrollingRowIndex = rowsel
+            End If
             Exit Sub
         End If
         ' Interfacex limits which maps exist: 3 allows AxMap1 to AxMap3, 2 allows AxMap1 and
@@ -452,7 +455,9 @@ Partial Public Class Table
 
             End If
 
-            tablex.DataGridView1.FirstDisplayedScrollingRowIndex = rowsel
+            If rowsel >= 0 AndAlso rowsel < tablex.DataGridView1.RowCount Then
+                tablex.DataGridView1.FirstDisplayedScrollingRowIndex = rowsel
+            End If
             Exit Sub
         End If
         If Interfacex = 3 Then
