@@ -115,7 +115,9 @@ Partial Public Class Table
                 Next
             End If
 
-            tablex.DataGridView1.FirstDisplayedScrollingRowIndex = Module1.rowsel
+            If Module1.rowsel >= 0 AndAlso Module1.rowsel < tablex.DataGridView1.RowCount Then
+                tablex.DataGridView1.FirstDisplayedScrollingRowIndex = Module1.rowsel
+            End If
         Else
             ' Interfacex limits which map controls exist. With 1 only AxMap1 is used, with 2
             ' AxMap1 and AxMap2, and with 3 all three. If tabactif matches none, unshape keeps the
