@@ -6,9 +6,9 @@ Partial Public Class Table
         Dim maTable As New DataTable
         ' Me.Text is compared case-sensitively, so "images_EG", "Images_EM" and "Images_MS" must
         ' match the window title exactly. The blocks below this one run only when this test is
-        ' false: the title is images_EG or Images_EM, Interfacex is not 1, and it is not the case
-        ' of Images_EM with Interfacex = 2.
-        If Interfacex = 1 Or (nomtable <> "images_EG" And nomtable <> "Images_EM") Or (nomtable = "Images_EM" And Interfacex = 2) Or (nomtable = "Images_MS" And Interfacex = 2) Then
+        ' false: the title is images_EG, Images_EM or Images_MS, Interfacex is not 1, and it is not
+        ' the case of Images_EM or Images_MS with Interfacex = 2.
+        If Interfacex = 1 Or (nomtable <> "images_EG" And nomtable <> "Images_EM" And nomtable <> "Images_MS") Or (nomtable = "Images_EM" And Interfacex = 2) Or (nomtable = "Images_MS" And Interfacex = 2) Then
 
 
             Dim shapz As New MapWinGIS.Shapefile
