@@ -333,10 +333,9 @@ Partial Public Class Table
                                     ' grid selection. For that reason the selection is cleared and
                                     ' then reapplied from the shapefile flags.
                                     tabb.DataGridView1.DataSource = dcTable
-                                    ' On Error Resume Next stays in force until the procedure
-                                    ' exits. Any later runtime error in this handler is skipped
-                                    ' silently instead of raised, including errors in the code
-                                    ' after label 20 and in the final idcible update.
+                                    ' On Error Resume Next covers only the reselection and the
+                                    ' linked table update below. It is switched off again after
+                                    ' tabb.Update.
                                     On Error Resume Next
                                     tabb.DataGridView1.ClearSelection()
                                     For index As Integer = 0 To selshapefile2.NumShapes - 1
@@ -345,12 +344,17 @@ Partial Public Class Table
                                         End If
                                     Next
 
-                                    tabb.ToolStripStatusLabel1.Text = selshapefile2.NumSelected.ToString & " sur " & selshapefile2.NumShapes.ToString & " sélectionné(s)"
+                                    If LN = "FR" Then
+                                        tabb.ToolStripStatusLabel1.Text = selshapefile2.NumSelected.ToString & " sur " & selshapefile2.NumShapes.ToString & " sélectionné(s)"
+                                    Else
+                                        tabb.ToolStripStatusLabel1.Text = selshapefile2.NumSelected.ToString & " out of " & selshapefile2.NumShapes.ToString & " selected"
+                                    End If
 
                                     tabb.DataGridView1.FirstDisplayedScrollingRowIndex = rowsel
                                     tabb.DataGridView1.Update()
 
                                     tabb.Update()
+                                    On Error GoTo 0
                                 End If
 
                                 If selnom = "images_EG" Then
@@ -417,13 +421,18 @@ Partial Public Class Table
                                         End If
                                     Next
 
-                                    tabb.ToolStripStatusLabel1.Text = selshapefile3.NumSelected.ToString & " sur " & selshapefile3.NumShapes.ToString & " sélectionné(s)"
+                                    If LN = "FR" Then
+                                        tabb.ToolStripStatusLabel1.Text = selshapefile3.NumSelected.ToString & " sur " & selshapefile3.NumShapes.ToString & " sélectionné(s)"
+                                    Else
+                                        tabb.ToolStripStatusLabel1.Text = selshapefile3.NumSelected.ToString & " out of " & selshapefile3.NumShapes.ToString & " selected"
+                                    End If
 
                                     tabb.DataGridView1.FirstDisplayedScrollingRowIndex = rowsel
 
                                     tabb.DataGridView1.Update()
 
                                     tabb.Update()
+                                    On Error GoTo 0
                                 End If
                             End If
 
