@@ -5,6 +5,8 @@ Partial Public Class Table
         Dim y As Integer
         Dim myi, j As Integer
 
+        If ToolStripComboBox1.SelectedIndex < 0 Then Exit Sub
+
         ' Clear any earlier freeze first. Otherwise a previous, wider freeze would stay in place
         ' when a narrower column is chosen.
         For Each col As DataGridViewColumn In DataGridView1.Columns
@@ -154,10 +156,10 @@ Partial Public Class Table
                 End If
             Next
 
-            ' This tests the grid's selected rows, not the shapefile's selection. With none
+            ' This tests the shapefile's selection on this table's layer. With none
             ' selected, the grid gets the empty, columns-only table and the handler exits, keeping
             ' the blue styling and button states set above.
-            If DataGridView1.SelectedRows.Count = 0 Then
+            If selshapefile.NumSelected = 0 Or codeselect <> codeactiv Then
                 DataGridView1.DataSource = (dtX)
                 Exit Sub
             End If
@@ -274,9 +276,10 @@ Partial Public Class Table
                     tablex.DataGridView1.Rows(shapes(y)).Selected = True
                 Next
             End If
-            ' This runs even when nothing is selected, so rowsel must still be a valid row index
-            ' here. An out-of-range value throws.
-            tablex.DataGridView1.FirstDisplayedScrollingRowIndex = rowsel
+            ' This runs even when nothing is selected, as long as rowsel is a row of this grid.
+            If rowsel >= 0 AndAlso rowsel < tablex.DataGridView1.RowCount Then
+                tablex.DataGridView1.FirstDisplayedScrollingRowIndex = rowsel
+            End If
         Else
             ' Chooses the map for the active tab, allowing up to three maps, two or one depending
             ' on Interfacex. For a tabactif value outside the handled range, shp stays the new,
