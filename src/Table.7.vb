@@ -75,8 +75,8 @@ Partial Public Class Table
                 tablex.ToolStripButton5.Enabled = True
                 tablex.ToolStripButton5.Checked = False
                 tablex.ToolStripButton7.Enabled = False
-                ' This stays in force for the rest of the procedure. Any runtime error below,
-                ' including in the write-back loops, is passed over and the next statement runs.
+                ' This stays in force until the loop ends. Any runtime error in between is passed
+                ' over and the next statement runs.
                 On Error Resume Next
                 tablex.DataGridView1.CurrentCell = Nothing
                 tablex.MenuStrip1.Enabled = True
@@ -118,6 +118,7 @@ Partial Public Class Table
             Next
 
 
+            On Error GoTo 0
             ' The form's caption decides which layer is written back. With Interfacex 3, the two
             ' image tables jump to lb1 and skip the active-layer lookup.
             nomtable = Me.Text
@@ -297,8 +298,9 @@ lb1:
 
 
         ' This block is also reached right after editing is switched on, because that branch does
-        ' not exit. By then the loops above have left tablex on the last form in tables, not
-        ' necessarily the form looked up by cle.
+        ' not exit. The loops above move tablex through every form, so it is set back to the form
+        ' looked up by cle.
+        tablex = tables(cle)
         If tablex.DataGridView1.SelectedRows.Count > 0 Then
             table_vuesel = True
             nomtable = Me.Text
