@@ -285,7 +285,7 @@ Partial Public Class Table
         Else
             ' Here the Frozen check runs before On Error, so only the scroll assignment is
             ' covered.
-            If Not DataGridView1.Columns(select1).Frozen Then
+            If select1 <> -1 AndAlso Not DataGridView1.Columns(select1).Frozen Then
                 On Error Resume Next
                 DataGridView1.FirstDisplayedScrollingColumnIndex = select1
             End If
