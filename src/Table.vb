@@ -98,7 +98,8 @@ Partial Public Class Table
         ' image table in the collection. Any other table only removes its own entry.
         If title = "images_EG" Or title = "Images_EM" Or title = "Images_MS" Then
             Dim tablex As New Table
-            For i As Integer = 1 To tables.Count
+            For i As Integer = tables.Count To 1 Step -1
+                If i > tables.Count Then Continue For
                 tablex = tables.Item(i)
                 title = tablex.Text
                 If title = "images_EG" Or title = "Images_EM" Or title = "Images_MS" Then
