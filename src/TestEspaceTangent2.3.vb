@@ -81,12 +81,12 @@ Partial Public Class TestEspaceTangent2
                     chemdbf = chem & ".dbf"
                     chemshx = chem & ".shx"
                     chemprj = chem & ".prj"
-                    ' If any of the four files is missing or cannot be deleted, the error is shown
-                    ' and nothing is written.
+                    ' Files of the set that are missing are skipped. If one cannot be deleted, the
+                    ' error is shown and nothing is written.
                     My.Computer.FileSystem.DeleteFile(sFileName)
-                    My.Computer.FileSystem.DeleteFile(chemdbf)
-                    My.Computer.FileSystem.DeleteFile(chemshx)
-                    My.Computer.FileSystem.DeleteFile(chemprj)
+                    If File.Exists(chemdbf) Then My.Computer.FileSystem.DeleteFile(chemdbf)
+                    If File.Exists(chemshx) Then My.Computer.FileSystem.DeleteFile(chemshx)
+                    If File.Exists(chemprj) Then My.Computer.FileSystem.DeleteFile(chemprj)
 
                 Catch ex As Exception
                     MsgBox(ex.ToString)
@@ -177,6 +177,7 @@ Partial Public Class TestEspaceTangent2
                     indL += 1
                 End If
             End While
+            Srchem.Close()
 
 
             If Chargement.RadioButton3.Checked = True Then
@@ -327,6 +328,7 @@ Partial Public Class TestEspaceTangent2
                     indL += 1
                 End If
             End While
+            Srchem.Close()
 
 
             If Chargement.RadioButton3.Checked = True Then
@@ -440,9 +442,9 @@ Partial Public Class TestEspaceTangent2
                     chemshx = chem & ".shx"
                     chemprj = chem & ".prj"
                     My.Computer.FileSystem.DeleteFile(sFileName)
-                    My.Computer.FileSystem.DeleteFile(chemdbf)
-                    My.Computer.FileSystem.DeleteFile(chemshx)
-                    My.Computer.FileSystem.DeleteFile(chemprj)
+                    If File.Exists(chemdbf) Then My.Computer.FileSystem.DeleteFile(chemdbf)
+                    If File.Exists(chemshx) Then My.Computer.FileSystem.DeleteFile(chemshx)
+                    If File.Exists(chemprj) Then My.Computer.FileSystem.DeleteFile(chemprj)
 
                 Catch ex As Exception
                     MsgBox(ex.ToString)
