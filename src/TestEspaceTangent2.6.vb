@@ -71,6 +71,7 @@ Partial Public Class TestEspaceTangent2
         ' ExplodeShapes(False) splits multipart shapes into single parts. sfsc is then replaced by
         ' the exploded copy, so every count below is per part.
         sfexplo_mod = sfsc.ExplodeShapes(False)
+        sfsc.Close()
         sfsc = sfexplo_mod
 
         Dim sfori As New MapWinGIS.Shapefile
