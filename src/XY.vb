@@ -1,13 +1,31 @@
 Imports MapWinGIS
+Imports System.Collections.Generic
 Public Class XY
+
+    Private ReadOnly croix1 As New List(Of Integer)
+    Private ReadOnly croix2 As New List(Of Integer)
+    Private ReadOnly croix3 As New List(Of Integer)
+
+    Private Sub EffacerCroix()
+        For Each h As Integer In croix1
+            Principal.AxMap1.ClearDrawing(h)
+        Next
+        For Each h As Integer In croix2
+            Principal.AxMap2.ClearDrawing(h)
+        Next
+        For Each h As Integer In croix3
+            Principal.AxMap3.ClearDrawing(h)
+        Next
+        croix1.Clear()
+        croix2.Clear()
+        croix3.Clear()
+    End Sub
 
     ''' <summary>
     ''' This removes the Apply cross from all three maps so that none outlives the dialog.
     ''' </summary>
     Private Sub XY_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
-        Principal.AxMap1.ClearDrawing(draw_hndl1)
-        Principal.AxMap2.ClearDrawing(draw_hndl1)
-        Principal.AxMap3.ClearDrawing(draw_hndl1)
+        EffacerCroix()
     End Sub
 
     Private Sub XY_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -19,6 +37,16 @@ Public Class XY
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         tabact()
         layactif()
+        Dim verifx, verify As Double
+        If (RadioButton1.Checked OrElse RadioButton2.Checked OrElse RadioButton3.Checked) AndAlso
+            (Not Double.TryParse(TextBox1.Text, verifx) OrElse Not Double.TryParse(TextBox2.Text, verify)) Then
+            If LN = "FR" Then
+                MessageBox.Show("Coordonnées X et Y invalides.")
+            Else
+                MessageBox.Show("Invalid X and Y coordinates.")
+            End If
+            Exit Sub
+        End If
         ' aller vers un point
         Dim xmin, xmax, ymin, ymax As Double
         Dim xpix, ypix, dx, dy As Double
@@ -28,7 +56,7 @@ Public Class XY
         If tabactif = 0 Then 'onglet Carte 1
             If RadioButton1.Checked Then 'se déplacer vers
                 ' Double.Parse reads the text with the current culture's decimal separator. An
-                ' empty or non-numeric box throws before anything on the map changes.
+                ' empty or non-numeric box is refused at the top of this handler.
                 XY_x = Double.Parse(TextBox1.Text)
                 XY_y = Double.Parse(TextBox2.Text)
 
@@ -57,6 +85,7 @@ Public Class XY
 
                 ' ----------------------------------------------------------------------------------- symbole de localisation -----------------------------------------------------------------------------------
                 draw_hndl1 = Principal.AxMap1.NewDrawing(MapWinGIS.tkDrawReferenceList.dlSpatiallyReferencedList)
+                croix1.Add(draw_hndl1)
 
                 ' The drawing list is spatially referenced, so ±50 are map units and the cross
                 ' scales with the zoom. Each arm is 100 units long, 2 is the line width and 255 is
@@ -112,6 +141,7 @@ Public Class XY
                 XY_y = Double.Parse(TextBox2.Text)
 
                 draw_hndl1 = Principal.AxMap1.NewDrawing(MapWinGIS.tkDrawReferenceList.dlSpatiallyReferencedList)
+                croix1.Add(draw_hndl1)
 
                 Principal.AxMap1.DrawLine(XY_x - 50, XY_y, XY_x + 50, XY_y, 2, 255)
                 Principal.AxMap1.DrawLine(XY_x, XY_y - 50, XY_x, XY_y + 50, 2, 255)
@@ -119,9 +149,8 @@ Public Class XY
                 Dim indicelayer1 As Integer
                 ' The temporary layer is removed right after the cross is drawn, together with its
                 ' legend entry, and the shapefile is closed. Only the new view and the cross
-                ' remain. The index NumLayers - 1 relies on no other layer being added after the
-                ' one above.
-                indicelayer1 = Principal.AxMap1.NumLayers - 1
+                ' remain. The layer is found by the handle AddLayer returned.
+                indicelayer1 = newlay
                 Principal.AxMap1.RemoveLayer(indicelayer1)
                 Contrôle.Legend1.Layers.Remove(indicelayer1)
                 Contrôle.Legend1.Refresh()
@@ -160,6 +189,7 @@ Public Class XY
 
                 ' ----------------------------------------------------------------------------------- symbole de localisation -----------------------------------------------------------------------------------
                 draw_hndl1 = Principal.AxMap2.NewDrawing(MapWinGIS.tkDrawReferenceList.dlSpatiallyReferencedList)
+                croix2.Add(draw_hndl1)
 
                 Principal.AxMap2.DrawLine(XY_x - 50, XY_y, XY_x + 50, XY_y, 2, 255)
                 Principal.AxMap2.DrawLine(XY_x, XY_y - 50, XY_x, XY_y + 50, 2, 255)
@@ -208,12 +238,13 @@ Public Class XY
                 XY_y = Double.Parse(TextBox2.Text)
 
                 draw_hndl1 = Principal.AxMap2.NewDrawing(MapWinGIS.tkDrawReferenceList.dlSpatiallyReferencedList)
+                croix2.Add(draw_hndl1)
 
                 Principal.AxMap2.DrawLine(XY_x - 50, XY_y, XY_x + 50, XY_y, 2, 255)
                 Principal.AxMap2.DrawLine(XY_x, XY_y - 50, XY_x, XY_y + 50, 2, 255)
 
                 Dim indicelayer2 As Integer
-                indicelayer2 = Principal.AxMap2.NumLayers - 1
+                indicelayer2 = newlay
                 Principal.AxMap2.RemoveLayer(indicelayer2)
                 Contrôle.Legend2.Layers.Remove(indicelayer2)
                 Contrôle.Legend2.Refresh()
@@ -252,6 +283,7 @@ Public Class XY
 
                 ' ----------------------------------------------------------------------------------- symbole de localisation -----------------------------------------------------------------------------------
                 draw_hndl1 = Principal.AxMap3.NewDrawing(MapWinGIS.tkDrawReferenceList.dlSpatiallyReferencedList)
+                croix3.Add(draw_hndl1)
 
                 Principal.AxMap3.DrawLine(XY_x - 50, XY_y, XY_x + 50, XY_y, 2, 255)
                 Principal.AxMap3.DrawLine(XY_x, XY_y - 50, XY_x, XY_y + 50, 2, 255)
@@ -300,12 +332,13 @@ Public Class XY
                 XY_y = Double.Parse(TextBox2.Text)
 
                 draw_hndl1 = Principal.AxMap3.NewDrawing(MapWinGIS.tkDrawReferenceList.dlSpatiallyReferencedList)
+                croix3.Add(draw_hndl1)
 
                 Principal.AxMap3.DrawLine(XY_x - 50, XY_y, XY_x + 50, XY_y, 2, 255)
                 Principal.AxMap3.DrawLine(XY_x, XY_y - 50, XY_x, XY_y + 50, 2, 255)
 
                 Dim indicelayer3 As Integer
-                indicelayer3 = Principal.AxMap3.NumLayers - 1
+                indicelayer3 = newlay
                 Principal.AxMap3.RemoveLayer(indicelayer3)
                 Contrôle.Legend3.Layers.Remove(indicelayer3)
                 Contrôle.Legend3.Refresh()
@@ -328,6 +361,7 @@ Public Class XY
         layactif()
         Dim xmaxi, xmini, ymaxi, ymini As Double
         Dim savex, savey As Double
+        If Not Double.TryParse(TextBox1.Text, savex) OrElse Not Double.TryParse(TextBox2.Text, savey) Then Exit Sub
 
         ' ----------------------------------------------- Situer -----------------------------------------------
         If tabactif = 0 Then
@@ -437,14 +471,12 @@ Public Class XY
     End Sub
 
     ''' <summary>
-    ''' Each Apply overwrites draw_hndl1, so this clears the drawing that holds the most recent
-    ''' cross on each map.
+    ''' Each Apply records its drawing handle for its own map, so this clears every cross drawn
+    ''' on each map.
     ''' </summary>
     Private Sub Button2_Click_1(sender As Object, e As EventArgs) Handles Button2.Click
         ' ----------------------------------------------- effacer le point -----------------------------------------------
-        Principal.AxMap1.ClearDrawing(draw_hndl1)
-        Principal.AxMap2.ClearDrawing(draw_hndl1)
-        Principal.AxMap3.ClearDrawing(draw_hndl1)
+        EffacerCroix()
     End Sub
 
 End Class

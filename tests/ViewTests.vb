@@ -155,9 +155,14 @@ Public Class ViewTests
                 Assert.True(Red(m, New Drawing.Point(5, pt.Y)) AndAlso Red(m, New Drawing.Point(pt.X, 5)), "situer")
                 Raise(xy.Button1, "MouseUp", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
                 Assert.False(Red(m, New Drawing.Point(5, pt.Y)), "situer off")
+                'Une coordonnée vide : un message, rien n'est situé
+                xy.TextBox1.Text = ""
+                Raise(xy.Button1, "MouseDown", New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+                Assert.False(Red(m, New Drawing.Point(5, pt.Y)), "situer vide")
+                Click(xy.Button1)
                 xy.Close()
             End Sub)
-        Assert.Empty(TakeMessages())
+        Assert.Equal({"Coordonnées X et Y invalides."}, TakeMessages())
     End Sub
 
     <Fact>
