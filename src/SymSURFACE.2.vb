@@ -275,7 +275,7 @@ Partial Class SymSURFACE
                             ' The comma is turned back into a dot before parsing, and the value is
                             ' rounded to 2 decimals for the label only. The expression keeps its
                             ' full precision.
-                            Corr2(ite2) = Math.Round(Double.Parse(Tab(ParcoursTableau).Replace(",", ".")), 2)
+                            Corr2(ite2) = Math.Round(Double.Parse(Tab(ParcoursTableau).Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), 2)
                             ite2 = ite2 + 1
                         End If
                     Next
@@ -335,7 +335,7 @@ Partial Class SymSURFACE
                     For PT = 0 To (Tab.Length - 1)
                         Dim Frag As String = Tab(PT)
                         If IsNumeric(Tab(PT)) Then
-                            Corr(ite) = Math.Round(Double.Parse(Tab(PT).Replace(",", ".")), 2)
+                            Corr(ite) = Math.Round(Double.Parse(Tab(PT).Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), 2)
                             ite = ite + 1
                         End If
                     Next
@@ -1144,7 +1144,7 @@ Partial Class SymSURFACE
                     For PT = 0 To (Tab.Length - 1)
                         Dim Frag As String = Tab(PT)
                         If IsNumeric(Tab(PT)) Then
-                            Corr(ite) = Math.Round(Double.Parse(Tab(PT).Replace(",", ".")), 2)
+                            Corr(ite) = Math.Round(Double.Parse(Tab(PT).Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), 2)
                             ite = ite + 1
                         End If
                     Next
@@ -1924,7 +1924,7 @@ Partial Class SymSURFACE
                     For PT = 0 To (Tab.Length - 1)
                         Dim Frag As String = Tab(PT)
                         If IsNumeric(Tab(PT)) Then
-                            Corr(ite) = Math.Round(Double.Parse(Tab(PT).Replace(",", ".")), 2)
+                            Corr(ite) = Math.Round(Double.Parse(Tab(PT).Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), 2)
                             ite = ite + 1
                         End If
                     Next
@@ -2705,7 +2705,7 @@ Partial Class SymSURFACE
                     For PT = 0 To (Tab.Length - 1)
                         Dim Frag As String = Tab(PT)
                         If IsNumeric(Tab(PT)) Then
-                            Corr(ite) = Math.Round(Double.Parse(Tab(PT).Replace(",", ".")), 2)
+                            Corr(ite) = Math.Round(Double.Parse(Tab(PT).Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), 2)
                             ite = ite + 1
                         End If
                     Next
@@ -3478,7 +3478,7 @@ Partial Class SymSURFACE
                     For PT = 0 To (Tab.Length - 1)
                         Dim Frag As String = Tab(PT)
                         If IsNumeric(Tab(PT)) Then
-                            Corr(ite) = Math.Round(Double.Parse(Tab(PT).Replace(",", ".")), 2)
+                            Corr(ite) = Math.Round(Double.Parse(Tab(PT).Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), 2)
                             ite = ite + 1
                         End If
                     Next
@@ -3528,7 +3528,7 @@ Partial Class SymSURFACE
                     For PR = 0 To (Tab.Length - 1)
                         Dim Frag As String = Tab(PR)
                         If IsNumeric(Tab(PR)) Then
-                            Corr(ite) = Math.Round(Double.Parse(Tab(PR).Replace(",", ".")), 2)
+                            Corr(ite) = Math.Round(Double.Parse(Tab(PR).Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), 2)
                             ite = ite + 1
                         End If
                     Next
@@ -3647,7 +3647,7 @@ Partial Class SymSURFACE
                     For PR = 0 To (Tab.Length - 1)
                         Dim Frag As String = Tab(PR)
                         If IsNumeric(Tab(PR)) Then
-                            Corr(ite) = Math.Round(Double.Parse(Tab(PR).Replace(",", ".")), 2)
+                            Corr(ite) = Math.Round(Double.Parse(Tab(PR).Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture), 2)
                             ite = ite + 1
                         End If
                     Next

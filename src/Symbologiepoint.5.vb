@@ -291,7 +291,7 @@ Partial Class SymbologiePOINT
             Dim widthpoint As Double = Convert.ToDouble(NumericUpDown3.Value)
             activshapefile.DefaultDrawingOptions.LineWidth = CSng(widthpoint)
             Dim valfilt As Double = Double.MaxValue
-            If Me.TextBox7.Text.Trim() <> "" Then valfilt = Math.Abs(Double.Parse(Me.TextBox7.Text))
+            If Me.TextBox7.Text.Trim() <> "" Then valfilt = Math.Abs(Double.Parse(Me.TextBox7.Text, System.Globalization.CultureInfo.InvariantCulture))
             Dim val1 As Double
 
             ' Categories whose absolute value is above the TextBox7 threshold lose their fill and
@@ -300,7 +300,7 @@ Partial Class SymbologiePOINT
             If Me.CheckBox13.Checked Then
                 Dim maxwidth As Integer = Integer.Parse(CStr(NumericUpDown4.Value))
                 For k As Integer = 0 To activshapefile.Categories.Count - 1
-                    val1 = Math.Abs(Double.Parse(activshapefile.Categories.Item(k).Name.Replace(",", ".")))
+                    val1 = Math.Abs(Double.Parse(activshapefile.Categories.Item(k).Name.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture))
                     If val1 > valfilt Then
                         activshapefile.Categories.Item(k).DrawingOptions.FillVisible = False
                         activshapefile.Categories.Item(k).DrawingOptions.LineWidth = CSng(widthpoint * maxwidth)
@@ -319,7 +319,7 @@ Partial Class SymbologiePOINT
                 ' threshold still lose their fill.
                 For k As Integer = 0 To activshapefile.Categories.Count - 1
                     activshapefile.Categories.Item(k).DrawingOptions.LineWidth = CSng(widthpoint)
-                    val1 = Math.Abs(Double.Parse(activshapefile.Categories.Item(k).Name.Replace(",", ".")))
+                    val1 = Math.Abs(Double.Parse(activshapefile.Categories.Item(k).Name.Replace(",", "."), System.Globalization.CultureInfo.InvariantCulture))
                     If val1 > valfilt Then
                         activshapefile.Categories.Item(k).DrawingOptions.FillVisible = False
                     Else
