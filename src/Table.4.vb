@@ -213,9 +213,9 @@ Partial Public Class Table
                     datatab.Columns.Add(activshapefile.Field(i).Name, Type.GetType("System.String"))
                 End If
             Next
-            ' With no grid row selected, the table is bound with columns only, giving an empty
-            ' grid. This tests the grid's selection, not the shapefile's.
-            If Me.DataGridView1.SelectedRows.Count = 0 Then
+            ' With no shape of the layer selected, the table is bound with columns only, giving an
+            ' empty grid.
+            If activshapefile.NumSelected = 0 Then
                 DataGridView1.DataSource = datatab
             Else
 
