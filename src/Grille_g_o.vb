@@ -378,8 +378,8 @@ Partial Public Class Grille_géo
 
 
         ' The rebuilt Grillegeo_G layer is shown again once its averages are written.
-        For i As Integer = 0 To Contrôle.Legend3.Layers.Count
-            Dim numLayerPos As Integer = Principal.AxMap3.LayerPosition(i)
+        For i As Integer = 0 To Contrôle.Legend3.Layers.Count - 1
+            Dim numLayerPos As Integer = i
             Dim numLayerH As Integer = Principal.AxMap3.LayerHandle(numLayerPos)
             numLayerH = Principal.AxMap3.LayerHandle(numLayerPos)
             If Principal.AxMap3.LayerFilename(numLayerH) = PathPROJET + "\" + If(LN = "FR", "Grilles", "Grids") + "\" + "Grillegeo_G.shp" Then
