@@ -257,7 +257,7 @@ Public Class Grilles
         Return couches
     End Function
 
-    ' Same solve as the PCA model (Principal.6.vb): distance matrix of the reference points, rows 0
+    ' Same solve as the PCA model (Principal.PcaModel.vb): distance matrix of the reference points, rows 0
     ' and 1 swapped, elimination without pivoting, back substitution, weights times paramacp.
     Private Sub coefficients(tab2Backup(,) As Double, delta(,) As Double, cpt As Long, ByRef nvx() As Double, ByRef nvy() As Double)
         Dim cof6(cpt, cpt) As Double

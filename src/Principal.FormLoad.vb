@@ -198,7 +198,7 @@ Partial Public Class Principal
             ToolTip1.SetToolTip(TabControl3, "Double-click to make it the main view")
         End If
 
-        ' Principal.3.vb:18 highlights the shape under the pointer only on a map with this back colour.
+        ' Principal.MapHover.vb:18 highlights the shape under the pointer only on a map with this back colour.
         AxMap1.CtlBackColor = colorFonce
         AxMap2.CtlBackColor = colorFonce
         AxMap3.CtlBackColor = colorFonce

@@ -219,7 +219,7 @@ Partial Public Class Principal
 
     ''' <summary>
     ''' Selects the shapes of the selection layer that meet the pixel box, then spreads the selection
-    ''' to the legend name, the cross, the tables and Identifier as ACP.2.vb:2366-2411 does.
+    ''' to the legend name, the cross, the tables and Identifier as ACP.Compute.vb:2372-2417 does.
     ''' </summary>
     Private Sub selectionbox(map As AxMapWinGIS.AxMap, tabnum As Integer, l As Double, b As Double, r As Double, t As Double)
         tabact()
@@ -240,7 +240,7 @@ Partial Public Class Principal
                 selshapefile.ShapeSelected(s) = True
             Next
             idcible = shapes(0)
-            ' Type 3: the images of the PCA map and of the geography map select each other, as the table does (Table.3.vb:100-120); the cross then targets idcible.
+            ' Type 3: the images of the PCA map and of the geography map select each other, as the table does (Table.GridMouseUp.vb:100-120); the cross then targets idcible.
             If Interfacex = 3 Then intersel = (tabnum = 1 And (selnom = "Images_EM" Or selnom = "Images_MS")) Or (tabnum = 2 And selnom = "images_EG")
             If Interfacex = 3 And intersel Then
                 nouvellesel = False
@@ -279,7 +279,7 @@ Partial Public Class Principal
 
     Private Sub AxMap2_MouseDownEvent(sender As Object, e As AxMapWinGIS._DMapEvents_MouseDownEvent) Handles AxMap2.MouseDownEvent
         If model And Not selectok And Not mesureok Then
-            ' The PCA coordinates under the pointer (ModuleACP.projX2/projY2, Principal.3.vb:85) drive the model.
+            ' The PCA coordinates under the pointer (ModuleACP.projX2/projY2, Principal.MapHover.vb:85) drive the model.
             modeltest()
             If LN = "FR" Then
                 TestEspaceTangent2.Text = "Approximation par le modèle ACP / x : " & scorexb & " / y : " & scoreyb
@@ -308,7 +308,7 @@ Partial Public Class Principal
     End Sub
 
     ''' <summary>
-    ''' Hover outline, measuring rubber band and cursor coordinates of AxMap2_MouseMoveEvent (Principal.3.vb:14) for another map.
+    ''' Hover outline, measuring rubber band and cursor coordinates of AxMap2_MouseMoveEvent (Principal.MapHover.vb:14) for another map.
     ''' </summary>
     Private Sub survolcarte(map As AxMapWinGIS.AxMap, px As Double, py As Double, ByRef projX As Double, ByRef projY As Double)
         If map.CtlBackColor = colorFonce And selectok And Not clicd Then

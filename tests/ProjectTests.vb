@@ -164,7 +164,7 @@ Public Class ProjectTests
         Assert.False(Run(Function() Application.OpenForms.OfType(Of MapMorphy.Principal).Any(Function(p) p.Visible)))
 
         Project.Load(2)
-        ' What the end of the PCA sets (ACP.2.vb:2742); the PCA itself is tested with ACP.
+        ' What the end of the PCA sets (ACP.Compute.vb:2770); the PCA itself is tested with ACP.
         MapMorphy.Module1.quittb = True
         Run(Sub() MyProject.Forms.Principal.QuitterToolStripMenuItem.PerformClick())
         Assert.True(Run(Function() MyProject.Forms.Form_Quitter.Visible AndAlso MyProject.Forms.Principal.Visible))
