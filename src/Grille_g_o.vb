@@ -154,9 +154,7 @@ Partial Public Class Grille_géo
         For i As Integer = Contrôle.Legend3.Layers.Count - 1 To 0 Step -1
             ' Only the legend entry of the previous Grillegeo_G.shp is removed, so its files can
             ' be closed and deleted below.
-            Dim numLayerPos As Integer = i
-            Dim numLayerH As Integer = Principal.AxMap3.LayerHandle(numLayerPos)
-            numLayerH = Principal.AxMap3.LayerHandle(numLayerPos)
+            Dim numLayerH As Integer = Principal.AxMap3.LayerHandle(i)
             If Principal.AxMap3.LayerFilename(numLayerH) = PathPROJET + "\" + If(LN = "FR", "Grilles", "Grids") + "\" + "Grillegeo_G.shp" Then
                 Contrôle.Legend3.Layers.Remove(numLayerH)
             End If
@@ -379,9 +377,7 @@ Partial Public Class Grille_géo
 
         ' The rebuilt Grillegeo_G layer is shown again once its averages are written.
         For i As Integer = 0 To Contrôle.Legend3.Layers.Count - 1
-            Dim numLayerPos As Integer = i
-            Dim numLayerH As Integer = Principal.AxMap3.LayerHandle(numLayerPos)
-            numLayerH = Principal.AxMap3.LayerHandle(numLayerPos)
+            Dim numLayerH As Integer = Principal.AxMap3.LayerHandle(i)
             If Principal.AxMap3.LayerFilename(numLayerH) = PathPROJET + "\" + If(LN = "FR", "Grilles", "Grids") + "\" + "Grillegeo_G.shp" Then
                 Contrôle.Legend3.Layers(numLayerH).Visible = True
             End If
@@ -408,9 +404,7 @@ Partial Public Class Grille_géo
 
         For i As Integer = Contrôle.Legend3.Layers.Count - 1 To 0 Step -1
             ' Same removal, this time for the previous Grillegeo2_G.shp layer.
-            Dim numLayerPos As Integer = i
-            Dim numLayerH As Integer = Principal.AxMap3.LayerHandle(numLayerPos)
-            numLayerH = Principal.AxMap3.LayerHandle(numLayerPos)
+            Dim numLayerH As Integer = Principal.AxMap3.LayerHandle(i)
             If Principal.AxMap3.LayerFilename(numLayerH) = PathPROJET + "\" + If(LN = "FR", "Grilles", "Grids") + "\" + "Grillegeo2_G.shp" Then
                 Contrôle.Legend3.Layers.Remove(numLayerH)
             End If
