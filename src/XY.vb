@@ -2,23 +2,14 @@ Imports MapWinGIS
 Imports System.Collections.Generic
 Public Class XY
 
-    Private ReadOnly croix1 As New List(Of Integer)
-    Private ReadOnly croix2 As New List(Of Integer)
-    Private ReadOnly croix3 As New List(Of Integer)
+    ' Each cross drawn by Apply, with the map that holds it.
+    Private ReadOnly croix As New List(Of Tuple(Of AxMapWinGIS.AxMap, Integer))
 
     Private Sub EffacerCroix()
-        For Each h As Integer In croix1
-            Principal.AxMap1.ClearDrawing(h)
+        For Each c In croix
+            c.Item1.ClearDrawing(c.Item2)
         Next
-        For Each h As Integer In croix2
-            Principal.AxMap2.ClearDrawing(h)
-        Next
-        For Each h As Integer In croix3
-            Principal.AxMap3.ClearDrawing(h)
-        Next
-        croix1.Clear()
-        croix2.Clear()
-        croix3.Clear()
+        croix.Clear()
     End Sub
 
     ''' <summary>
@@ -85,7 +76,7 @@ Public Class XY
 
                 ' ----------------------------------------------------------------------------------- symbole de localisation -----------------------------------------------------------------------------------
                 draw_hndl1 = Principal.AxMap1.NewDrawing(MapWinGIS.tkDrawReferenceList.dlSpatiallyReferencedList)
-                croix1.Add(draw_hndl1)
+                croix.Add(Tuple.Create(Principal.AxMap1, draw_hndl1))
 
                 ' The drawing list is spatially referenced, so ±50 are map units and the cross
                 ' scales with the zoom. Each arm is 100 units long, 2 is the line width and 255 is
@@ -141,7 +132,7 @@ Public Class XY
                 XY_y = Double.Parse(TextBox2.Text)
 
                 draw_hndl1 = Principal.AxMap1.NewDrawing(MapWinGIS.tkDrawReferenceList.dlSpatiallyReferencedList)
-                croix1.Add(draw_hndl1)
+                croix.Add(Tuple.Create(Principal.AxMap1, draw_hndl1))
 
                 Principal.AxMap1.DrawLine(XY_x - 50, XY_y, XY_x + 50, XY_y, 2, 255)
                 Principal.AxMap1.DrawLine(XY_x, XY_y - 50, XY_x, XY_y + 50, 2, 255)
@@ -189,7 +180,7 @@ Public Class XY
 
                 ' ----------------------------------------------------------------------------------- symbole de localisation -----------------------------------------------------------------------------------
                 draw_hndl1 = Principal.AxMap2.NewDrawing(MapWinGIS.tkDrawReferenceList.dlSpatiallyReferencedList)
-                croix2.Add(draw_hndl1)
+                croix.Add(Tuple.Create(Principal.AxMap2, draw_hndl1))
 
                 Principal.AxMap2.DrawLine(XY_x - 50, XY_y, XY_x + 50, XY_y, 2, 255)
                 Principal.AxMap2.DrawLine(XY_x, XY_y - 50, XY_x, XY_y + 50, 2, 255)
@@ -238,7 +229,7 @@ Public Class XY
                 XY_y = Double.Parse(TextBox2.Text)
 
                 draw_hndl1 = Principal.AxMap2.NewDrawing(MapWinGIS.tkDrawReferenceList.dlSpatiallyReferencedList)
-                croix2.Add(draw_hndl1)
+                croix.Add(Tuple.Create(Principal.AxMap2, draw_hndl1))
 
                 Principal.AxMap2.DrawLine(XY_x - 50, XY_y, XY_x + 50, XY_y, 2, 255)
                 Principal.AxMap2.DrawLine(XY_x, XY_y - 50, XY_x, XY_y + 50, 2, 255)
@@ -283,7 +274,7 @@ Public Class XY
 
                 ' ----------------------------------------------------------------------------------- symbole de localisation -----------------------------------------------------------------------------------
                 draw_hndl1 = Principal.AxMap3.NewDrawing(MapWinGIS.tkDrawReferenceList.dlSpatiallyReferencedList)
-                croix3.Add(draw_hndl1)
+                croix.Add(Tuple.Create(Principal.AxMap3, draw_hndl1))
 
                 Principal.AxMap3.DrawLine(XY_x - 50, XY_y, XY_x + 50, XY_y, 2, 255)
                 Principal.AxMap3.DrawLine(XY_x, XY_y - 50, XY_x, XY_y + 50, 2, 255)
@@ -332,7 +323,7 @@ Public Class XY
                 XY_y = Double.Parse(TextBox2.Text)
 
                 draw_hndl1 = Principal.AxMap3.NewDrawing(MapWinGIS.tkDrawReferenceList.dlSpatiallyReferencedList)
-                croix3.Add(draw_hndl1)
+                croix.Add(Tuple.Create(Principal.AxMap3, draw_hndl1))
 
                 Principal.AxMap3.DrawLine(XY_x - 50, XY_y, XY_x + 50, XY_y, 2, 255)
                 Principal.AxMap3.DrawLine(XY_x, XY_y - 50, XY_x, XY_y + 50, 2, 255)
