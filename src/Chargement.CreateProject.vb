@@ -116,9 +116,9 @@ Partial Public Class Chargement
 
         ' Layers from an earlier load are removed before new ones are added.
         Dim ilayer1 As Integer
-        For ilayer1 = (0) To (Contrôle.Legend1.Layers.Count)
+        For ilayer1 = (Contrôle.Legend1.Layers.Count - 1) To (0) Step -1
             Dim ipair, ihandle As Integer
-            ipair = Principal.AxMap1.LayerPosition(ilayer1)
+            ipair = ilayer1
             ihandle = Principal.AxMap1.LayerHandle(ipair)
             ihandle = Principal.AxMap1.LayerHandle(ipair)
             Contrôle.Legend1.Layers.Remove(ihandle)
@@ -134,9 +134,9 @@ Partial Public Class Chargement
 
         If Interfacex = 2 Or Interfacex = 3 Then
             Dim ilayer2 As Integer
-            For ilayer2 = (0) To (Contrôle.Legend2.Layers.Count)
+            For ilayer2 = (Contrôle.Legend2.Layers.Count - 1) To (0) Step -1
                 Dim ipair, ihandle As Integer
-                ipair = Principal.AxMap2.LayerPosition(ilayer2)
+                ipair = ilayer2
                 ihandle = Principal.AxMap2.LayerHandle(ipair)
                 ihandle = Principal.AxMap2.LayerHandle(ipair)
                 Contrôle.Legend2.Layers.Remove(ihandle)
@@ -149,9 +149,9 @@ Partial Public Class Chargement
 
         If Interfacex = 3 Then
             Dim ilayer3 As Integer
-            For ilayer3 = (0) To (Contrôle.Legend3.Layers.Count)
+            For ilayer3 = (Contrôle.Legend3.Layers.Count - 1) To (0) Step -1
                 Dim ipair, ihandle As Integer
-                ipair = Principal.AxMap3.LayerPosition(ilayer3)
+                ipair = ilayer3
                 ihandle = Principal.AxMap3.LayerHandle(ipair)
                 ihandle = Principal.AxMap3.LayerHandle(ipair)
                 Contrôle.Legend3.Layers.Remove(ihandle)
@@ -611,6 +611,18 @@ Partial Public Class Chargement
                 End If
             Next
             nbtripts = sfp.NumShapes / compim
+            ' Each image must have nbtripts points: every row has the image code of the first row
+            ' of its block.
+            For icompim = (0) To (sfp.NumShapes - 1)
+                If sfp.NumShapes Mod compim <> 0 OrElse sfp.CellValue(fieldpointID_I, icompim) <> sfp.CellValue(fieldpointID_I, icompim - icompim Mod nbtripts) Then
+                    If LN = "FR" Then
+                        MsgBox("Les images n'ont pas toutes le même nombre de points.", , )
+                    Else
+                        MsgBox("The images do not all have the same number of points.", , )
+                    End If
+                    Exit Sub
+                End If
+            Next
 
         End If
 
@@ -1384,6 +1396,8 @@ Partial Public Class Chargement
                 Next
                 Dim chinplusgeo As String
                 chinplusgeo = sfpplusgeo.Filename
+                ' As for the illustrations, the list now holds the copied path.
+                tablist2(inumlayer03) = chinplusgeo
                 sfpplusgeo.Close()
                 Dim sfpplusgeo2 As New ShapefileClass
                 sfpplusgeo2.Open(chinplusgeo)

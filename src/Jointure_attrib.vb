@@ -25,7 +25,7 @@ Public Class Jointure_attrib
         For i = 0 To activeshapefile.NumFields - 1
             If activeshapefile.Field(i).Type = MapWinGIS.FieldType.INTEGER_FIELD Then dtable.Columns.Add(activeshapefile.Field(i).Name, Type.GetType("System.Int64"))
             If activeshapefile.Field(i).Type = MapWinGIS.FieldType.DOUBLE_FIELD Then dtable.Columns.Add(activeshapefile.Field(i).Name, Type.GetType("System.Double"))
-            If activeshapefile.Field(i).Type = MapWinGIS.FieldType.STRING_FIELD Then dtable.Columns.Add(activeshapefile.Field(i).Name, Type.GetType("System.String"))
+            If activeshapefile.Field(i).Type <> MapWinGIS.FieldType.INTEGER_FIELD And activeshapefile.Field(i).Type <> MapWinGIS.FieldType.DOUBLE_FIELD Then dtable.Columns.Add(activeshapefile.Field(i).Name, Type.GetType("System.String"))
 
         Next
         For nn = 0 To activeshapefile.NumShapes - 1
@@ -58,6 +58,7 @@ Public Class Jointure_attrib
             Dim rdr As StreamReader = New StreamReader(sFileName)
             Dim i As Integer = 0 '... compteur ligne du tableau d'import
             Dim j As Integer = 0 '... compteur colonne du tableau d'import
+            coljointure = 0
             While (Not rdr.EndOfStream)
                 Dim s As String = rdr.ReadLine()
                 Dim mots() As String
@@ -69,13 +70,17 @@ Public Class Jointure_attrib
                     tableau(i, j) = mot
                     j = j + 1
                 Next
+                ' The header sets the width, and a shorter line gets empty cells up to it, so no
+                ' cell of an earlier file is left.
+                If i = 0 Then coljointure = j
+                For jv As Integer = j To coljointure - 1
+                    tableau(i, jv) = ""
+                Next
                 i = i + 1
             End While
 
             ComboBox2.Items.Clear()
-            ' j is the cell count of the last line read, so every line should have as many cells
-            ' as the header.
-            coljointure = j
+            j = coljointure
             ' The first line is the header. A 4-line file gives i = 4 and 3 data rows.
             lignejointure = i - 1
 

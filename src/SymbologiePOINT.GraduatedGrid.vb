@@ -15,7 +15,7 @@ Partial Public Class SymbologiePOINT
     ''' therefore stay in the same order.
     ''' </summary>
     Private Sub DataGridView2_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles DataGridView2.CellClick
-        If e.ColumnIndex = 2 Then
+        If e.ColumnIndex = 2 And e.RowIndex >= 0 Then
             Dim colora As New System.Drawing.Color
             Dim a, b, c As Integer
             Dim d As New Color

@@ -17,9 +17,9 @@ Partial Public Class SymbologiePOINT
     Friend WithEvents ListView4 As System.Windows.Forms.ListView
 
     Private Sub TextBox2_Validated(sender As Object, e As System.EventArgs) Handles TextBox2.Validated
-        ' A typed dot becomes a comma before IsNumeric and CSng read the text, so "2.5" is read
-        ' with a comma as the decimal separator.
-        TextBox2.Text = Replace(TextBox2.Text, ".", ",")
+        ' A typed dot becomes the system's decimal separator before IsNumeric and CSng read the
+        ' text, so "2.5" is read as 2.5 whatever the separator.
+        TextBox2.Text = Replace(TextBox2.Text, ".", Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator)
         TextBox2.SelectionStart = Len(TextBox2.Text)
         ' Empty or non-numeric text only shows a message, and nothing on the layer changes.
         If Not IsNumeric(TextBox2.Text) Or TextBox2.Text = "" Then
@@ -191,10 +191,10 @@ Partial Public Class SymbologiePOINT
             End If
         End If
         ' Unlike the Validated handlers, this always writes to the default options, even when
-        ' categories survive the clear above. Single.Parse raises a FormatException if either box
-        ' holds text it cannot read as a number.
-        CType(activshapefile, IShapefile).DefaultDrawingOptions.PointSize = Single.Parse(TextBox1.Text)
-        CType(activshapefile, IShapefile).DefaultDrawingOptions.LineWidth = Single.Parse(TextBox2.Text)
+        ' categories survive the clear above. A box that holds no number, already refused by its
+        ' Validated handler, leaves its value as it was.
+        If IsNumeric(TextBox1.Text) Then CType(activshapefile, IShapefile).DefaultDrawingOptions.PointSize = Single.Parse(TextBox1.Text)
+        If IsNumeric(TextBox2.Text) Then CType(activshapefile, IShapefile).DefaultDrawingOptions.LineWidth = Single.Parse(TextBox2.Text)
 
         If CheckBox1.Checked = True Then
             CType(activshapefile, IShapefile).DefaultDrawingOptions.FillVisible = True

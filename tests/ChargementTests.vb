@@ -10,6 +10,17 @@ Public Class ChargementTests
         Assert.True(Run(Function() MyProject.Forms.Principal.AxMap1.NumLayers) > 0)
         Assert.True(Run(Function() MyProject.Forms.Principal.AjustementToolStripMenuItem1.Enabled))
         Assert.True(Directory.Exists(Path.Combine(proj, "Images ajustées")))
+        'La dernière image a un point de moins : refusé par un message
+        data = Project.Start(2)
+        Dim sf As New MapWinGIS.Shapefile
+        sf.Open(Path.Combine(data, "points.shp"))
+        sf.StartEditingShapes()
+        sf.EditDeleteShape(sf.NumShapes - 1)
+        sf.SaveAs(Path.Combine(data, "uneven.shp"))
+        sf.Close()
+        Project.Choose(Function() MyProject.Forms.Chargement.ButtonPOINT, Path.Combine(data, "uneven.shp"))
+        Run(Sub() Project.Click(MyProject.Forms.Chargement.Button3))
+        Assert.Contains("Les images n'ont pas toutes le même nombre de points.", TakeMessages())
     End Sub
 
     ''' <summary>

@@ -172,6 +172,16 @@ Public Class SymbologyTests
                 Click(p.Button9)
                 Assert.Equal({12.0F, 3.0F}, {sf.DefaultDrawingOptions.PointSize, sf.DefaultDrawingOptions.LineWidth})
                 Assert.False(sf.DefaultDrawingOptions.FillVisible)
+                'Épaisseur tapée avec un point, taille illisible : la taille reste, le reste s'applique
+                p.TextBox2.Text = "2.5"
+                Raise(p.TextBox2, "Validated", EventArgs.Empty)
+                Assert.Equal(2.5F, sf.DefaultDrawingOptions.LineWidth)
+                p.TextBox1.Text = "abc"
+                p.CheckBox1.Checked = True
+                Click(p.Button9)
+                Assert.Equal({12.0F, 2.5F}, {sf.DefaultDrawingOptions.PointSize, sf.DefaultDrawingOptions.LineWidth})
+                Assert.True(sf.DefaultDrawingOptions.FillVisible)
+                p.TextBox1.Text = "12"
                 'Classes graduées : égale amplitude en 3 classes sur ID (0 à 29)
                 Enter(p.TabPage3)
                 Assert.Equal({"ID", "MWShapeID"}, p.ComboBox2.Items.Cast(Of String)().ToArray())

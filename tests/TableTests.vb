@@ -327,7 +327,8 @@ Public Class TableTests
         Dim t = Open()
         Dim dir As String = Path.GetDirectoryName(Run(Function() MapMorphy.Module1.activshapefile.Filename).Replace("\", "/"))
         Dim txt As String = Path.Combine(dir, "noms.txt"), output As String = Path.Combine(dir, "joint.shp")
-        File.WriteAllText(txt, "Code" & vbTab & "Nom" & vbLf & "2" & vbTab & "deux" & vbLf & "4" & vbTab & "quatre" & vbLf)
+        'La dernière ligne n'a pas de rang : les colonnes viennent de l'en-tête
+        File.WriteAllText(txt, "Code" & vbTab & "Nom" & vbTab & "Rang" & vbLf & "2" & vbTab & "deux" & vbTab & "1" & vbLf & "4" & vbTab & "quatre" & vbLf)
         Run(Sub()
                 Press(t.JoindreToolStripMenuItem)
                 Dim d = MyProject.Forms.Jointure_attrib
@@ -340,9 +341,11 @@ Public Class TableTests
             End Sub)
         Dim sf = Reopen(output)
         Assert.Equal(5, sf.NumShapes)
-        Assert.Equal("ID:1,Code_pt:1,Code:0,Nom:0", Fields(output))
+        Assert.Equal("ID:1,Code_pt:1,Code:0,Nom:0,Rang:0", Fields(output))
         Assert.Equal("deux", Value(sf, "Nom", 1))
+        Assert.Equal("1", Value(sf, "Rang", 1))
         Assert.Equal("quatre", Value(sf, "Nom", 3))
+        Assert.True(String.IsNullOrEmpty(CStr(Value(sf, "Rang", 3))))
         Assert.True(String.IsNullOrEmpty(CStr(Value(sf, "Nom", 0))))
     End Sub
 
