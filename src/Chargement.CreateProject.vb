@@ -117,10 +117,7 @@ Partial Public Class Chargement
         ' Layers from an earlier load are removed before new ones are added.
         Dim ilayer1 As Integer
         For ilayer1 = (Contrôle.Legend1.Layers.Count - 1) To (0) Step -1
-            Dim ipair, ihandle As Integer
-            ipair = ilayer1
-            ihandle = Principal.AxMap1.LayerHandle(ipair)
-            ihandle = Principal.AxMap1.LayerHandle(ipair)
+            Dim ihandle As Integer = Principal.AxMap1.LayerHandle(ilayer1)
             Contrôle.Legend1.Layers.Remove(ihandle)
         Next
 
@@ -135,10 +132,7 @@ Partial Public Class Chargement
         If Interfacex = 2 Or Interfacex = 3 Then
             Dim ilayer2 As Integer
             For ilayer2 = (Contrôle.Legend2.Layers.Count - 1) To (0) Step -1
-                Dim ipair, ihandle As Integer
-                ipair = ilayer2
-                ihandle = Principal.AxMap2.LayerHandle(ipair)
-                ihandle = Principal.AxMap2.LayerHandle(ipair)
+                Dim ihandle As Integer = Principal.AxMap2.LayerHandle(ilayer2)
                 Contrôle.Legend2.Layers.Remove(ihandle)
             Next
             Principal.AxMap2.Refresh()
@@ -150,10 +144,7 @@ Partial Public Class Chargement
         If Interfacex = 3 Then
             Dim ilayer3 As Integer
             For ilayer3 = (Contrôle.Legend3.Layers.Count - 1) To (0) Step -1
-                Dim ipair, ihandle As Integer
-                ipair = ilayer3
-                ihandle = Principal.AxMap3.LayerHandle(ipair)
-                ihandle = Principal.AxMap3.LayerHandle(ipair)
+                Dim ihandle As Integer = Principal.AxMap3.LayerHandle(ilayer3)
                 Contrôle.Legend3.Layers.Remove(ihandle)
             Next
             Principal.AxMap3.Refresh()
